@@ -1,0 +1,320 @@
+Namespace LabAdmin
+Partial Class FormDBManager
+    Inherits System.Windows.Forms.Form
+
+    Private Sub HandleResetStatusClick(sender As Object, e As EventArgs)
+        ResetStatusFlags()
+    End Sub
+
+    Private Sub ResetStatusFlags()
+        _nameMaxLength = 128
+    End Sub
+
+    Private Sub HandleRefreshInvoked(sender As Object)
+        RefreshOnUiThread()
+    End Sub
+
+    Private Sub RefreshOnUiThread()
+        ' Invoke runs RestoreWindowState on the thread that owns the form's handle and waits for
+        ' it to finish; touching controls from another thread would throw.
+        Me.Invoke(New MethodInvoker(AddressOf RestoreWindowState))
+    End Sub
+
+    Private Sub HandleOpenCommandClick(sender As Object, e As EventArgs)
+        OpenCommand()
+    End Sub
+
+    Private Sub OpenCommand()
+        UpdateFormSelectionState()
+    End Sub
+
+    Private Shared Function BuildProjectFilePath(project As LabEngine.Project, folder As String, suffix As String) As String
+        Dim name As String
+        ' An empty name falls back to the GUID, e.g. folder "C:\p", name "Blood", suffix "_bak"
+        ' gives "C:\p\Blood_bak" plus the ending read from the encoded strings.
+        If project.Name <> "" Then
+            name = project.Name
+        Else
+            name = project.GUID
+        End If
+        Return System.IO.Path.Combine(folder, name & suffix & Actions.EncodedStrings.ReadString(6762))
+    End Function
+
+    Private Sub HandleSaveClick2(sender As Object, e As EventArgs)
+        SaveCommand()
+    End Sub
+
+    Private Sub SaveCommand()
+        UpdateFormSelectionState()
+    End Sub
+
+    Private Sub HandleCheckToggleClick(sender As Object, e As EventArgs)
+        ToggleCheckedItem()
+    End Sub
+
+    Private Sub ToggleCheckedItem()
+        ' With no checked item, neither the toggle nor the designer opening happens.
+        If _checkedItem Is Nothing Then
+            Return
+        End If
+        _checkedItem.Checked = Not _checkedItem.Checked
+        OpenFormDesigner()
+    End Sub
+
+    Private Sub HandleItemChecked(sender As Object, e As ItemCheckedEventArgs)
+        If _checkedItem Is Nothing Then
+            Return
+        End If
+        _checkedItem.Checked = e.Item.Checked
+    End Sub
+
+    Private Sub HandleReloadClick2(sender As Object, e As EventArgs)
+        ReloadLabels()
+    End Sub
+
+    Private Sub ReloadLabels()
+        SaveFormDetails()
+    End Sub
+
+    Private Sub HandleReloadMenuClick(sender As Object, e As EventArgs)
+        ReloadLabelsFromMenu()
+    End Sub
+
+    Private Sub ReloadLabelsFromMenu()
+        SaveFormDetails()
+    End Sub
+
+    ''' <summary>
+    ''' Runs only when no earlier handler cancelled the close, so a designer that stays open keeps
+    ''' its entry in _openDesigners.
+    ''' </summary>
+    Private Sub HandleDesignerFormClosing(sender As Object, e As FormClosingEventArgs)
+        If Not e.Cancel Then
+            Dim designer As FormFormDesigner = DirectCast(sender, FormFormDesigner)
+            For Each pair As KeyValuePair(Of ListViewItem, FormFormDesigner) In _openDesigners
+                ' Entries are matched by project GUID, not by reference, and only the first match
+                ' is removed.
+                If pair.Value.Project.GUID = designer.Project.GUID Then
+                    ' Return straight after Remove is required: letting the For Each carry on
+                    ' after changing the dictionary would throw an InvalidOperationException.
+                    _openDesigners.Remove(pair.Key)
+                    UpdateFormButtons(pair.Key)
+                    Return
+                End If
+            Next
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Name and description are copied from the designer's project onto the form before
+    ''' SaveChanges, so the database row and the list item show the same values.
+    ''' </summary>
+    Private Sub HandleDesignerSave(sender As Object, e As EventArgs)
+        Dim designer As FormFormDesigner = DirectCast(sender, FormFormDesigner)
+        designer.Form.name = designer.Project.Name
+        designer.Form.description = designer.Project.Description
+        Actions.TextHelpers.CurrentLabData.Data.SaveChanges()
+        For Each pair As KeyValuePair(Of ListViewItem, FormFormDesigner) In _openDesigners
+            If pair.Value.Project.GUID = designer.Project.GUID Then
+                ' Refreshed only after SaveChanges, so the list shows what was written.
+                FillFormItem(pair.Key, designer.Form, False)
+                UpdateFormButtons(pair.Key)
+                ' The preview is rebuilt from the data of the form stored in the item's Tag, not
+                ' from the designer's in-memory project.
+                FormDesignerView.Project = LabEngine.Project.FromByteArray(Actions.TextHelpers.CurrentLabData, DirectCast(pair.Key.Tag, LabEngine.form).data, True, True)
+                Return
+            End If
+        Next
+    End Sub
+
+    Private Sub HandleRefreshItemsClick(sender As Object, e As EventArgs)
+        RefreshItemsCommand()
+    End Sub
+
+    Private Sub RefreshItemsCommand()
+        UpdateCategorySelectionState()
+    End Sub
+
+    Private Sub HandleMoveUpClick(sender As Object, e As EventArgs)
+        MoveUpCommand()
+    End Sub
+
+    Private Sub MoveUpCommand()
+        SaveCategoryName()
+    End Sub
+
+    Private Sub HandleMoveDownClick(sender As Object, e As EventArgs)
+        MoveDownCommand()
+    End Sub
+
+    Private Sub MoveDownCommand()
+        UpdateOperatorTypeSelection()
+    End Sub
+
+    Private Sub HandleDeleteClick(sender As Object, e As EventArgs)
+        DeleteCommand()
+    End Sub
+
+    Private Sub DeleteCommand()
+        UpdateOperatorTypeSelection()
+    End Sub
+
+    Private Sub HandleSelectAllClick(sender As Object, e As EventArgs)
+        SelectAllCommand()
+    End Sub
+
+    Private Sub SelectAllCommand()
+        UpdatePrivilegeSelection()
+    End Sub
+
+    Private Sub HandleItemSelectionChanged(sender As Object, e As ItemCheckedEventArgs)
+        ' Skips saving while privileges are being loaded, so filling the list does not write its
+        ' own state back.
+        If _isLoadingPrivileges Then
+            Return
+        End If
+        e.Item.Selected = True
+        UpdatePrivilegeSelection()
+        SaveCategoryCheckState()
+    End Sub
+
+    Private Sub HandleSelectionRefresh(sender As Object, e As EventArgs)
+        RefreshSelectionState()
+    End Sub
+
+    Private Sub RefreshSelectionState()
+        SaveCategoryCheckState()
+    End Sub
+
+    Private Shared Function PassThroughCategories(categories As LabEngine.op_privileges_frm_categories) As LabEngine.op_privileges_frm_categories
+        Return categories
+    End Function
+
+    Private Sub HandleOpenDesignerClick(sender As Object, e As EventArgs)
+        OpenDesigner()
+    End Sub
+
+    Private Sub OpenDesigner()
+        UpdateOperatorButtons()
+    End Sub
+
+    Private Sub HandleSubItemChanged(sender As Object, e As LabEngine.AdvancedListView.SubItemChangedEventArts)
+        Dim operatorLabel As LabEngine.operators_labels = DirectCast(e.SubItem.Tag, LabEngine.operators_labels)
+        ' Saves and reloads only when the text actually changed, so ending an edit without changes
+        ' costs nothing.
+        If operatorLabel.value <> e.NewText Then
+            operatorLabel.value = e.NewText
+            Actions.TextHelpers.CurrentLabData.Data.SaveChanges()
+            ' Reloads the labels before the columns are resized, so widths fit the new contents.
+            LoadLabels(0, False)
+            AdjustListColumns(DirectCast(sender, LabEngine.AdvancedListView))
+        End If
+    End Sub
+
+    Private Shared Function GetLabelId(operatorLabel As LabEngine.operators_labels) As Integer
+        Return operatorLabel.labelId
+    End Function
+
+    Private Shared Function GetLabelIdForSort(operatorLabel As LabEngine.operators_labels) As Integer
+        Return operatorLabel.labelId
+    End Function
+
+    Private Sub HandleAddLabelClick(sender As Object, e As EventArgs)
+        AddLabel()
+    End Sub
+
+    Private Sub AddLabel()
+        UpdateTypeButtons()
+    End Sub
+
+    Private Sub HandleRemoveLabelClick(sender As Object, e As EventArgs)
+        RemoveLabel()
+    End Sub
+
+    Private Sub RemoveLabel()
+        SaveTypeTitle()
+    End Sub
+
+    Private Sub HandleLabelTypeClick(sender As Object, e As EventArgs)
+        ApplyLabelType()
+    End Sub
+
+    Private Sub ApplyLabelType()
+        SaveLabelChanges()
+    End Sub
+
+    Private Sub HandleLabelTypeMenuClick(sender As Object, e As EventArgs)
+        ApplyLabelTypeFromMenu()
+    End Sub
+
+    Private Sub ApplyLabelTypeFromMenu()
+        SaveLabelChanges()
+    End Sub
+
+    Private Sub HandleClientsClick(sender As Object, e As EventArgs)
+        ShowClients()
+    End Sub
+
+    Private Sub ShowClients()
+        RefreshSelection()
+    End Sub
+
+    Private Sub HandleLabelTypeSelected(sender As Object, e As EventArgs)
+        UpdateLabelMenuState()
+    End Sub
+
+    Private Sub UpdateLabelMenuState()
+        Dim labelType As LabEngine.label_types = DirectCast(LabelTypeComboBox.SelectedItem, LabEngine.label_types)
+        ' System label types can be neither edited nor deleted.
+        EditMenuItem.Enabled = Not labelType.isSystemType
+        DeleteMenuItem.Enabled = Not labelType.isSystemType
+        ' Aligns the menu's right edge with the button's right edge, just below it; e.g. button
+        ' width 80 and menu width 150 give x = -70.
+        LabelTypesContextMenu.Show(AddButton, AddButton.Width - LabelTypesContextMenu.Width, AddButton.Height)
+    End Sub
+
+    Private Sub HandleLabelTypeComboChanged(sender As Object, e As EventArgs)
+        ApplyComboLabelType()
+    End Sub
+
+    Private Sub ApplyComboLabelType()
+        ' Does nothing when no label is selected.
+        If _selectedLabelItem IsNot Nothing Then
+            Dim selectedLabel As LabEngine.label = DirectCast(_selectedLabelItem.Tag, LabEngine.label)
+            Dim labelType As LabEngine.label_types = DirectCast(LabelTypeComboBox.SelectedItem, LabEngine.label_types)
+            ' Writes only when the type differs, avoiding a save for an unchanged selection.
+            If selectedLabel.typeId <> labelType.id Then
+                selectedLabel.typeId = labelType.id
+                Actions.TextHelpers.CurrentLabData.Data.SaveChanges()
+            End If
+        End If
+    End Sub
+
+    Private Sub SyncEditorsFromList(sender As Object, e As LabEngine.AdvancedListView.SubItemChangedEventArts)
+        ' Only a single selection is copied into the editors; zero or several selected leave them
+        ' untouched.
+        If LabelList.SelectedItems.Count = 1 Then
+            Dim item As ListViewItem = LabelList.SelectedItems(0)
+            ' SubItems(1) is the second column; the label is saved only when either editor differs
+            ' from the list.
+            If DescriptionTextBox.Text <> item.Text OrElse EditorTextBox1.Text <> item.SubItems(1).Text Then
+                DescriptionTextBox.Text = item.Text
+                EditorTextBox1.Text = item.SubItems(1).Text
+                SaveLabel()
+            End If
+        End If
+    End Sub
+
+    Private Shared Function GetLabelIdForGroup(operatorLabel As LabEngine.operators_labels) As Integer
+        Return operatorLabel.labelId
+    End Function
+
+    Private Sub HandleRefreshLabelsClick(sender As Object, e As EventArgs)
+        RefreshLabelsCommand()
+    End Sub
+
+    Private Sub RefreshLabelsCommand()
+        CreateLabel(Nothing)
+    End Sub
+End Class
+End Namespace

@@ -1,0 +1,76 @@
+Namespace LabAdmin
+Partial Class FormFormDesigner
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Inspector As System.Windows.Forms.PropertyGrid
+    Friend WithEvents Designer As LabEngine.FormDesigner
+    Friend WithEvents MainMenu As System.Windows.Forms.MenuStrip
+    Friend WithEvents MenuItem01 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem02 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Separator01 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuItem03 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Separator02 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuItem04 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem05 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Separator03 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuItem06 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStrip01 As System.Windows.Forms.ToolStrip
+    Friend WithEvents Button01 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Button02 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Button03 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Button04 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Button05 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Button06 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolContainer As System.Windows.Forms.ToolStripContainer
+    Friend WithEvents SplitContainer01 As System.Windows.Forms.SplitContainer
+    Friend WithEvents SplitContainer02 As System.Windows.Forms.SplitContainer
+    Friend WithEvents FieldTypesBar As LabAdmin.FieldTypesToolbox
+    Friend WithEvents ToolStrip02 As System.Windows.Forms.ToolStrip
+    Friend WithEvents Button07 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Separator04 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Button08 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Separator05 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Button09 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Button10 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents MenuItem07 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem08 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem09 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Separator06 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuItem10 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem12 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem13 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStrip03 As System.Windows.Forms.ToolStrip
+    Friend WithEvents Button11 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Button12 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Button13 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Button14 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Button15 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Separator07 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Separator08 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents FileTree As LabAdmin.FFTreeView
+    Friend WithEvents MenuItem14 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Separator09 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuItem15 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem16 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem17 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem18 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem19 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem20 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem21 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem22 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem23 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem24 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem25 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem26 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem27 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem28 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem29 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem30 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem31 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem32 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem33 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem34 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItem35 As System.Windows.Forms.ToolStripMenuItem
+End Class
+End Namespace

@@ -1,0 +1,196 @@
+Imports LabEngine
+Namespace LabAdmin
+Partial Public Class FormFormDesigner
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents FileMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NewProjectMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenProjectMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveProjectMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CloseProjectMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EditMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExportMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents FileSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ImportMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolsSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ItemsMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ViewMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AboutMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SettingsMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExtrasMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolsMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExitMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UndoMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RedoMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EditSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents DeleteMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CopyMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PasteMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CutMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SelectAllMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SelectSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents RunMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StopMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BuildMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BuildSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CheckMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CheckSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ReportMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PrintMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PrintSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents WindowMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NameColumn As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ValueColumn As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ListSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ProjectPropertiesMenu As System.Windows.Forms.ToolStripMenuItem
+
+    ''' <summary>
+    ''' Gibt an oder legt fest, ob das Form als Vorlage verwendet wird.
+    ''' Für eine Vorlage wird das übergebene Project-Objekt kopiert und Neue Guids erstellt.
+    ''' </summary>
+    Public Property IsTemplate As Boolean
+
+#Region "Extras"
+    Private Sub RemoveSelectedExtras()
+        If ItemList.SelectedItems.Count > 0 Then
+            For Each lvi As ListViewItem In ItemList.SelectedItems
+                ' A row can stand for several items, so deleting it removes the extra with that
+                ' key from every selected item that has it.
+                For Each ba As BaseItemExtra In CType(lvi.Tag, List(Of BaseItemExtra))
+                    Dim res As Boolean = ba.BaseItem.Extras.Remove(ba.Extra)
+                Next
+            Next
+            ' The list is rebuilt from the designer's selection instead of removing rows, so rows
+            ' reflect the remaining extras.
+            RefreshItemList()
+            Designer.Project.HasChanged = True
+        End If
+    End Sub
+
+    Private Sub AddExtrasToSelection()
+        If Designer.SelectedItems.Count > 0 Then
+            For Each bi As BaseItem In Designer.SelectedItems
+                ' Each selected item gets its own new Extra instance, so later edits to one item's
+                ' extra do not touch another's.
+                Dim s As New BaseItem.Extra()
+                bi.Extras.Add(s)
+            Next
+            RefreshItemList()
+            Designer.Project.HasChanged = True
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Listet die Extras auf
+    ''' </summary>
+    Private Sub RefreshItemList()
+        ' Clearing first means rows are merged only within this rebuild and Tags never keep pairs
+        ' from an earlier selection.
+        ItemList.Items.Clear()
+        If Designer.SelectedItems.Count > 0 Then
+            For Each bi As BaseItem In Designer.SelectedItems
+                For Each baEx As BaseItem.Extra In bi.Extras
+                    Dim lvi As LabEngine.AdvancedListView.AdvancedListViewItem = FindOrAddListItem(baEx, bi)
+                Next
+            Next
+            ' The list and the delete button are usable only while at least one item is selected.
+            ItemList.Enabled = True
+            ButtonExtraDelete.Enabled = True
+        Else
+            ItemList.Enabled = False
+            ButtonExtraDelete.Enabled = False
+        End If
+        ItemList.AutoResizeColumns(ColumnHeaderAutoResizeStyle.ColumnContent)
+    End Sub
+
+    ''' <summary>
+    ''' Sucht den Listeneintrag mit dem Schlüssel des Extras oder fügt ihn hinzu
+    ''' </summary>
+    ''' <param name="ex">Das Extra</param>
+    ''' <param name="it">Das Item, zu dem das Extra gehört</param>
+    ''' <returns>Das AdvancedListViewItem</returns>
+    Private Function FindOrAddListItem(ByVal ex As BaseItem.Extra, ByVal it As BaseItem) As LabEngine.AdvancedListView.AdvancedListViewItem
+        For Each lvi As ListViewItem In ItemList.Items
+            ' Rows are matched by key only, so extras with the same key on several selected items
+            ' share one row, and the row's Tag collects every item/extra pair behind it.
+            If lvi.SubItems(0).Text = ex.Key Then
+                CType(lvi.Tag, List(Of BaseItemExtra)).Add(New BaseItemExtra(ex, it))
+                ' The cast holds because every row in the list is created below as an
+                ' AdvancedListViewItem.
+                Return DirectCast(lvi, LabEngine.AdvancedListView.AdvancedListViewItem)
+            End If
+        Next
+        'es wurde kein Eintrag gefunden
+        Dim AdvItem As New LabEngine.AdvancedListView.AdvancedListViewItem(ex.Key, LabEngine.AdvancedListView.SubItemEditMode.StringEdit)
+        ' The shown value comes from the first extra found with this key; later extras with the
+        ' same key but another value are added to the Tag but not displayed.
+        AdvItem.SubItems.Add(New LabEngine.AdvancedListView.AdvancedListViewSubItem(ex.Value, LabEngine.AdvancedListView.SubItemEditMode.StringEdit, False))
+        AdvItem.Tag = New List(Of BaseItemExtra) From {New BaseItemExtra(ex, it)}
+        ItemList.Items.Add(AdvItem)
+        Return AdvItem
+    End Function
+
+#End Region
+
+#Region "Destruktoren"
+    Private Sub HandleFormClosing(
+                ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) _
+                Handles Me.FormClosing
+        ' The search window is closed before the save prompt.
+        If _searchReplace IsNot Nothing Then _searchReplace.Close()
+        ' The layout is stored before the save prompt, so it is kept even when closing is
+        ' cancelled.
+        SaveWindowLayout()
+        ' The argument is False only when Windows is shutting down; a Cancel answer keeps the
+        ' window open.
+        If ConfirmSaveChanges(Not e.CloseReason = CloseReason.WindowsShutDown) = DialogResult.Cancel Then
+            e.Cancel = True
+            DialogResult = DialogResult.Cancel
+        Else
+            DialogResult = DialogResult.OK
+        End If
+    End Sub
+#End Region
+
+    Public Property Form() As LabEngine.form
+        Set(ByVal value As LabEngine.form)
+            _form = value
+            MenuItem02.Enabled = False
+            MenuItem05.Text = Actions.EncodedStrings.ReadString(13116)
+            MenuItem03.Text = Actions.EncodedStrings.ReadString(13135)
+            Button07.Enabled = False
+            Button10.ToolTipText = Actions.EncodedStrings.ReadString(13154)
+            Button08.Text = Actions.EncodedStrings.ReadString(13167)
+            ' Assigning Project wires the designer, printer, auto-save timer and menus to the
+            ' loaded project.
+            Project = LabEngine.Project.FromByteArray(Actions.TextHelpers.CurrentLabData, _form.data, True, True)
+        End Set
+        Get
+            Return _form
+        End Get
+    End Property
+    Public Property ProjectFileName As String
+
+    Public Property Project As LabEngine.Project
+        Get
+            Return Designer.Project
+        End Get
+        Set(value As LabEngine.Project)
+            Designer.Project = value
+            ' Change handlers are attached to the newly assigned project, so it must not be
+            ' Nothing.
+            AddHandler value.ProjectChanged, AddressOf HandleProjectPropertyChanged
+            AddHandler value.Settings.PropertyChanged, AddressOf HandlePropertyChangedUpdate
+            ' The printer works on the same project instance as the designer.
+            _projectPrinter.Project = Designer.Project
+            RestartAutoSaveTimer()
+            Designer.Focus()
+            RefreshPropertyGridAndCommands()
+            UpdateViewMenuChecks()
+        End Set
+    End Property
+
+End Class
+End Namespace

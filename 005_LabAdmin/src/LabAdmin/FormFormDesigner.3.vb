@@ -1,0 +1,322 @@
+Imports LabEngine
+
+Namespace LabAdmin
+Partial Public Class FormFormDesigner
+    Inherits System.Windows.Forms.Form
+
+    Private Sub UpdateTitle()
+        ' The second part is appended only while there are unsaved changes.
+        Me.Text = Actions.EncodedStrings.ReadString(6460) & Designer.Project.Name & If(Designer.Project.HasChanged, Actions.EncodedStrings.ReadString(13180), "")
+    End Sub
+    Private Sub UpdateViewMenuChecks()
+        Me.RunMenu.Checked = Designer.Project.Settings.ShowGrid
+        Me.StopMenu.Checked = Designer.Project.Settings.ShowRuler
+        Me.BuildMenu.Checked = Designer.Project.Settings.ShowGuides
+        Me.CheckMenu.Checked = Designer.Project.Settings.SnapToGrid
+        Me.WindowMenu.Checked = Designer.Project.Settings.ShowLinks
+    End Sub
+    Private Sub RestartAutoSaveTimer()
+        ' One-shot timer: it fires 100 ms after the last call and never repeats. Each call pushes
+        ' the deadline back, so a burst of changes gives a single callback.
+        _timerCallback.Change(100, Threading.Timeout.Infinite)
+    End Sub
+    Private Function ConfirmSaveChanges(ByVal allowCancel As Boolean) As System.Windows.Forms.DialogResult
+        ' With no unsaved changes this stays Ok, so callers can treat it like a confirmed save. On
+        ' No or Cancel nothing is written.
+        Dim result As MsgBoxResult = Microsoft.VisualBasic.MsgBoxResult.Ok
+        If Designer.Project.HasChanged Then
+            result = MsgBox(Actions.EncodedStrings.ReadString(13183) & Designer.Project.Name & Actions.EncodedStrings.ReadString(13272), MsgBoxStyle.Question Or If(allowCancel, MsgBoxStyle.YesNoCancel, MsgBoxStyle.YesNo))
+            If result = MsgBoxResult.Yes Then
+                WriteProjectToFile(False)
+            End If
+        End If
+        Return result
+    End Function
+    Private Sub OnProjectSelectionChanged(sender As System.Object, e As System.EventArgs) Handles Designer.SelectionChanged
+        RefreshPropertyGridAndCommands()
+    End Sub
+    Private Sub RefreshPropertyGridAndCommands()
+        ' With nothing selected, the inspector shows the project's own properties.
+        If Designer.SelectedItems.Count = 0 Then
+            Inspector.SelectedObject = Designer.Project
+        Else
+            Inspector.SelectedObjects = Designer.SelectedItems.ToArray
+        End If
+        RefreshItemList()
+        Me.MenuItem08.Enabled = Designer.CanUndo
+        Me.MenuItem09.Enabled = Designer.CanRedo
+        Me.Button14.Enabled = Designer.CanUndo
+        Me.Button15.Enabled = Designer.CanRedo
+        RestartAutoSaveTimer()
+    End Sub
+    Private Sub SaveProject(Optional ByVal saveToFile As Boolean = False)
+        ' Without a stored form, or when a file save is forced, the target is a file. A file name
+        ' that doesn't exist yet, including the empty name set by NewProject, falls through to
+        ' Save As.
+        If _form Is Nothing OrElse saveToFile Then
+            If System.IO.File.Exists(_fileName) Then
+                WriteProjectToFile(saveToFile)
+            Else
+                SaveProjectAs(False)
+            End If
+        Else
+            WriteProjectToFile(False)
+        End If
+    End Sub
+    Private Sub WriteProjectToFile(Optional ByVal saveToFile As Boolean = False)
+        If _form Is Nothing OrElse saveToFile Then
+            ' Every field is flagged as a template before the file is written, so the saved layout
+            ' is recognised as template fields later.
+            For Each templateField As Field In Designer.Project.GetAllFields
+                templateField.IsTemplate = True
+            Next
+            Designer.Project.Save(_fileName)
+            If Me.IsTemplate Then
+                ' Each stored form is loaded, its template fields are replaced by the current
+                ' designer fields, and it is written back. SaveChanges runs once after the loop,
+                ' so all forms are committed together.
+                For Each storedForm As LabEngine.form In Actions.TextHelpers.CurrentLabData.Data.forms.ToList
+
+                    Dim nproj As LabEngine.Project = LabEngine.Project.FromByteArray(Nothing, storedForm.data, True, True)
+
+                    ' The matches are copied to a list first, so removing from nproj.Fields
+                    ' doesn't alter the sequence being enumerated.
+                    For Each oldField As Field In nproj.GetAllFields.Where(AddressOf IsTemplateField).ToList
+                        nproj.Fields.Remove(oldField)
+                    Next
+
+                    For Each newField As Field In Designer.Project.GetAllFields
+                        nproj.Fields.Add(newField)
+                    Next
+                    storedForm.data = nproj.ToByteArray(True)
+                Next
+                Actions.TextHelpers.CurrentLabData.Data.SaveChanges()
+            End If
+        Else
+            ' When a stored form is being edited, the layout is serialized into that form record
+            ' instead of a file.
+            Designer.Project.HasChanged = False
+            _form.data = Designer.Project.ToByteArray(True)
+        End If
+        Me.UpdateTitle()
+        RaiseEvent FormSaved(Me, New EventArgs())
+    End Sub
+    Private Sub SaveProjectAs(Optional ByVal saveToFile As Boolean = False)
+        Using svd As New SaveFileDialog
+            svd.Filter = Actions.EncodedStrings.ReadString(13275)
+            ' When a stored form is being edited, its name is offered as the file name.
+            svd.FileName = If(Not _form Is Nothing, _form.name, "")
+            If svd.ShowDialog(Me) = DialogResult.OK Then
+                _fileName = svd.FileName
+                WriteProjectToFile(saveToFile)
+            End If
+        End Using
+    End Sub
+    Private Sub NewProject()
+        Dim erg = ConfirmSaveChanges(False)
+        Designer.Project = New LabEngine.Project(Actions.TextHelpers.CurrentLabData, True)
+        _fileName = ""
+    End Sub
+    Private Sub OpenProject()
+        Using nfd As New OpenFileDialog
+            nfd.Filter = Actions.EncodedStrings.ReadString(13275)
+            If nfd.ShowDialog(Me) = DialogResult.OK Then
+                _fileName = nfd.FileName
+                Designer.Project = LabEngine.Project.Load(Actions.TextHelpers.CurrentLabData, _fileName)
+                ' When editing a stored form, the loaded layout is marked changed so it gets
+                ' written back into that form.
+                If Not Me._form Is Nothing Then Designer.Project.HasChanged = True
+            End If
+        End Using
+    End Sub
+    Private Sub RestoreWindowLayout()
+        ' Manual start position is needed, or Windows Forms ignores the stored Location.
+        Me.StartPosition = FormStartPosition.Manual
+        Me.Location = My.Settings.FormDesignerWindowLocation
+        Me.Size = My.Settings.FormDesignerWindowSize
+        ' The state is stored as its name and parsed back. An unknown name makes Enum.Parse throw.
+        Me.WindowState = [Enum].Parse(GetType(FormWindowState), My.Settings.FormDesignerWindowState)
+
+
+        ' Lets the restored size and window state take effect before the splitters are set.
+        ' SplitterDistance is limited by the container's current size.
+        Application.DoEvents()
+        Me.SplitContainer01.SplitterDistance = My.Settings.FormDesignerWindowMainSplit
+        Me.SplitContainer02.SplitterDistance = My.Settings.FormDesignerWindowDesignerSplit
+        Me._isInitialized = False
+
+    End Sub
+    Private Sub SaveWindowLayout()
+
+        ' A minimized state is never stored, so the next start doesn't open minimized.
+        If Not Me.WindowState = FormWindowState.Minimized Then My.Settings.FormDesignerWindowState = Me.WindowState
+        ' Location and size are only taken in the normal state. When maximized, they are the
+        ' maximized bounds rather than the bounds to restore.
+        If Me.WindowState = FormWindowState.Normal Then
+            My.Settings.FormDesignerWindowLocation = Me.Location
+
+            My.Settings.FormDesignerWindowSize = Me.Size
+
+
+        End If
+        My.Settings.FormDesignerWindowMainSplit = Me.SplitContainer01.SplitterDistance
+        My.Settings.FormDesignerWindowDesignerSplit = Me.SplitContainer02.SplitterDistance
+    End Sub
+    Private Sub OnDesignerLoad(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+        ' One-shot callback 100 ms after load. It runs on a thread-pool thread, not the UI thread.
+        Me._formTimer = New Threading.Timer(AddressOf HandleWorkerCompleted, Nothing, 100, Threading.Timeout.Infinite)
+        AddHandler Designer.MouseUp, AddressOf HandleInspectorMouseUp
+        AddHandler Designer.ModeChanged, AddressOf HandlePreviewClick
+
+        AddHandler MenuItem06.Click, AddressOf HandleCloseClick
+        AddHandler MenuItem02.Click, AddressOf HandleSaveClick
+        AddHandler MenuItem03.Click, AddressOf HandleExportClick
+        AddHandler MenuItem04.Click, AddressOf HandleLayoutModeOffClick
+        AddHandler MenuItem05.Click, AddressOf HandleLayoutModeOnClick
+        AddHandler MenuItem08.Click, AddressOf HandleEditOperation0Click
+        AddHandler MenuItem09.Click, AddressOf HandleEditOperation1Click
+        AddHandler MenuItem10.Click, AddressOf HandleEditOperation2Click
+        AddHandler MenuItem11.Click, AddressOf HandleEditOperation3Click
+        AddHandler MenuItem12.Click, AddressOf HandleEditOperation4Click
+        AddHandler MenuItem13.Click, AddressOf HandleEditOperation5Click
+        AddHandler ReportMenu.Click, AddressOf HandleLinkClick
+        AddHandler PrintMenu.Click, AddressOf HandleUnlinkClick
+
+        ' Ctrl with the keypad plus, minus and 0 keys drives zoom in, zoom out and zoom reset
+        ' through these items.
+        PasteMenu.ShortcutKeys = Keys.Control Or Keys.Add
+        CutMenu.ShortcutKeys = Keys.Control Or Keys.Subtract
+        SelectAllMenu.ShortcutKeys = Keys.Control Or Keys.NumPad0
+
+        AddHandler PasteMenu.Click, AddressOf HandleZoomInClick
+        AddHandler CutMenu.Click, AddressOf HandleZoomOutClick
+        AddHandler SelectAllMenu.Click, AddressOf HandleResetZoomClick
+        AddHandler BuildMenu.Click, AddressOf HandleToggleGuidesClick
+
+        AddHandler RunMenu.Click, AddressOf HandleToggleGridClick
+        AddHandler StopMenu.Click, AddressOf HandleToggleRulerClick
+        AddHandler CheckMenu.Click, AddressOf HandleToggleSnapClick
+        AddHandler WindowMenu.Click, AddressOf HandleToggleLinksClick
+        AddHandler MenuItem33.Click, AddressOf HandleExtraClick
+        AddHandler MenuItem34.Click, AddressOf SelectFieldsRemoveClicked
+        AddHandler MenuItem35.Click, AddressOf SelectFieldsAppendClicked
+        AddHandler NewProjectMenu.Click, AddressOf SelectFieldTypesReplaceClicked
+        AddHandler OpenProjectMenu.Click, AddressOf SelectFieldTypesRemoveClicked
+        AddHandler SaveProjectMenu.Click, AddressOf SelectFieldTypesAppendClicked
+        For Each fieldType As IFieldType In LabEngine.Project.GetAvailableFieldTypes(Nothing, True)
+            Dim tsi = Me.MenuItem31.DropDownItems.Add(fieldType.Type.ToString)
+            ' The click handler reads the field type back from the item's Tag.
+            tsi.Tag = fieldType
+            AddHandler tsi.Click, Sub(sender2, e2) AddFieldTypeClicked(sender2, e2)
+        Next
+
+        AddHandler MenuItem18.Click, AddressOf AlignSelectedMode0Clicked
+        AddHandler MenuItem19.Click, AddressOf AlignSelectedMode1Clicked
+        AddHandler MenuItem23.Click, AddressOf AlignSelectedMode2Clicked
+        AddHandler MenuItem21.Click, AddressOf AlignSelectedMode3Clicked
+        AddHandler MenuItem22.Click, AddressOf AlignSelectedMode4Clicked
+        AddHandler MenuItem23.Click, AddressOf AlignSelectedMode5Clicked
+        AddHandler MenuItem25.Click, AddressOf AlignSelectedMode6Clicked
+        AddHandler MenuItem26.Click, AddressOf AlignSelectedMode7Clicked
+        AddHandler MenuItem27.Click, AddressOf AlignSelectedMode8Clicked
+        AddHandler ViewMenu.Click, AddressOf AlignSelectedMode9Clicked
+        AddHandler HelpMenu.Click, AddressOf AlignSelectedMode10Clicked
+        AddHandler AboutMenu.Click, AddressOf AlignSelectedMode11Clicked
+        AddHandler SettingsMenu.Click, AddressOf AlignSelectedMode12Clicked
+        AddHandler ToolsMenu.Click, AddressOf AlignSelectedMode13Clicked
+        AddHandler ExitMenu.Click, AddressOf AlignSelectedMode14Clicked
+        AddHandler UndoMenu.Click, AddressOf AlignSelectedMode15Clicked
+        AddHandler RedoMenu.Click, AddressOf AlignSelectedMode16Clicked
+        AddHandler MenuItem29.Click, AddressOf AlignSelectedMode17Clicked
+        AddHandler ExportMenu.Click, AddressOf ShowNagClicked
+
+        AddHandler Button07.Click, AddressOf RunFirstCommandClicked
+        AddHandler Button08.Click, AddressOf RunSecondCommandClicked
+        AddHandler Button09.Click, AddressOf ApplyFlagOffClicked
+        AddHandler Button10.Click, AddressOf ApplyFlagOnClicked
+        AddHandler SaveButton.Click, AddressOf SetModeOneClicked
+        AddHandler Button14.Click, AddressOf EditSelectedOperation0Clicked
+        AddHandler Button15.Click, AddressOf EditSelectedOperation1Clicked
+        AddHandler Button11.Click, AddressOf EditSelectedOperation2Clicked
+        AddHandler Button12.Click, AddressOf EditSelectedOperation3Clicked
+        AddHandler Button13.Click, AddressOf EditSelectedOperation4Clicked
+        AddHandler Button01.Click, AddressOf AlignSelectedAltMode0Clicked
+        AddHandler Button02.Click, AddressOf AlignSelectedAltMode1Clicked
+        AddHandler Button03.Click, AddressOf AlignSelectedAltMode2Clicked
+        AddHandler Button04.Click, AddressOf Button04Clicked
+        AddHandler Button05.Click, AddressOf Button05Clicked
+        AddHandler Button06.Click, AddressOf Button06Clicked
+
+        Me.MainMenu.Location = New Point(0, 0)
+        Me.ToolStrip02.Location = New Point(0, Me.MainMenu.Bottom)
+        ' The tool strips sit side by side under the main menu, each starting at the right edge of
+        ' the one before, so this order matters.
+        Me.ToolStrip03.Location = New Point(Me.ToolStrip02.Right, Me.MainMenu.Bottom)
+        Me.ToolStrip01.Location = New Point(Me.ToolStrip03.Right, Me.MainMenu.Bottom)
+        Me.FileTree.Left = Me.FieldTypesBar.Left
+        Me.FileTree.Width = Me.FieldTypesBar.Width
+        ' Leaves a gap of twice the bar's top offset. For example, Top 3 and Bottom 28 place the
+        ' tree at 34. The height then fills the rest of the panel.
+        Me.FileTree.Top = Me.FieldTypesBar.Bottom + Me.FieldTypesBar.Top * 2
+        Me.FileTree.Height = Me.SplitContainer01.Panel1.Height - Me.FileTree.Top
+
+        Me.UpdateTitle()
+        Me.UpdateViewMenuChecks()
+
+    End Sub
+    Private Sub OnWindowResizeEnd(sender As System.Object, e As System.EventArgs) Handles Me.ResizeEnd
+        If Not Me._isInitialized Then SaveWindowLayout()
+    End Sub
+    Private Sub RefreshOnUiThread()
+        ' Invoke runs the refresh on the form's UI thread and blocks the caller until it finishes.
+        Me.Invoke(New MethodInvoker(AddressOf RefreshDesignerState))
+    End Sub
+    Private Sub OnTreeNodeSelected(sender As System.Object, e As System.Windows.Forms.TreeViewEventArgs) Handles FileTree.AfterSelect
+        If Not _isPrintPreview Then
+            ' The node's Tag must hold a BaseItem, or CType throws. Selection from the tree is
+            ' ignored during print preview.
+            Designer.SelectItem(CType(e.Node.Tag, BaseItem))
+        End If
+    End Sub
+    Private Sub OnPrintPreviewClicked(sender As System.Object, e As System.EventArgs) Handles PrintPreviewMenuItem.Click
+        Try
+            Using dlg As New CoolPrintPreviewDialog()
+                dlg.ShowInTaskbar = False
+                dlg.Document = _projectPrinter
+                dlg.WindowState = FormWindowState.Maximized
+                dlg.ShowDialog(Me)
+            End Using
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
+        End Try
+        Designer.Invalidate()
+    End Sub
+    Private Sub OnPageSetupClicked(sender As System.Object, e As System.EventArgs) Handles PageSetupMenuItem.Click
+        Try
+            Using dlg As New PageSetupDialog()
+                dlg.Document = _projectPrinter
+                If dlg.ShowDialog(Me) = DialogResult.OK Then
+                    ' In landscape the page size is swapped. For example, 210 x 297 becomes 297 x
+                    ' 210.
+                    Dim pageSize As Size = ProjectPrinter.PageSizeToSize(Project, _printerSettings.DefaultPageSettings.PaperSize)
+                    If _printerSettings.DefaultPageSettings.Landscape Then
+                        Designer.Project.Size = New Size(pageSize.Height, pageSize.Width)
+                    Else
+                        Designer.Project.Size = pageSize
+                    End If
+                End If
+            End Using
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
+        End Try
+    End Sub
+    Private Sub OnPrintClicked(sender As System.Object, e As System.EventArgs) Handles PrintMenuItem.Click
+        Try
+            _projectPrinter.Print()
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
+        End Try
+        Designer.Invalidate()
+    End Sub
+End Class
+End Namespace

@@ -1,0 +1,361 @@
+Imports LabEngine
+Imports System.Speech.Synthesis
+Imports App.Internal
+
+Namespace LabSetup
+Partial Public Class FormMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ButtonRefresh As System.Windows.Forms.Button
+    Friend WithEvents LogoPicture As System.Windows.Forms.PictureBox
+    Friend WithEvents ButtonBrowse As System.Windows.Forms.Button
+    Friend WithEvents ButtonRunTests As System.Windows.Forms.Button
+    Friend WithEvents TabPageGeneral As System.Windows.Forms.TabPage
+    Friend WithEvents LabelStatus As System.Windows.Forms.Label
+    Friend WithEvents LabelInfo As System.Windows.Forms.Label
+
+    Private Sub HandleFormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+
+        ' The synthesizer is disposed here, so nothing may use it after the form starts closing.
+        Me._speechSynthesizer.Dispose()
+        Me.SaveWindowState()
+
+    End Sub
+
+    Private Sub OnFormLoad(sender As Object, e As EventArgs) Handles MyBase.Load
+
+        ' This gives the language box a selection before LoadSettings, which overrides it with the
+        ' saved language if that is in the list.
+        Me.FirstComboBox.SelectedIndex = 0
+
+        Me.LoadDocuments()
+        Me.LoadSettings()
+
+        Me.ThirteenthTextBox.Text = SysInformation.GetMachineID()
+
+        Me.ItemListView.EnableSubItemEdit(True, AdvancedListView.SubItemEditMode.DoubleClick) = True
+        Me.FourthButton.Enabled = False
+
+        '' Before anything finalize upgrade
+        LabData.FinalizeUpgrade()
+
+        '' Check for upgrades
+        Dim AU As New AutoUpdate
+        '' Updates form
+        AddHandler AU.UpdateCheckCompleted, AddressOf Me.UpdateCheckCompleted
+
+        '' Get available printers
+        Dim sPrinter As String
+        For Each sPrinter In Printing.PrinterSettings.InstalledPrinters
+            Dim iReceipt As Integer = Me.SecondComboBox.Items.Add(sPrinter)
+            Dim iReports As Integer = Me.FourthComboBox.Items.Add(sPrinter)
+            Dim iForms As Integer = Me.FifthComboBox.Items.Add(sPrinter)
+            Dim iLabels As Integer = Me.ThirdComboBox.Items.Add(sPrinter)
+        Next
+
+        AddHandler Me.SeventhButton.Click, AddressOf Me.OnInsertTagOneClick
+        AddHandler Me.EighthButton.Click, AddressOf Me.OnInsertTagTwoClick
+        AddHandler Me.ButtonRunTests.Click, AddressOf Me.OnInsertTagThreeClick
+
+    End Sub
+
+    Private Sub InitializeLinkLabel()
+
+        Me.HelpLinkLabel.Text = StringDecoder.GetString(3617)
+
+        ' Set with link bound
+        Me.HelpLinkLabel.LinkArea = New LinkArea(28, 20)
+
+        '' Run when the link is clicked
+        AddHandler Me.HelpLinkLabel.LinkClicked, AddressOf Me.OnLinkClicked
+
+    End Sub
+
+    Private Sub HandleExitClick(sender As Object, e As EventArgs) Handles btnExit.Click
+        Me.Close()
+    End Sub
+
+    Private Sub HandleSaveAndExitClick(sender As Object, e As EventArgs) Handles btnSave.Click
+
+        '' Set everything
+        Me.SaveDocuments()
+        ' The XML tax files are written before the main settings. Close then raises FormClosing,
+        ' which saves the window state.
+        Me.SaveMainSettings()
+
+        ' Close
+        Me.Close()
+
+    End Sub
+
+    Private Sub LoadDocuments()
+
+
+        ' With the empty namespace, only elements without a namespace match.
+        Dim xNS As XNamespace = XNamespace.Get("")
+
+        Dim xConfigs As XName = xNS.GetName("configs")
+        Dim xConfig As XName = xNS.GetName("config")
+        Dim xSetting As XName = xNS.GetName(StringDecoder.GetString(3778))
+        Dim xTaxes As XName = xNS.GetName("taxes")
+        Dim xValue As XName = xNS.GetName("value")
+
+        Try
+
+            '' Taxes
+            '' Locate all xml documents
+            '' Load all configuration files from the application directory
+            Dim directorySearch = New System.IO.DirectoryInfo(My.Application.Info.DirectoryPath).GetFiles(StringDecoder.GetString(3827))
+
+            '' Go one by one
+            For Each file In directorySearch
+
+                ' A file that fails to parse throws here, and the catch below ends the loop, so
+                ' later files are not read.
+                Dim xdoc As XDocument = XDocument.Load(file.FullName)
+
+                '' Lets check
+                '' If there is a "taxes" in any of the nodes
+                Dim xElements = From el In xdoc.Elements(xConfigs).Elements(xConfig).Elements(xSetting) Where el.HasElements Select el
+                If xElements.Any Then
+
+                    ' Single throws if one file has more than one setting element with children.
+                    ' That is caught below, like the load errors.
+                    Me._documentElements.Add(New Document(xdoc, file.FullName), xElements.Single)
+
+                End If
+
+            Next
+
+            ' Only the first matched document fills the text boxes, but SaveDocuments rewrites
+            ' every document. First throws when no file matched.
+            Dim kvConfig = Me._documentElements.First
+            ' Entries are separated by "|" and fields by ";". For example, "a;b|c;d" gives two
+            ' entries of two fields.
+            Dim sTaxes() As String = kvConfig.Value.Attribute(xValue).Value.Split("|"c)
+
+            For Each sTax In sTaxes
+
+                If sTax.Contains(StringDecoder.GetString(3852)) Then
+
+                    Dim fnFindTax = Function(setting As String, index As Integer) Me.GetSettingValue(setting, index)
+
+                    ' SaveDocuments finds each value by prefix plus Tag, so each box's Tag must
+                    ' still hold the value as read from the file.
+                    Dim setUI = Sub(value As String, target As TextBox) Me.SetTextAndTag(value, target)
+
+                    '' Split
+                    For Each sFound In sTax.Split(";"c)
+
+                        If sFound.StartsWith(StringDecoder.GetString(3855)) Then
+                            setUI(fnFindTax(sFound, 2), Me.TenthTextBox)
+                        End If
+
+                        '' Get tax value
+                        If sFound.StartsWith(StringDecoder.GetString(3908)) Then
+                            setUI(fnFindTax(sFound, 1), Me.NinthTextBox)
+                        End If
+
+                        If sFound.StartsWith(StringDecoder.GetString(3923)) Then
+                            setUI(fnFindTax(sFound, 1), Me.EighthTextBox)
+                        End If
+
+                        '' Get tax tag
+                        If sFound.StartsWith(StringDecoder.GetString(3940)) Then
+                            setUI(fnFindTax(sFound, 1), Me.SeventhTextBox)
+                        End If
+
+                    Next
+
+                End If
+
+            Next
+
+
+        Catch ex As Exception
+
+            MsgBox("LoadTaxes" & ex.Message)
+
+        End Try
+
+
+    End Sub
+
+
+    Private Sub SaveDocuments()
+
+        '' Update the taxes before saving
+
+        Dim xNS As XNamespace = XNamespace.Get("")
+
+        Dim xValue As XName = xNS.GetName("value")
+
+        Dim kvConfig As KeyValuePair(Of Document, XElement)
+        For Each kvConfig In Me._documentElements
+
+            '' Get the contents
+            kvConfig.Value.SetAttributeValue(xValue, kvConfig.Value.Attribute(xValue).Value _
+                                             .Replace(StringDecoder.GetString(4002) & Me.TenthTextBox.Tag, StringDecoder.GetString(4002) & Me.TenthTextBox.Text))
+            kvConfig.Value.SetAttributeValue(xValue, kvConfig.Value.Attribute(xValue).Value _
+                                             .Replace(StringDecoder.GetString(4002) & Me.NinthTextBox.Tag, StringDecoder.GetString(4002) & Me.NinthTextBox.Text))
+            kvConfig.Value.SetAttributeValue(xValue, kvConfig.Value.Attribute(xValue).Value _
+                                             .Replace(StringDecoder.GetString(4002) & Me.EighthTextBox.Tag, StringDecoder.GetString(4002) & Me.EighthTextBox.Text))
+            kvConfig.Value.SetAttributeValue(xValue, kvConfig.Value.Attribute(xValue).Value _
+                                             .Replace(StringDecoder.GetString(4002) & Me.SeventhTextBox.Tag, StringDecoder.GetString(4002) & Me.SeventhTextBox.Text))
+            ' Every document is saved again, even if no value changed.
+            kvConfig.Key.XDoc.Save(kvConfig.Key.FileName)
+        Next
+
+    End Sub
+
+    Private Sub LoadSettings()
+
+        Dim xNS As XNamespace = XNamespace.Get("")
+        Dim xConfigs As XName = xNS.GetName("configs")
+        Dim xConfig As XName = xNS.GetName(StringDecoder.GetString(4005))
+        Dim xTaxes As XName = xNS.GetName("taxes")
+
+        '' Initial form parameters
+        Me.StartPosition = FormStartPosition.Manual
+        ' Location is only honoured because StartPosition is Manual.
+        Me.Location = My.Settings.FormMainLocation
+        Me.Size = My.Settings.FormMainSize
+
+
+        'Load paramters
+        Me._initialized = False
+
+        Try
+
+            Dim bIsLicensed As Boolean
+            Dim sOptionsPath As String = IO.Path.Combine(My.Application.Info.DirectoryPath, StringDecoder.GetString(4020))
+            ' Whether the options file exists decides between loading it and building defaults.
+            bIsLicensed = IO.File.Exists(sOptionsPath)
+
+            '' Load settings from file
+            If bIsLicensed Then
+
+                Me._mainSettings = LabEngine.MainSettings.Load(sOptionsPath)
+            Else
+
+                '' If no config file found, create a new one
+                Me._mainSettings = New MainSettings With {.CallMessage = StringDecoder.GetString(4045),
+                                                  .HighlightSelectedTests = True,
+                                                  .ReportsMargins = 4,
+                                                  .ReportsPrinterMargins = New Printing.Margins(0, 0, 0, 0),
+                                                  .ReportsShowCost = False,
+                                                  .ReceiptCopies = 1}
+
+            End If
+
+            '' MAIN TAB
+
+            ' Settings used anywhere in the program
+
+            '' Company Information
+            If Me._mainSettings.IsLicensed = True Then
+
+                Me.ThirdTextBox.Text = Me._mainSettings.CompanyName
+
+            ElseIf bIsLicensed = True Then
+
+                ' The file is read again as XML to get the company name when the loaded settings
+                ' are not licensed. The VB Value property gives the first matching element's
+                ' value, or Nothing if there is none.
+                Dim xdElem = XDocument.Load(IO.Path.Combine(My.Application.Info.DirectoryPath, StringDecoder.GetString(4020)), LoadOptions.PreserveWhitespace)
+                Me.ThirdTextBox.Text = xdElem.Elements(xConfigs).Elements(xConfig).Elements(xTaxes).Value
+
+            End If
+
+            Me.SecondTextBox.Text = Me._mainSettings.CompanyAddress
+            Me.FirstTextBox.Text = Me._mainSettings.CompanyCity
+            Me.FifthTextBox.Text = Me._mainSettings.CompanyCountry
+            Me.FourthTextBox.Text = Me._mainSettings.CompanyPhone
+            Me.EleventhTextBox.Text = Me._mainSettings.CompanyTaxID
+
+            Me.FirstCheckBox.Checked = Me._mainSettings.HighlightSelectedTests
+
+            '' TAXES
+            Dim tTax As MainSettings.Tax
+            For Each tTax In Me._mainSettings.Taxes
+                Me.AddTaxItem(tTax.Name, tTax.Percentage)
+            Next
+
+            ' A width of -1 sizes the column to its longest item.
+            Me.ItemListView.Columns(1).Width = -1
+
+            '' LANGUAGES
+            Me.FirstComboBox.SelectedItem = Me._mainSettings.Language
+            ' A saved language that is not in the list leaves the index at -1, so the first
+            ' language is used.
+            If Me.FirstComboBox.SelectedIndex = -1 Then
+                Me.FirstComboBox.SelectedIndex = 0
+            End If
+
+            '' COOP PRINTERS
+            Me.SecondComboBox.Text = Me._mainSettings.ReceiptsPrinter
+            Me.FourthComboBox.Text = Me._mainSettings.ReportsPrinter
+            Me.FifthComboBox.Text = Me._mainSettings.FormsPrinter
+            Me.ThirdComboBox.Text = Me._mainSettings.LabelsPrinter
+
+            Me.FourteenthTextBox.Text = Me._mainSettings.LabelsPrinterHorizontalOffset.ToString()
+
+            Me.TwelfthTextBox.Text = Me._mainSettings.LicenseKey
+
+            '' TEXT TO SPEECH
+            Me.SixthComboBox.Text = Me._mainSettings.TTSVoiceName
+
+
+            ' CallerScreen is zero-based but shown from 1. For example, 2 shows as "3". Values
+            ' outside 0-9 fall back to the first entry.
+            For i As Integer = 0 To 9
+                Dim index = Me.ComboBoxCallerScreen.Items.Add(i + 1)
+                If i = Me._mainSettings.CallerScreen Then
+                    Me.ComboBoxCallerScreen.SelectedIndex = i
+                End If
+            Next
+
+            If Me.ComboBoxCallerScreen.SelectedIndex = -1 Then
+                Me.ComboBoxCallerScreen.SelectedIndex = 0
+            End If
+
+            Me.CheckBoxCallerShowOpName.Checked = Me._mainSettings.CallerShowOpName
+
+            Me.TextBoxCallerOpColTitle.Text = Me._mainSettings.CallerOpColTitle
+
+        Catch ex As Exception
+
+            ' The splash screen is hidden so it cannot cover the error message.
+            If My.Application.SplashScreen IsNot Nothing Then
+                My.Application.SplashScreen.Hide()
+            End If
+            MsgBox(StringDecoder.GetString(4273) & ex.Message)
+        End Try
+
+        '--------Settings-------'
+        Me.SixthButton.Enabled = False
+        Me.FifteenthTextBox.Enabled = False
+        Me.LevelTrackBar.Enabled = False
+
+        '' TEXT TO SPEECH
+        '------------------------'
+        AddHandler Me.SixthComboBox.SelectedIndexChanged, AddressOf Me.OnVoiceSelectionChanged
+        Dim voice As InstalledVoice
+        For Each voice In Me._speechSynthesizer.GetInstalledVoices()
+
+            ' get index of voice
+            Dim sInfo As String = String.Format(StringDecoder.GetString(4308), voice.VoiceInfo.Name, voice.VoiceInfo.Culture.DisplayName)
+            Dim index = Me.SixthComboBox.Items.Add(sInfo)
+            If sInfo = Me._mainSettings.TTSVoiceName Then
+                ' Count - 1 is the index of the item just added.
+                Me.SixthComboBox.SelectedIndex = Me.SixthComboBox.Items.Count - 1
+            End If
+
+        Next
+
+        Me.SixteenthTextBox.Text = Me._mainSettings.CallMessage
+    End Sub
+
+End Class
+
+End Namespace

@@ -1,0 +1,73 @@
+Namespace LabSetup
+Partial Class FormMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MainTabControl As TabControl
+    Friend WithEvents FirstTabPage As TabPage
+    Friend WithEvents FirstTextBox As TextBox
+    Friend WithEvents FirstLabel As Label
+    Friend WithEvents SecondTextBox As TextBox
+    Friend WithEvents SecondLabel As Label
+    Friend WithEvents ThirdTextBox As TextBox
+    Friend WithEvents ThirdLabel As Label
+    Friend WithEvents SecondTabPage As TabPage
+    Friend WithEvents FourthTextBox As TextBox
+    Friend WithEvents FourthLabel As Label
+    Friend WithEvents FifthTextBox As TextBox
+    Friend WithEvents FifthLabel As Label
+    Friend WithEvents SixthTextBox As TextBox
+    Friend WithEvents SixthLabel As Label
+    Friend WithEvents SeventhLabel As Label
+    Friend WithEvents EighthLabel As Label
+    Friend WithEvents NinthLabel As Label
+    Friend WithEvents TenthLabel As Label
+    Friend WithEvents SeventhTextBox As TextBox
+    Friend WithEvents EighthTextBox As TextBox
+    Friend WithEvents NinthTextBox As TextBox
+    Friend WithEvents TenthTextBox As TextBox
+    Friend WithEvents FirstButton As Button
+    Friend WithEvents SecondButton As Button
+    Friend WithEvents ThirdTabPage As TabPage
+    Friend WithEvents ThirdButton As Button
+    Friend WithEvents FourthButton As Button
+    Friend WithEvents ItemListView As LabEngine.AdvancedListView
+    Friend WithEvents FirstColumnHeader As ColumnHeader
+    Friend WithEvents SecondColumnHeader As ColumnHeader
+    Friend WithEvents EleventhTextBox As TextBox
+    Friend WithEvents EleventhLabel As Label
+    Friend WithEvents FourthTabPage As TabPage
+    Friend WithEvents FirstComboBox As ComboBox
+    Friend WithEvents TwelfthLabel As Label
+    Friend WithEvents FifthButton As Button
+    Friend WithEvents HelpLinkLabel As LinkLabel
+    Friend WithEvents TwelfthTextBox As TextBox
+    Friend WithEvents ThirteenthLabel As Label
+    Friend WithEvents ThirteenthTextBox As TextBox
+    Friend WithEvents FourteenthLabel As Label
+    Friend WithEvents FirstCheckBox As CheckBox
+    Friend WithEvents SecondComboBox As ComboBox
+    Friend WithEvents FifteenthLabel As Label
+    Friend WithEvents ThirdComboBox As ComboBox
+    Friend WithEvents SixteenthLabel As Label
+    Friend WithEvents FourthComboBox As ComboBox
+    Friend WithEvents SeventeenthLabel As Label
+    Friend WithEvents FifthComboBox As ComboBox
+    Friend WithEvents EighteenthLabel As Label
+    Friend WithEvents NineteenthLabel As Label
+    Friend WithEvents FourteenthTextBox As TextBox
+    Friend WithEvents FifthTabPage As TabPage
+    Friend WithEvents LevelTrackBar As TrackBar
+    Friend WithEvents FifteenthTextBox As TextBox
+    Friend WithEvents SixthButton As Button
+    Friend WithEvents TwentiethLabel As Label
+    Friend WithEvents SixthComboBox As ComboBox
+    Friend WithEvents TwentyFirstLabel As Label
+    Friend WithEvents TwentySecondLabel As Label
+    Friend WithEvents TwentyThirdLabel As Label
+    Friend WithEvents SixteenthTextBox As TextBox
+    Friend WithEvents TwentyFourthLabel As Label
+    Friend WithEvents SeventhButton As Button
+    Friend WithEvents EighthButton As Button
+    Friend WithEvents NinthButton As Button
+End Class
+End Namespace
