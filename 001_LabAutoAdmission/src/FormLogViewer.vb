@@ -215,7 +215,9 @@ Public Class FormLogViewer
         ' Reapplied on every resize so the last column keeps filling the remaining width.
         ListViewLog.Columns(0).Width = 140
         ListViewLog.Columns(1).Width = 70
-        ListViewLog.Columns(2).Width = -2
+        ' The remaining width is computed: Mono's auto-size (-2) enumerates the items, which a
+        ' virtual list refuses.
+        ListViewLog.Columns(2).Width = Math.Max(ListViewLog.ClientSize.Width - 210, 60)
     End Sub
 
     Private Sub ButtonClear_Click(sender As Object, e As EventArgs) Handles ButtonClear.Click

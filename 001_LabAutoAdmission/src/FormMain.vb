@@ -63,7 +63,7 @@ Public Class FormMain
 
   Private Sub FormMain_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
 
-    If FormLogViewer IsNot Nothing Then
+    If frmLogWindow IsNot Nothing Then
       frmLogWindow.Close()
     End If
 
@@ -104,6 +104,7 @@ Public Class FormMain
 
     waiter = New AutoResetEvent(False)
     sanitationThread = New Thread(AddressOf SanitationLoop)
+    sanitationThread.Start()
     monitorLabCallerThread = New Thread(AddressOf MonitorLabCallerLoop)
     monitorLabCallerThread.Start()
 
@@ -479,7 +480,7 @@ Public Class FormMain
 
           Try
             Log(LogEntryTypes.INFO, "Creating new Client Test: '" & receiptNumber.ToString & "'")
-            ct = CreateClientTest(db, c.id, receiptNumber)
+            ct = CreateClientTest(db, c, receiptNumber)
           Catch ex As Exception
             Log(LogEntryTypes.ERRN, "Error creating new Client Test: '" & receiptNumber.ToString & "'")
             Continue For
@@ -487,7 +488,7 @@ Public Class FormMain
 
           Try
             Log(LogEntryTypes.INFO, "Creating new Call Message for: '" & clientName & "'")
-            CreateCallMessage(db, ct.id)
+            CreateCallMessage(db, ct)
           Catch ex As Exception
             Log(LogEntryTypes.ERRN, "Error creating new Call Message for: '" & clientName & "'")
             Continue For
@@ -591,12 +592,12 @@ Public Class FormMain
 
   End Function
 
-  Private Sub CreateCallMessage(db As LabData, clientTestId As Integer)
+  Private Sub CreateCallMessage(db As LabData, clientTest As clients_tests)
 
     Dim result As New call_messages()
 
     result.callCount = 0
-    result.clientTestId = clientTestId
+    result.clients_tests = clientTest
     result.operatorId = operatorId
     result.eleapsed = 0
     result.index = 0
@@ -605,11 +606,11 @@ Public Class FormMain
 
   End Sub
 
-  Private Function CreateClientTest(db As LabData, clientId As Integer, receiptNumber As Integer) As clients_tests
+  Private Function CreateClientTest(db As LabData, client As client, receiptNumber As Integer) As clients_tests
 
     Dim result As New clients_tests()
 
-    result.clientId = clientId
+    result.client = client
     result.operatorId = operatorId
     result.testDate = Now
     result.doctorName = ""

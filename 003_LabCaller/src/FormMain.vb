@@ -217,7 +217,7 @@ Public Class FormMain
                             ' First requires a Name label for the client and for the operator.
                             ' receiptNumber must have a value.
                             Dim clientName As String = (From clab As clients_labels In lab.GetClientLabelsByType(cm.clients_tests.client, LabData.PredefinedFieldTypes.Name, -1)).First.value
-                            Dim operatorName As String = (From olab As operators_labels In lab.GetOperatorLabelsByType(cm.@operator, LabData.PredefinedFieldTypes.Name, -1)).First.value
+                            Dim operatorName As String = (From olab As operators_labels In lab.GetOperatorLabelsByType(cm.[operator], LabData.PredefinedFieldTypes.Name, -1)).First.value
                             Dim receiptNumber As String = cm.clients_tests.receiptNumber.Value.ToString()
 
                             Dim IsOnList As Boolean = True
@@ -247,7 +247,7 @@ Public Class FormMain
                         Dim pendClient As PendingClient = (From p As PendingClient In pendingClients Where p.CallMessage.id = cm.id).Single()
 
                         ' Update Operator name
-                        Dim operatorName As String = (From olab As operators_labels In lab.GetOperatorLabelsByType(cm.@operator, LabData.PredefinedFieldTypes.Name, -1)).First.value
+                        Dim operatorName As String = (From olab As operators_labels In lab.GetOperatorLabelsByType(cm.[operator], LabData.PredefinedFieldTypes.Name, -1)).First.value
                         pendClient.UpdateOperatorName(operatorName)
 
                         ' Update call message

@@ -92,6 +92,7 @@ Public Class AnalogClock
     Public Enum NeedleStyles
         Triangular
         Rectangular
+        Straight
     End Enum
 
     Public Property CenterSize As Double
@@ -389,6 +390,27 @@ Public Class AnalogClock
         Using penClock = New Pen(mobjClockBorderColor)
             objGraphics.DrawEllipse(penClock, objDisplayRect)
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' Draws one needle from the centre at the angle (radians): a line (Straight), a bar
+    ''' (Rectangular) or a triangle narrowing to the tip (Triangular).
+    ''' </summary>
+    Private Sub DrawNeedle(g As Graphics, br As Brush, rect As RectangleF, angle As Double, center As PointF, length As Double, width As Double)
+        Dim c As New PointF(rect.X + center.X, rect.Y + center.Y)
+        Dim tip As New PointF(CSng(c.X + length * Math.Cos(angle)), CSng(c.Y + length * Math.Sin(angle)))
+        If mobjNeedleStyle = NeedleStyles.Straight Then
+            Using p As New Pen(br, CSng(width))
+                g.DrawLine(p, c, tip)
+            End Using
+            Return
+        End If
+        Dim dx = CSng(width / 2 * Math.Cos(angle + Math.PI / 2)), dy = CSng(width / 2 * Math.Sin(angle + Math.PI / 2))
+        If mobjNeedleStyle = NeedleStyles.Triangular Then
+            g.FillPolygon(br, {New PointF(c.X + dx, c.Y + dy), tip, New PointF(c.X - dx, c.Y - dy)})
+        Else
+            g.FillPolygon(br, {New PointF(c.X + dx, c.Y + dy), New PointF(tip.X + dx, tip.Y + dy), New PointF(tip.X - dx, tip.Y - dy), New PointF(c.X - dx, c.Y - dy)})
+        End If
     End Sub
 
     Private Sub ClockPainter(sender As Object, e As PaintEventArgs) Handles MyBase.Paint

@@ -111,7 +111,7 @@ Public Class SysInformation
         Dim itemName As XName = StringTable.GetString(9337)
         Dim attributeName As XName = StringTable.GetString(6392)
         Dim valueName As XName = StringTable.GetString(9344)
-        Dim files As FileInfo() = New DirectoryInfo(ApplicationHost.ApplicationContext.Info.DirectoryPath).GetFiles(StringTable.GetString(9377))
+        Dim files As FileInfo() = New DirectoryInfo(My.Application.Info.DirectoryPath).GetFiles(StringTable.GetString(9377))
         For Each file As FileInfo In files
             Dim doc As XDocument = XDocument.Load(file.FullName)
             Dim matches = From el In doc.Elements(rootName).Elements(sectionName).Elements(itemName)
@@ -227,7 +227,7 @@ Public Class SysInformation
             res = buffer
 
         Catch ex As Exception
-            res = "Fails \n" + ApplicationHost.ApplicationContext.Info.AssemblyName + "이 설치된 경로를 긁지말곷시오. \n 모든 파일을 다 지겠대"
+            res = "Fails \n" + My.Application.Info.AssemblyName + "이 설치된 경로를 긁지말곷시오. \n 모든 파일을 다 지겠대"
         End Try
         Return res
 

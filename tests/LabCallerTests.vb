@@ -1,0 +1,32 @@
+Imports System.IO
+Imports LabEngine
+Imports Xunit
+
+Public Class LabCallerTests
+
+    <Fact>
+    Public Sub AnnouncesTheFirstCalledClientWithTheTemplateAndMarksItPolling()
+        ResetDatabase()
+        Using db As New LabData
+            Dim op = Seed(db, "Ana", "Jane Doe")
+            Dim ct As New clients_tests With {.client = db.Data.clients.First, .operator = op, .testDate = Now, .receiptNumber = 123}
+            ct.call_messages.Add(New call_messages With {.operator = op, .status = 1})
+            db.Data.clients_tests.Add(ct)
+            db.Data.SaveChanges()
+        End Using
+        Using folder As New ProgramFolder
+            folder.Settings.CallMessage = "[Client], see [Operator], receipt [ReceiptNumber]."
+            folder.Start("LabCaller.exe")
+            Assert.True(WaitFor(Function()
+                                    Using db As New LabData
+                                        Return db.Data.call_messages.Single.status = 2
+                                    End Using
+                                End Function, 60))
+            Dim speech = Path.Combine(folder.Dir, "speech")
+            Assert.True(WaitFor(Function() Directory.GetFiles(speech, "*.wav").Any, 20))
+            Dim said = File.ReadAllText(Directory.GetFiles(speech, "*.txt").Single)
+            Assert.Contains("Jane Doe, see Ana, receipt 12<break time=""500ms""/>3<break time=""500ms""/>.", said)
+        End Using
+    End Sub
+
+End Class

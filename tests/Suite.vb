@@ -1,0 +1,123 @@
+Imports System.Configuration
+Imports System.Data.Entity.Core.EntityClient
+Imports System.IO
+Imports LabEngine
+Imports MySql.Data.MySqlClient
+Imports Xunit
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Test helpers: a fresh labtest database with the shipped schema, a seeded operator and client,
+''' and a program run from its own copy of the build folder against that database.
+''' </summary>
+Public Module Suite
+
+    Public ReadOnly BinDir As String = AppDomain.CurrentDomain.BaseDirectory
+
+    Public Function ServerConnectionString() As String
+        Dim entity As New EntityConnectionStringBuilder(ConfigurationManager.ConnectionStrings("LabDataEntities").ConnectionString)
+        Return New MySqlConnectionStringBuilder(entity.ProviderConnectionString) With {.Database = ""}.ConnectionString
+    End Function
+
+    ''' <summary>
+    ''' Drops and recreates labtest, then lets LabData bring it up to the shipped schema.
+    ''' </summary>
+    Public Sub ResetDatabase()
+        Using c As New MySqlConnection(ServerConnectionString())
+            c.Open()
+            Call New MySqlCommand("DROP DATABASE IF EXISTS labtest; CREATE DATABASE labtest", c).ExecuteNonQuery()
+        End Using
+        LabData.FinalizeUpgrade()
+    End Sub
+
+    Public Function AddLabel(db As LabData, type As LabData.PredefinedFieldTypes) As label
+        Dim t As New label_types With {.name = LabData.DefaultLabelTypes(type, 0), .guid = LabData.DefaultLabelTypes(type, 1), .isSystemType = True}
+        Dim l As New label With {.name = LabData.DefaultLabelTypes(type, 2), .guid = Guid.NewGuid.ToString, .label_types = t}
+        db.Data.labels.Add(l)
+        Return l
+    End Function
+
+    ''' <summary>
+    ''' One operator type, an operator with name and password labels, and a first client.
+    ''' </summary>
+    Public Function Seed(db As LabData, operatorName As String, clientName As String) As [operator]
+        Dim name = AddLabel(db, LabData.PredefinedFieldTypes.Name)
+        Dim password = AddLabel(db, LabData.PredefinedFieldTypes.Password)
+        Dim op As New [operator] With {.guid = Guid.NewGuid.ToString, .active = True, .operators_types = New operators_types With {.title = "Lab"}}
+        op.operators_labels.Add(New operators_labels With {.label = name, .value = operatorName})
+        op.operators_labels.Add(New operators_labels With {.label = password, .value = "secret"})
+        db.Data.operators.Add(op)
+        Dim c As New client With {.guid = Guid.NewGuid.ToString}
+        c.clients_labels.Add(New clients_labels With {.label = name, .value = clientName})
+        db.Data.clients.Add(c)
+        db.Data.SaveChanges()
+        Return op
+    End Function
+
+    ''' <summary>
+    ''' Copies the build folder to a new folder whose configuration points at labtest, with
+    ''' settings.dat changed by the caller; programs started there stop with Dispose.
+    ''' </summary>
+    Public Class ProgramFolder
+        Implements IDisposable
+
+        Public ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "labsuite-" & Guid.NewGuid.ToString("N"))
+        Public ReadOnly Settings As MainSettings
+
+        Public Sub New()
+            Directory.CreateDirectory(Dir)
+            For Each f In Directory.GetFiles(BinDir)
+                Dim target = Path.Combine(Dir, Path.GetFileName(f))
+                If f.EndsWith(".config") Then
+                    File.WriteAllText(target, File.ReadAllText(f).Replace("database=labdata", "database=labtest"))
+                Else
+                    File.Copy(f, target)
+                End If
+            Next
+            Settings = MainSettings.Load(Path.Combine(Dir, "settings.dat"))
+        End Sub
+
+        Public Function Start(exe As String, Optional args As String = "") As Process
+            Settings.Save(Path.Combine(Dir, "settings.dat"))
+            Dim psi As New ProcessStartInfo("mono", exe & " " & args) With {.WorkingDirectory = Dir, .UseShellExecute = False}
+            psi.EnvironmentVariables("LAB_SPEECH_DIR") = Path.Combine(Dir, "speech")
+            Return Process.Start(psi)
+        End Function
+
+        ''' <summary>
+        ''' Every process running in this folder (the program and what it started).
+        ''' </summary>
+        Public Function Running() As List(Of Integer)
+            Dim psi As New ProcessStartInfo("bash", "-c 'for p in /proc/[0-9]*; do [ ""$(readlink $p/cwd)"" = " & Dir & " ] && echo ${p#/proc/}; done'") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+            Using p = Process.Start(psi)
+                Return p.StandardOutput.ReadToEnd.Split({ChrW(10)}, StringSplitOptions.RemoveEmptyEntries).Select(AddressOf Integer.Parse).ToList
+            End Using
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            For Each id In Running()
+                Try
+                    Process.GetProcessById(id).Kill()
+                Catch
+                End Try
+            Next
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' Polls until the condition holds or the seconds run out.
+    ''' </summary>
+    Public Function WaitFor(condition As Func(Of Boolean), seconds As Integer) As Boolean
+        Dim until = Now.AddSeconds(seconds)
+        Do
+            Try
+                If condition() Then Return True
+            Catch
+            End Try
+            Threading.Thread.Sleep(250)
+        Loop While Now < until
+        Return False
+    End Function
+
+End Module
