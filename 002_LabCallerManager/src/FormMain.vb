@@ -253,8 +253,8 @@ Public Class FormMain
                     Me.Invoke(New MethodInvoker(
                         Sub()
                             If Not exists Then
-                                Dim control = New UserControlClientUI With {.CallMessage = message}
-                                AddHandler control.ButtonClick, AddressOf CallClientUI_Click
+                                Dim control = New UserControlClientUI(message, loggedInOperator.id)
+                                AddHandler control.ClientCalled, AddressOf CallClientUI_Click
 
                                 Me.FlowLayoutPanelContainer.Controls.Add(control)
                             End If
@@ -287,6 +287,10 @@ Public Class FormMain
                     End If
 
                     Me.LabelInfo.Visible = Me.FlowLayoutPanelContainer.Controls.Count = 0
+                    ' Each poll also refreshes the rows already shown: status, calls, elapsed time.
+                    For Each row As UserControlClientUI In Me.FlowLayoutPanelContainer.Controls
+                        row.UpdateStatus()
+                    Next
 
                     Me.FlowLayoutPanelContainer.VerticalScroll.Value = scrollPosition
                     Me.FlowLayoutPanelContainer.VerticalScroll.Value = scrollPosition

@@ -43,7 +43,7 @@ Public Class UserControlClientUI
 
         AddHandler ButtonCall.Click, AddressOf [Call]
         AddHandler ButtonDiscard.Click, AddressOf Discard
-        AddHandler ButtonAccept.Click, AddressOf Accept
+        AddHandler ButtonAccept.Click, Sub() Accept()
     End Sub
 
     Public Property IsLastCalled() As Boolean
