@@ -11,4 +11,49 @@ Public Class LabEngineTests
         Assert.Equal({"/a/b.wav"}, m.AudioFiles)
     End Sub
 
+
+    <Fact>
+    Public Sub LogInAcceptsOnlyTheOperatorsPassword()
+        ResetDatabase()
+        Dim opId As Integer
+        Using db As New LabData
+            opId = Seed(db, "Ana", "Jane Doe").id
+        End Using
+        Using db As New LabData, dialog As New LogIn With {.DB = db}
+            dialog.Show()
+            Dim find = Function(name As String) dialog.Controls.Find(name, True).Single
+            find("TextBoxUserName").Text = "ana"
+            find("TextBoxPassword").Text = "wrong"
+            CType(find("ButtonOk"), Button).PerformClick()
+            Assert.True(find("LabelError").Visible)
+            find("TextBoxPassword").Text = "secret"
+            Assert.False(find("LabelError").Visible)
+            CType(find("ButtonOk"), Button).PerformClick()
+            Assert.Equal(DialogResult.OK, dialog.DialogResult)
+            Assert.Equal(opId, dialog.SelectedOperator.id)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OperatorsSignOnlyFormsOfCategoriesTheirTypeMaySign()
+        ResetDatabase()
+        Using db As New LabData
+            Dim op = Seed(db, "Ana", "Jane Doe")
+            Dim sign As New operators_privileges With {.name = LabData.DefaultPrivileges(0, 0), .guid = LabData.DefaultPrivileges(0, 1)}
+            Dim other As New operators_privileges With {.name = "Other", .guid = Guid.NewGuid.ToString}
+            Dim blood As New form With {.name = "Blood", .operator = op, .forms_categories = New forms_categories With {.name = "Blood"}}
+            Dim urine As New form With {.name = "Urine", .operator = op, .forms_categories = New forms_categories With {.name = "Urine"}}
+            Dim xray As New form With {.name = "X-ray", .operator = op, .forms_categories = New forms_categories With {.name = "X-ray"}}
+            db.Data.forms.AddRange({blood, urine, xray})
+            db.Data.op_privileges_frm_categories.AddRange({
+                New op_privileges_frm_categories With {.operators_types = op.operators_types, .forms_categories = blood.forms_categories, .operators_privileges = sign, .value = True},
+                New op_privileges_frm_categories With {.operators_types = op.operators_types, .forms_categories = urine.forms_categories, .operators_privileges = sign, .value = False},
+                New op_privileges_frm_categories With {.operators_types = op.operators_types, .forms_categories = xray.forms_categories, .operators_privileges = other, .value = True}})
+            db.Data.SaveChanges()
+            Assert.True(db.OperatorCanSignForm(op, blood))
+            Assert.False(db.OperatorCanSignForm(op, urine))
+            Assert.False(db.OperatorCanSignForm(op, xray))
+        End Using
+    End Sub
+
 End Class

@@ -39,14 +39,17 @@ Public Module Suite
     End Function
 
     ''' <summary>
-    ''' One operator type, an operator with name and password labels, and a first client.
+    ''' One operator type, an operator with name, password ("secret") and user name (the name in
+    ''' lower case) labels, and a first client.
     ''' </summary>
     Public Function Seed(db As LabData, operatorName As String, clientName As String) As [operator]
         Dim name = AddLabel(db, LabData.PredefinedFieldTypes.Name)
         Dim password = AddLabel(db, LabData.PredefinedFieldTypes.Password)
+        Dim userName = AddLabel(db, LabData.PredefinedFieldTypes.UserName)
         Dim op As New [operator] With {.guid = Guid.NewGuid.ToString, .active = True, .operators_types = New operators_types With {.title = "Lab"}}
         op.operators_labels.Add(New operators_labels With {.label = name, .value = operatorName})
         op.operators_labels.Add(New operators_labels With {.label = password, .value = "secret"})
+        op.operators_labels.Add(New operators_labels With {.label = userName, .value = operatorName.ToLower})
         db.Data.operators.Add(op)
         Dim c As New client With {.guid = Guid.NewGuid.ToString}
         c.clients_labels.Add(New clients_labels With {.label = name, .value = clientName})
