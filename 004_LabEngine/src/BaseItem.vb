@@ -128,8 +128,8 @@ Public MustInherit Class BaseItem
         Set(ByVal value As Boolean)
             If _ReadOnly <> value Then
                 _ReadOnly = value
-                ' The name raised is the field name, so listeners see "_ReadOnly>>", not
-                ' "ReadOnly". The other setters follow the same pattern.
+                ' The field name is raised without its underscore, so listeners see "ReadOnly:".
+                ' The other setters follow the same pattern.
                 NotifyPropertyChanged(NameOf(_ReadOnly), "")
             End If
         End Set
@@ -200,7 +200,7 @@ Public MustInherit Class BaseItem
             Return _Bounds.Location
         End Get
         Set(ByVal value As Point)
-            ' Setting Location or Size goes through Bounds, so either raises a single "_Bounds>>"
+            ' Setting Location or Size goes through Bounds, so either raises a single "Bounds:"
             ' change, and none if the rectangle is unchanged.
             Bounds = New Rectangle(value, _Bounds.Size)
         End Set
@@ -228,9 +228,9 @@ Public MustInherit Class BaseItem
     Private _Bounds As Rectangle
 
     Protected Overridable Overloads Sub NotifyPropertyChanged(<CallerMemberName> Optional ByVal propertyName As String = "", Optional ByVal message As String = "")
-        ' PropertyName is the name and message joined by ">>", for example "Extras>>" when the
+        ' PropertyName is the name and message joined by ":", for example "Extras:" when the
         ' message is empty.
-        RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(propertyName + ">>" + message))
+        RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(propertyName.TrimStart("_"c) + ":" + message))
     End Sub
 
     Protected Overridable Overloads Sub NotifyPropertyChanged(e As PropertyChangedEventArgs)

@@ -99,11 +99,11 @@ Public Class Border
     End Sub
 
     Public Function ToXML() As XElement
-        Dim xborder As XName = ""
-        Dim xcolor As XName = ""
-        Dim xsize As XName = ""
-        Dim xradius As XName = ""
-        Dim xedges As XName = ""
+        Dim xborder As XName = "Border"
+        Dim xcolor As XName = "Color"
+        Dim xsize As XName = "Size"
+        Dim xradius As XName = "Radius"
+        Dim xedges As XName = "Edges"
 
         Dim bxml As XElement = New XElement(xborder)
         Dim cxml As XElement = Nothing
@@ -124,11 +124,11 @@ Public Class Border
     ''' PropertyChanged.
     ''' </summary>
     Public Sub SetFromXML(xml As XElement)
-        Dim xborder As XName = ""
-        Dim xcolor As XName = ""
-        Dim xsize As XName = ""
-        Dim xradius As XName = ""
-        Dim xedges As XName = ""
+        Dim xborder As XName = "Border"
+        Dim xcolor As XName = "Color"
+        Dim xsize As XName = "Size"
+        Dim xradius As XName = "Radius"
+        Dim xedges As XName = "Edges"
 
         ' The color is stored as a ToArgb integer, so alpha survives the round trip. Non-numeric
         ' text fails the conversion.

@@ -6,7 +6,7 @@ Imports System.Windows.Forms
 ''' </summary>
 Public Class ControlsShortcutKeys
 
-    Private m_form As Form
+    Private m_form As System.Windows.Forms.Form
     Private m_shortcuts As Dictionary(Of Control, KeyAction)
     Private m_showShortcuts As Boolean
     Private m_isShowingShortcuts As Boolean
@@ -14,7 +14,7 @@ Public Class ControlsShortcutKeys
     Private m_isCtrl As Boolean
     Private m_isAlt As Boolean
 
-    Public Sub New(ownerForm As Form)
+    Public Sub New(ownerForm As System.Windows.Forms.Form)
         Me.m_shortcuts = New  Dictionary(Of Control, KeyAction)()
         Me.m_form = ownerForm
         ' KeyPreview lets the form see key events before the focused control, so shortcuts fire
@@ -24,7 +24,7 @@ Public Class ControlsShortcutKeys
         AddHandler Me.m_form.KeyUp, AddressOf Me.frm_KeyUp
     End Sub
 
-    Public ReadOnly  Property Form() As Form
+    Public ReadOnly  Property Form() As System.Windows.Forms.Form
         Get
             Return Me.m_form
         End Get
@@ -91,7 +91,7 @@ Public Class ControlsShortcutKeys
             Me.m_isShowingShortcuts = True
             Dim boldFont As New Font(Me.m_form.Font.FontFamily, Me.m_form.Font.Size, FontStyle.Bold)
             For Each kvp As KeyValuePair(Of Control, KeyAction) In Me.m_shortcuts
-                Dim lbl As New Label()
+                Dim lbl As New System.Windows.Forms.Label()
                 With lbl
                     .Text = Me.FormatKeys(kvp.Value.Key)
                     .Font = boldFont
@@ -146,7 +146,7 @@ Public Class ControlsShortcutKeys
     ''' </summary>
     Private Function ComputeScreenPos(ByVal c As Control, ByVal pt As Point) As Point
         Dim tmp As Point
-        If TypeOf c.Parent Is Form Then
+        If TypeOf c.Parent Is System.Windows.Forms.Form Then
             tmp = c.Parent.PointToScreen(pt)
             Return tmp
         End If
@@ -160,8 +160,8 @@ Public Class ControlsShortcutKeys
             ' Removes one tagged label per registered control. Leaving the loop right after Remove
             ' avoids enumerating the collection it just changed.
             For Each obj As Object In kvp.Key.Parent.Controls
-                If TypeOf obj Is Label Then
-                    Dim lbl As Label = DirectCast(obj, Label)
+                If TypeOf obj Is System.Windows.Forms.Label Then
+                    Dim lbl As System.Windows.Forms.Label = DirectCast(obj, System.Windows.Forms.Label)
                     If Object.Equals(lbl.Tag, Me) Then
                         kvp.Key.Parent.Controls.Remove(lbl)
                         lbl.Dispose()

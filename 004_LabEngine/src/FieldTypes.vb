@@ -332,7 +332,7 @@ Partial Public Class FieldTypes
         ''' _number_regex match removed.
         ''' </summary>
         Private Sub UpdateUnformattedValue()
-            _unformat_value = String.Format("", _number_regex.Replace(Binding.Value, "").Replace("", "").Replace("", ""))
+            _unformat_value = String.Format("{0}", _number_regex.Replace(Binding.Value, "").Replace(",", "").Replace("/", " div "))
             FormatContents()
         End Sub
 
@@ -690,7 +690,7 @@ Partial Public Class FieldTypes
         ''' </summary>
         Private Sub Binding_PropertyChanged(sender As Object, e As PropertyChangedEventArgs)
             Select Case e.PropertyName.Split(":"c)(0)
-                Case "", "", ""
+                Case "Source", "Field", "SourceID"
                     If GetBinding().Bind = Binding.BindSource.None Then
                         If _value_backup = "" Then _value_backup = Value
                         Value = _value_backup
@@ -1824,7 +1824,7 @@ exitproc:
             Dim xpbsize As XName = ns.GetName("PolygonSides")
             Dim xstype As XName = ns.GetName("ShapeType")
             Dim xlst As XName = ns.GetName("LineShapeType")
-            Dim xshapeborder As XName = ns.GetName("ShapeBorder")
+            Dim xshapeborder As XName = ns.GetName("Border")
             MyBase.SetFromXML(xml)
             ' Read straight into the field, so the setter's minimum of 3 is not applied, and a
             ' failed parse writes 0.
@@ -2180,14 +2180,14 @@ exitproc:
         End Sub
 
         ''' <summary>
-        ''' The root FieldTypes element carries the concrete kind in its FieldType attribute,
+        ''' The root FieldType element carries the concrete kind in its Type attribute,
         ''' with the BaseItem XML nested inside. Subclasses append their Properties element
         ''' after the border.
         ''' </summary>
         Public Overrides Function ToXML() As System.Xml.Linq.XElement
             Dim ns As XNamespace = ""
-            Dim xfttype As XName = ns.GetName("FieldTypes")
-            Dim xft As XName = ns.GetName("FieldType")
+            Dim xfttype As XName = ns.GetName("FieldType")
+            Dim xft As XName = ns.GetName("Type")
             Dim xfcolor As XName = ns.GetName("ForeColor")
             Dim xbcolor As XName = ns.GetName("BackColor")
             Dim xfont As XName = ns.GetName("Font")
@@ -2251,7 +2251,7 @@ exitproc:
 
             MyBase.SetFromXML(xml)
 
-            ' Read from direct children of the FieldTypes element; a subclass's Properties
+            ' Read from direct children of the FieldType element; a subclass's Properties
             ' element sits alongside and is not read here.
             _fcolor_value = Color.FromArgb(CInt(xml.Elements(xfcolor).Value))
             _bcolor_value = Color.FromArgb(CInt(xml.Elements(xbcolor).Value))
