@@ -12,7 +12,7 @@ export MONO_IOMAP=all
 export LAB_SPEECH_DIR=${LAB_SPEECH_DIR:-/tmp/labsuite-speech}
 
 install() {
-  local pkgs="mono-complete mariadb-server xvfb libgdiplus espeak-ng"
+  local pkgs="mono-complete mariadb-server xvfb libgdiplus espeak-ng cups printer-driver-cups-pdf poppler-utils"
   dpkg -s $pkgs >/dev/null 2>&1 && return
   apt-get update
   DEBIAN_FRONTEND=noninteractive apt-get install -y $pkgs
@@ -39,6 +39,11 @@ database() {
   mysql --protocol=tcp -h127.0.0.1 -ulab -plab labdata < "$ROOT/004_LabEngine/src/schema.sql"
 }
 
+printer() {
+  pgrep -x cupsd >/dev/null || cupsd
+  lpstat -v PDF >/dev/null 2>&1 || lpadmin -p PDF -E -v cups-pdf:/ -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd
+}
+
 display() {
   if [ -z "${DISPLAY:-}" ]; then
     pgrep -x Xvfb >/dev/null || rm -f /tmp/.X91-lock /tmp/.X11-unix/X91
@@ -50,12 +55,12 @@ display() {
 
 case "${1:-}" in
   test)
-    install; build; database; display
+    install; build; database; printer; display
     cd "$BIN"
     mono "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe" Tests.dll -noshadow
     ;;
   start)
-    install; [ -f "$BIN/$2.exe" ] || build; database; display
+    install; [ -f "$BIN/$2.exe" ] || build; database; printer; display
     cd "$BIN"
     exec mono "$2.exe" "${@:3}"
     ;;

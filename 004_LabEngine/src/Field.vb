@@ -158,6 +158,7 @@ Public Class Field
             End If
 
             ._bounds_border.SetFromXML(xml.<Field>.<Border>.ElementAtOrDefault(0))
+            For Each x In xml.<Extras>.<Extra> : .Extras.Add(New Extra(x.<Key>.Value, x.<Value>.Value)) : Next
         End With
 
         If fieldTypes Is Nothing Then fieldTypes = LabEngine.Project.GetAvailableFieldTypes(p.DB, True)

@@ -53,6 +53,7 @@ Partial Public Class FieldTypes
             ' Drops whatever cannot be part of a number or an XPath sum, such as currency signs.
             _number_regex = New System.Text.RegularExpressions.Regex("[^\d\s.,+\-*/()a-z]")
             _cfont_value = Font
+            _cformat_value = ""
             _cprefix_value = ""
             _cpostfix_value = ""
             _vvisible_value = True

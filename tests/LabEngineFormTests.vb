@@ -1,0 +1,100 @@
+Imports System.Drawing
+Imports System.IO
+Imports LabEngine
+Imports LabEngine.FieldTypes
+Imports Xunit
+
+Public Class LabEngineFormTests
+
+    ''' <summary>
+    ''' A field holding one part of every kind, with borders, extras and a binding.
+    ''' </summary>
+    Private Shared Function NewProject(db As LabData) As Project
+        Dim p As New Project(db, db IsNot Nothing) With {.Name = "Blood", .Size = New Size(300, 1400)}
+        Dim f As New Field(p)
+        f.BoundsBorder.BorderSize = 2
+        f.Extras.Add(New BaseItem.Extra("Section", "A"))
+        Dim shape As New Shape(p) With {.ShapeType = Shape.ShapeTypes.Ellipse}
+        shape.ShapeBorder.BorderColor = Color.Blue
+        Dim img As New FieldTypes.Image(p) With {.Picture = New Bitmap(4, 4)}
+        For Each t As FieldType In {New FieldTypes.Label(p), New Text(p), New FieldTypes.CheckBox(p) With {.Value = True}, New Range(p), New Multi(p), shape, img}
+            t.BoundsBorder.BorderSize = 1
+            t.BoundsBorder.BorderRadius = 4
+            t.Extras.Add(New BaseItem.Extra("Kind", t.Type.ToString))
+            f.Types.Add(t)
+        Next
+        f.Types(1).Binding.Source = Binding.BindSource.Clients
+        p.Fields.Add(f)
+        Return p
+    End Function
+
+    <Fact>
+    Public Sub ProjectWithEveryFieldTypeLoadsBackEqualFromBytesFileAndClone()
+        Dim p = NewProject(Nothing)
+        Dim file = Path.GetTempFileName()
+        p.Save(file)
+        ' An unset text is written as <X /> and comes back as "", written as <X></X>.
+        Dim xml = Function(pr As Project) System.Text.RegularExpressions.Regex.Replace(pr.ToXML.ToString, "<(\w+) />", "<$1></$1>")
+        For Each copy In {Project.FromByteArray(Nothing, p.ToByteArray(True), True, False), Project.Load(Nothing, file), CType(p.Clone, Project)}
+            Assert.Equal(7, copy.GetAllFieldTypes(True).Count)
+            Assert.Equal(xml(p), xml(copy))
+        Next
+        IO.File.Delete(file)
+    End Sub
+
+    <Fact>
+    Public Sub RenderDrawsEveryPartAndProjectPrinterPrintsToPdf()
+        Dim p = NewProject(Nothing)
+        Using bmp As New Bitmap(p.Size.Width, p.Size.Height), g = Graphics.FromImage(bmp)
+            g.Clear(Color.White)
+            p.Render(g)
+            ' A part that throws is drawn as red error text instead.
+            For Each t In p.GetAllFieldTypes(True)
+                Dim r = Rectangle.Intersect(t.Bounds, New Rectangle(Point.Empty, bmp.Size))
+                Dim drawn = Enumerable.Range(r.Left, r.Width).Any(Function(x) Enumerable.Range(r.Top, r.Height).Any(Function(y) bmp.GetPixel(x, y).ToArgb <> Color.White.ToArgb))
+                Assert.True(drawn, t.Type.ToString)
+            Next
+            Assert.DoesNotContain(Color.Red.ToArgb, From x In Enumerable.Range(0, bmp.Width) From y In Enumerable.Range(0, 300) Select bmp.GetPixel(x, y).ToArgb)
+        End Using
+
+        ' cups-pdf writes to ~/PDF; a project taller than a page prints on two pages.
+        Dim pdfDir = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
+        Dim before = If(Directory.Exists(pdfDir), Directory.GetFiles(pdfDir).Length, 0)
+        Dim printer As New ProjectPrinter With {.Project = p}
+        printer.PrinterSettings.PrinterName = "PDF"
+        printer.Print()
+        Assert.True(WaitFor(Function() Directory.Exists(pdfDir) AndAlso Directory.GetFiles(pdfDir).Length > before, 30))
+    End Sub
+
+    <Fact>
+    Public Sub InitBindingsValuesFillsBoundPartsFromClientAndOperatorLabels()
+        ResetDatabase()
+        Using db As New LabData
+            Seed(db, "Ana", "Jane")
+            Dim p As New Project(db, True)
+            Dim f As New Field(p)
+            For Each source In {Binding.BindSource.Clients, Binding.BindSource.Operators}
+                Dim t As New Text(p)
+                f.Types.Add(t)
+                t.Binding.Source = source
+                t.Binding.Field = t.Binding.Fields.First(Function(fi) fi.Name = "Name")
+            Next
+            p.Fields.Add(f)
+            Dim run = Project.FromByteArray(db, p.ToByteArray(True), True, True)
+            run.InitBindingsValues(True)
+            Assert.Equal({"Jane", "Ana"}, From t In run.GetAllFieldTypes(True) Select DirectCast(t, Text).ValueFormated)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WrittenNumberShowsTheNumberInWords()
+        Dim t As New Text(New Project(Nothing, False)) With {.ValueFormatType = TypeValueBase.FormatTypes.WrittenNumber, .Value = "1234"}
+        t.ValueWrittenLanguage = NumberToText.Languages.English
+        Assert.Equal("One Thousand, Two Hundred, Thirty Four", t.ValueFormated)
+        t.ValueWrittenLanguage = NumberToText.Languages.Spanish
+        Assert.Equal("Mil Doscientos Treinta y Cuatro", t.ValueFormated)
+        t.Value = "21000"
+        Assert.Equal("Veintiuno Mil", t.ValueFormated)
+    End Sub
+
+End Class
