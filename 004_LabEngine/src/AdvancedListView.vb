@@ -206,7 +206,7 @@ Public Class AdvancedListView
 
 #Region " Methods "
 
-    Private Sub AdvancedListView_MouseClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseClick
+    Private Sub AdvancedListView_MouseClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseClick, Me.MouseDoubleClick
         ' A first left click on a row only selects and records it. A click on the recorded row, or
         ' any click while an editor is open, edits the cell under the pointer.
         If Me.SelectedItems.Count <> 1 Then Exit Sub
@@ -224,6 +224,8 @@ Public Class AdvancedListView
                 ' The cell comes from the last MouseMove hit test. It is Nothing when the pointer
                 ' was not over a sub-item.
                 _selectedSubItem2 = _selectedSubItem
+                ' A DoubleClick cell opens its editor only on a double click.
+                If _selectedSubItem2 IsNot Nothing AndAlso _selectedSubItem2.EditMode = SubItemEditMode.DoubleClick AndAlso e.Clicks < 2 Then Exit Sub
 
                 textBox.Visible = False
                 comboBox.Visible = False
@@ -329,7 +331,7 @@ Public Class AdvancedListView
         _oldSubItemValue = _selectedSubItem2.Text
 
         Select Case _selectedSubItem2.EditMode
-            Case SubItemEditMode.TextBox
+            Case SubItemEditMode.TextBox, SubItemEditMode.EditBox, SubItemEditMode.DoubleClick
                 ' The first sub-item's Bounds cover the whole row, so the editor takes the row's
                 ' bounds and is narrowed to column 0.
                 If _selectedSubItem2.IsFirst Then
@@ -554,6 +556,8 @@ Public Class AdvancedListView
         None
         TextBox
         DropDown
+        EditBox
+        DoubleClick
     End Enum
 
 #End Region

@@ -26,15 +26,15 @@ Partial Public Class FormMain
 
         ' This gives the language box a selection before LoadSettings, which overrides it with the
         ' saved language if that is in the list.
-        Me.FirstComboBox.SelectedIndex = 0
+        Me.ComboBoxLanguage.SelectedIndex = 0
 
         Me.LoadDocuments()
         Me.LoadSettings()
 
-        Me.ThirteenthTextBox.Text = SysInformation.GetMachineID()
+        Me.TextBoxMachineID.Text = SysInformation.GetMachineID()
 
-        Me.ItemListView.EnableSubItemEdit(True, AdvancedListView.SubItemEditMode.DoubleClick) = True
-        Me.FourthButton.Enabled = False
+        Me.AdvancedListViewTaxes.EnableSubItemEdit(True, AdvancedListView.SubItemEditMode.DoubleClick) = True
+        Me.ButtonDeleteTax.Enabled = False
 
         '' Before anything finalize upgrade
         LabData.FinalizeUpgrade()
@@ -42,40 +42,40 @@ Partial Public Class FormMain
         '' Check for upgrades
         Dim AU As New AutoUpdate
         '' Updates form
-        AddHandler AU.UpdateCheckCompleted, AddressOf Me.UpdateCheckCompleted
+        AddHandler AU.UpdateCheckCompleted, AddressOf Me.OnUpdateChecked
 
         '' Get available printers
         Dim sPrinter As String
         For Each sPrinter In Printing.PrinterSettings.InstalledPrinters
-            Dim iReceipt As Integer = Me.SecondComboBox.Items.Add(sPrinter)
-            Dim iReports As Integer = Me.FourthComboBox.Items.Add(sPrinter)
-            Dim iForms As Integer = Me.FifthComboBox.Items.Add(sPrinter)
-            Dim iLabels As Integer = Me.ThirdComboBox.Items.Add(sPrinter)
+            Dim iReceipt As Integer = Me.ComboBoxReceiptsPrinter.Items.Add(sPrinter)
+            Dim iReports As Integer = Me.ComboBoxReportsPrinter.Items.Add(sPrinter)
+            Dim iForms As Integer = Me.ComboBoxFormsPrinter.Items.Add(sPrinter)
+            Dim iLabels As Integer = Me.ComboBoxLabelsPrinter.Items.Add(sPrinter)
         Next
 
-        AddHandler Me.SeventhButton.Click, AddressOf Me.OnInsertTagOneClick
-        AddHandler Me.EighthButton.Click, AddressOf Me.OnInsertTagTwoClick
-        AddHandler Me.ButtonRunTests.Click, AddressOf Me.OnInsertTagThreeClick
+        AddHandler Me.ButtonClientName.Click, AddressOf Me.OnInsertTagOneClick
+        AddHandler Me.ButtonReceiptNumber.Click, AddressOf Me.OnInsertTagTwoClick
+        AddHandler Me.ButtonOperatorName.Click, AddressOf Me.OnInsertTagThreeClick
 
     End Sub
 
     Private Sub InitializeLinkLabel()
 
-        Me.HelpLinkLabel.Text = StringDecoder.GetString(3617)
+        Me.LinkLabelUpdate.Text = StringDecoder.GetString(3617)
 
         ' Set with link bound
-        Me.HelpLinkLabel.LinkArea = New LinkArea(28, 20)
+        Me.LinkLabelUpdate.LinkArea = New LinkArea(28, 20)
 
         '' Run when the link is clicked
-        AddHandler Me.HelpLinkLabel.LinkClicked, AddressOf Me.OnLinkClicked
+        AddHandler Me.LinkLabelUpdate.LinkClicked, AddressOf Me.OnLinkClicked
 
     End Sub
 
-    Private Sub HandleExitClick(sender As Object, e As EventArgs) Handles btnExit.Click
+    Private Sub HandleExitClick(sender As Object, e As EventArgs) Handles ButtonClose.Click
         Me.Close()
     End Sub
 
-    Private Sub HandleSaveAndExitClick(sender As Object, e As EventArgs) Handles btnSave.Click
+    Private Sub HandleSaveAndExitClick(sender As Object, e As EventArgs) Handles ButtonSave.Click
 
         '' Set everything
         Me.SaveDocuments()
@@ -148,21 +148,21 @@ Partial Public Class FormMain
                     For Each sFound In sTax.Split(";"c)
 
                         If sFound.StartsWith(StringDecoder.GetString(3855)) Then
-                            setUI(fnFindTax(sFound, 2), Me.TenthTextBox)
+                            setUI(fnFindTax(sFound, 2), Me.TbHost)
                         End If
 
                         '' Get tax value
                         If sFound.StartsWith(StringDecoder.GetString(3908)) Then
-                            setUI(fnFindTax(sFound, 1), Me.NinthTextBox)
+                            setUI(fnFindTax(sFound, 1), Me.TbUserName)
                         End If
 
                         If sFound.StartsWith(StringDecoder.GetString(3923)) Then
-                            setUI(fnFindTax(sFound, 1), Me.EighthTextBox)
+                            setUI(fnFindTax(sFound, 1), Me.TbPassword)
                         End If
 
                         '' Get tax tag
                         If sFound.StartsWith(StringDecoder.GetString(3940)) Then
-                            setUI(fnFindTax(sFound, 1), Me.SeventhTextBox)
+                            setUI(fnFindTax(sFound, 1), Me.TbDatabase)
                         End If
 
                     Next
@@ -195,13 +195,13 @@ Partial Public Class FormMain
 
             '' Get the contents
             kvConfig.Value.SetAttributeValue(xValue, kvConfig.Value.Attribute(xValue).Value _
-                                             .Replace(StringDecoder.GetString(4002) & Me.TenthTextBox.Tag, StringDecoder.GetString(4002) & Me.TenthTextBox.Text))
+                                             .Replace(StringDecoder.GetString(4002) & Me.TbHost.Tag, StringDecoder.GetString(4002) & Me.TbHost.Text))
             kvConfig.Value.SetAttributeValue(xValue, kvConfig.Value.Attribute(xValue).Value _
-                                             .Replace(StringDecoder.GetString(4002) & Me.NinthTextBox.Tag, StringDecoder.GetString(4002) & Me.NinthTextBox.Text))
+                                             .Replace(StringDecoder.GetString(4002) & Me.TbUserName.Tag, StringDecoder.GetString(4002) & Me.TbUserName.Text))
             kvConfig.Value.SetAttributeValue(xValue, kvConfig.Value.Attribute(xValue).Value _
-                                             .Replace(StringDecoder.GetString(4002) & Me.EighthTextBox.Tag, StringDecoder.GetString(4002) & Me.EighthTextBox.Text))
+                                             .Replace(StringDecoder.GetString(4002) & Me.TbPassword.Tag, StringDecoder.GetString(4002) & Me.TbPassword.Text))
             kvConfig.Value.SetAttributeValue(xValue, kvConfig.Value.Attribute(xValue).Value _
-                                             .Replace(StringDecoder.GetString(4002) & Me.SeventhTextBox.Tag, StringDecoder.GetString(4002) & Me.SeventhTextBox.Text))
+                                             .Replace(StringDecoder.GetString(4002) & Me.TbDatabase.Tag, StringDecoder.GetString(4002) & Me.TbDatabase.Text))
             ' Every document is saved again, even if no value changed.
             kvConfig.Key.XDoc.Save(kvConfig.Key.FileName)
         Next
@@ -218,8 +218,8 @@ Partial Public Class FormMain
         '' Initial form parameters
         Me.StartPosition = FormStartPosition.Manual
         ' Location is only honoured because StartPosition is Manual.
-        Me.Location = My.Settings.FormMainLocation
-        Me.Size = My.Settings.FormMainSize
+        Me.Location = SettingsHelper.Settings.FormMainLocation
+        Me.Size = SettingsHelper.Settings.FormMainSize
 
 
         'Load paramters
@@ -255,7 +255,7 @@ Partial Public Class FormMain
             '' Company Information
             If Me._mainSettings.IsLicensed = True Then
 
-                Me.ThirdTextBox.Text = Me._mainSettings.CompanyName
+                Me.TextBoxCompanyName.Text = Me._mainSettings.CompanyName
 
             ElseIf bIsLicensed = True Then
 
@@ -263,17 +263,17 @@ Partial Public Class FormMain
                 ' are not licensed. The VB Value property gives the first matching element's
                 ' value, or Nothing if there is none.
                 Dim xdElem = XDocument.Load(IO.Path.Combine(My.Application.Info.DirectoryPath, StringDecoder.GetString(4020)), LoadOptions.PreserveWhitespace)
-                Me.ThirdTextBox.Text = xdElem.Elements(xConfigs).Elements(xConfig).Elements(xTaxes).Value
+                Me.TextBoxCompanyName.Text = xdElem.Elements(xConfigs).Elements(xConfig).Elements(xTaxes).Value
 
             End If
 
-            Me.SecondTextBox.Text = Me._mainSettings.CompanyAddress
-            Me.FirstTextBox.Text = Me._mainSettings.CompanyCity
-            Me.FifthTextBox.Text = Me._mainSettings.CompanyCountry
-            Me.FourthTextBox.Text = Me._mainSettings.CompanyPhone
-            Me.EleventhTextBox.Text = Me._mainSettings.CompanyTaxID
+            Me.TextBoxCompanyAddress.Text = Me._mainSettings.CompanyAddress
+            Me.TextBoxCompanyCity.Text = Me._mainSettings.CompanyCity
+            Me.TextBoxCompanyCountry.Text = Me._mainSettings.CompanyCountry
+            Me.TextBoxCompanyPhone.Text = Me._mainSettings.CompanyPhone
+            Me.TextBoxCompanyTaxID.Text = Me._mainSettings.CompanyTaxID
 
-            Me.FirstCheckBox.Checked = Me._mainSettings.HighlightSelectedTests
+            Me.CheckBoxHighlightSelectedTests.Checked = Me._mainSettings.HighlightSelectedTests
 
             '' TAXES
             Dim tTax As MainSettings.Tax
@@ -282,28 +282,28 @@ Partial Public Class FormMain
             Next
 
             ' A width of -1 sizes the column to its longest item.
-            Me.ItemListView.Columns(1).Width = -1
+            Me.AdvancedListViewTaxes.Columns(1).Width = -1
 
             '' LANGUAGES
-            Me.FirstComboBox.SelectedItem = Me._mainSettings.Language
+            Me.ComboBoxLanguage.SelectedItem = Me._mainSettings.Language
             ' A saved language that is not in the list leaves the index at -1, so the first
             ' language is used.
-            If Me.FirstComboBox.SelectedIndex = -1 Then
-                Me.FirstComboBox.SelectedIndex = 0
+            If Me.ComboBoxLanguage.SelectedIndex = -1 Then
+                Me.ComboBoxLanguage.SelectedIndex = 0
             End If
 
             '' COOP PRINTERS
-            Me.SecondComboBox.Text = Me._mainSettings.ReceiptsPrinter
-            Me.FourthComboBox.Text = Me._mainSettings.ReportsPrinter
-            Me.FifthComboBox.Text = Me._mainSettings.FormsPrinter
-            Me.ThirdComboBox.Text = Me._mainSettings.LabelsPrinter
+            Me.ComboBoxReceiptsPrinter.Text = Me._mainSettings.ReceiptsPrinter
+            Me.ComboBoxReportsPrinter.Text = Me._mainSettings.ReportsPrinter
+            Me.ComboBoxFormsPrinter.Text = Me._mainSettings.FormsPrinter
+            Me.ComboBoxLabelsPrinter.Text = Me._mainSettings.LabelsPrinter
 
-            Me.FourteenthTextBox.Text = Me._mainSettings.LabelsPrinterHorizontalOffset.ToString()
+            Me.TextBoxLabelsHorizontalOffset.Text = Me._mainSettings.LabelsPrinterHorizontalOffset.ToString()
 
-            Me.TwelfthTextBox.Text = Me._mainSettings.LicenseKey
+            Me.TextBoxLicenseKey.Text = Me._mainSettings.LicenseKey
 
             '' TEXT TO SPEECH
-            Me.SixthComboBox.Text = Me._mainSettings.TTSVoiceName
+            Me.ComboBoxTTSVoice.Text = Me._mainSettings.TTSVoiceName
 
 
             ' CallerScreen is zero-based but shown from 1. For example, 2 shows as "3". Values
@@ -333,27 +333,27 @@ Partial Public Class FormMain
         End Try
 
         '--------Settings-------'
-        Me.SixthButton.Enabled = False
-        Me.FifteenthTextBox.Enabled = False
-        Me.LevelTrackBar.Enabled = False
+        Me.ButtonTestVoice.Enabled = False
+        Me.TextBoxTestVoicePrompt.Enabled = False
+        Me.TrackBarVoiceRate.Enabled = False
 
         '' TEXT TO SPEECH
         '------------------------'
-        AddHandler Me.SixthComboBox.SelectedIndexChanged, AddressOf Me.OnVoiceSelectionChanged
+        AddHandler Me.ComboBoxTTSVoice.SelectedIndexChanged, AddressOf Me.OnVoiceSelectionChanged
         Dim voice As InstalledVoice
         For Each voice In Me._speechSynthesizer.GetInstalledVoices()
 
             ' get index of voice
             Dim sInfo As String = String.Format(StringDecoder.GetString(4308), voice.VoiceInfo.Name, voice.VoiceInfo.Culture.DisplayName)
-            Dim index = Me.SixthComboBox.Items.Add(sInfo)
+            Dim index = Me.ComboBoxTTSVoice.Items.Add(sInfo)
             If sInfo = Me._mainSettings.TTSVoiceName Then
                 ' Count - 1 is the index of the item just added.
-                Me.SixthComboBox.SelectedIndex = Me.SixthComboBox.Items.Count - 1
+                Me.ComboBoxTTSVoice.SelectedIndex = Me.ComboBoxTTSVoice.Items.Count - 1
             End If
 
         Next
 
-        Me.SixteenthTextBox.Text = Me._mainSettings.CallMessage
+        Me.TextBoxCallMessage.Text = Me._mainSettings.CallMessage
     End Sub
 
 End Class

@@ -26,44 +26,44 @@ Partial Public Class FormMain
         ' Bounds are stored only in the Normal state, so a minimized or maximized window does not
         ' replace the restored position and size.
         If Me.WindowState = FormWindowState.Normal Then
-            My.Settings.FormMainLocation = Me.Location
-            My.Settings.FormMainSize = Me.Size
+            SettingsHelper.Settings.FormMainLocation = Me.Location
+            SettingsHelper.Settings.FormMainSize = Me.Size
         End If
-        My.Settings.Save()
+        SettingsHelper.Settings.Save()
     End Sub
     Private Sub SaveMainSettings()
         SaveWindowState()
 
-        _mainSettings.CompanyName = ThirdTextBox.Text
-        _mainSettings.CompanyAddress = SecondTextBox.Text
-        _mainSettings.CompanyCity = FirstTextBox.Text
-        _mainSettings.CompanyCountry = FifthTextBox.Text
-        _mainSettings.CompanyPhone = FourthTextBox.Text
-        _mainSettings.CompanyTaxID = EleventhTextBox.Text
+        _mainSettings.CompanyName = TextBoxCompanyName.Text
+        _mainSettings.CompanyAddress = TextBoxCompanyAddress.Text
+        _mainSettings.CompanyCity = TextBoxCompanyCity.Text
+        _mainSettings.CompanyCountry = TextBoxCompanyCountry.Text
+        _mainSettings.CompanyPhone = TextBoxCompanyPhone.Text
+        _mainSettings.CompanyTaxID = TextBoxCompanyTaxID.Text
 
         ' The tax list is rebuilt from the rows on every save. A value that fails to parse is
         ' saved as 0, because TryParse sets 0 on failure.
         _mainSettings.Taxes.Clear()
-        For Each lv As ListViewItem In ItemListView.Items
+        For Each lv As ListViewItem In AdvancedListViewTaxes.Items
             Dim taxValue As Double
             Double.TryParse(lv.SubItems(1).Text, taxValue)
             _mainSettings.Taxes.Add(New MainSettings.Tax(lv.Text, taxValue))
         Next
 
-        _mainSettings.Language = FirstComboBox.SelectedItem
-        _mainSettings.LicenseKey = TwelfthTextBox.Text
+        _mainSettings.Language = ComboBoxLanguage.SelectedItem
+        _mainSettings.LicenseKey = TextBoxLicenseKey.Text
 
 
-        _mainSettings.HighlightSelectedTests = FirstCheckBox.Checked
-        _mainSettings.ReceiptsPrinter = SecondComboBox.Text
-        _mainSettings.ReportsPrinter = FourthComboBox.Text
-        _mainSettings.FormsPrinter = FifthComboBox.Text
-        _mainSettings.LabelsPrinter = ThirdComboBox.Text
-        _mainSettings.LabelsPrinterHorizontalOffset = FourteenthTextBox.Text
+        _mainSettings.HighlightSelectedTests = CheckBoxHighlightSelectedTests.Checked
+        _mainSettings.ReceiptsPrinter = ComboBoxReceiptsPrinter.Text
+        _mainSettings.ReportsPrinter = ComboBoxReportsPrinter.Text
+        _mainSettings.FormsPrinter = ComboBoxFormsPrinter.Text
+        _mainSettings.LabelsPrinter = ComboBoxLabelsPrinter.Text
+        _mainSettings.LabelsPrinterHorizontalOffset = TextBoxLabelsHorizontalOffset.Text
 
-        _mainSettings.TTSVoiceName = SixthComboBox.SelectedItem
-        _mainSettings.TTSVoiceRate = LevelTrackBar.Value
-        _mainSettings.CallMessage = SixteenthTextBox.Text
+        _mainSettings.TTSVoiceName = ComboBoxTTSVoice.SelectedItem
+        _mainSettings.TTSVoiceRate = TrackBarVoiceRate.Value
+        _mainSettings.CallMessage = TextBoxCallMessage.Text
         _mainSettings.CallerScreen = ComboBoxCallerScreen.SelectedIndex
         _mainSettings.CallerShowOpName = CheckBoxCallerShowOpName.Checked
         _mainSettings.CallerOpColTitle = TextBoxCallerOpColTitle.Text
@@ -84,31 +84,31 @@ Partial Public Class FormMain
             .Tag = StringDecoder.GetString(1956)
         End With
 
-        Dim X As ListViewItem = ItemListView.Items.Add(Item)
+        Dim X As ListViewItem = AdvancedListViewTaxes.Items.Add(Item)
         Item.Selected = True
         Item.EnsureVisible()
 
-        ItemListView.AutoResizeColumns(ColumnHeaderAutoResizeStyle.ColumnContent)
+        AdvancedListViewTaxes.AutoResizeColumns(ColumnHeaderAutoResizeStyle.ColumnContent)
     End Sub
 
-    Private Sub OnAddTaxClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddTaxButton.Click
+    Private Sub OnAddTaxClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonAddTax.Click
         AddTaxItem(StringDecoder.GetString(4330), 0.0)
     End Sub
 
-    Private Sub OnRemoveTaxClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FourthButton.Click
+    Private Sub OnRemoveTaxClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonDeleteTax.Click
         ' Relies on the remove button being enabled only while exactly one row is selected.
-        ItemListView.Items.Remove(ItemListView.SelectedItems(0))
+        AdvancedListViewTaxes.Items.Remove(AdvancedListViewTaxes.SelectedItems(0))
     End Sub
 
-    Private Sub OnTaxSelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ItemListView.SelectedIndexChanged
-        If ItemListView.SelectedItems.Count = 1 Then
-            FourthButton.Enabled = True
+    Private Sub OnTaxSelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles AdvancedListViewTaxes.SelectedIndexChanged
+        If AdvancedListViewTaxes.SelectedItems.Count = 1 Then
+            ButtonDeleteTax.Enabled = True
         Else
-            FourthButton.Enabled = False
+            ButtonDeleteTax.Enabled = False
         End If
     End Sub
 
-    Private Sub OnTaxSubItemChanged(ByVal sender As Object, ByVal e As LabEngine.AdvancedListView.SubItemChangedEventArts) Handles ItemListView.SubItemChanged
+    Private Sub OnTaxSubItemChanged(ByVal sender As Object, ByVal e As LabEngine.AdvancedListView.SubItemChangedEventArts) Handles AdvancedListViewTaxes.SubItemChanged
         If e.SubItem.Tag IsNot Nothing Then
             If e.SubItem.Tag.ToString = StringDecoder.GetString(1956) Then
                 Dim taxValue As Double
@@ -116,17 +116,17 @@ Partial Public Class FormMain
                 ' typed.
                 Double.TryParse(e.SubItem.Text, taxValue)
                 e.SubItem.Text = taxValue.ToString(StringDecoder.GetString(4325))
-                ItemListView.AutoResizeColumns(ColumnHeaderAutoResizeStyle.ColumnContent)
+                AdvancedListViewTaxes.AutoResizeColumns(ColumnHeaderAutoResizeStyle.ColumnContent)
             End If
         End If
     End Sub
 
-    Private Sub TestDatabaseConnection(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TestConnectionButton.Click
+    Private Sub TestDatabaseConnection(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonTestConnection.Click
 
         Dim sqlConnection As MySqlConnection = Nothing
 
         Try
-            sqlConnection = New MySqlConnection(String.Format(StringDecoder.GetString(4349), TenthTextBox.Text, NinthTextBox.Text, EighthTextBox.Text, SeventhTextBox.Text))
+            sqlConnection = New MySqlConnection(String.Format(StringDecoder.GetString(4349), TbHost.Text, TbUserName.Text, TbPassword.Text, TbDatabase.Text))
             sqlConnection.Open()
         Catch ex As Exception
             Dim x = MsgBox(StringDecoder.GetString(4452) & ex.Message, MsgBoxStyle.Exclamation)
@@ -154,19 +154,19 @@ Partial Public Class FormMain
         End If
     End Sub
 
-    Private Sub SpeakTestText(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SixthButton.Click
+    Private Sub SpeakTestText(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonTestVoice.Click
         Try
             ' Voice entries may carry extra text after a colon; only the part before the first
             ' colon is passed to SelectVoice. A missing selection or unknown voice throws and is
             ' reported in the catch below.
-            Dim tokens() As String = SixthComboBox.SelectedItem.ToString.Split(":")
+            Dim tokens() As String = ComboBoxTTSVoice.SelectedItem.ToString.Split(":")
             Dim selectedVoice As String = tokens(0)
 
             _speechSynthesizer.SelectVoice(selectedVoice)
             ' SpeechSynthesizer.Rate accepts -10 to 10, so the trackbar value is shifted down by
             ' 10: a value of 10 gives the default rate 0. The unshifted value is what gets saved.
-            _speechSynthesizer.Rate = LevelTrackBar.Value - 10
-            _speechSynthesizer.Speak(FifteenthTextBox.Text)
+            _speechSynthesizer.Rate = TrackBarVoiceRate.Value - 10
+            _speechSynthesizer.Speak(TextBoxTestVoicePrompt.Text)
         Catch ex As Exception
             Dim x = MsgBox(ex.Message, MsgBoxStyle.Information, StringDecoder.GetString(4560))
         End Try
@@ -174,7 +174,7 @@ Partial Public Class FormMain
 
     Private Sub InsertTextAtCursor(ByVal txt As String)
         Dim BK As Integer
-        With SixteenthTextBox
+        With TextBoxCallMessage
             BK = .SelectionStart
             ' Replaces the current selection, if any, with txt.
             .Text = .Text.Substring(0, .SelectionStart) & txt & .Text.Substring(.SelectionStart + .SelectionLength)
@@ -187,39 +187,51 @@ Partial Public Class FormMain
         End With
     End Sub
 
-    Private Sub OnConfigureReceiptMargins(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ReceiptsPrinterButton.Click
-        Me.ShowPrinterSettingsWindow(SecondComboBox.Text, _mainSettings.ReceiptsPrinterMargins, New Size(300, 10000))
+    Private Sub OnConfigureReceiptMargins(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonReceiptsPrinterMargins.Click
+        Me.ShowPrinterSettingsWindow(ComboBoxReceiptsPrinter.Text, _mainSettings.ReceiptsPrinterMargins, New Size(300, 10000))
     End Sub
 
-    Private Sub UpdateLicenseStatus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TwelfthTextBox.TextChanged
+    ''' <summary>
+    ''' Edits the printer's margins on a page of the given paper size (hundredths of an inch). The
+    ''' margins passed in are replaced only when the dialog is closed with OK.
+    ''' </summary>
+    Private Sub ShowPrinterSettingsWindow(ByVal printer As String, ByRef margins As Margins, ByVal paperSize As Size)
+        Using dialog As New PageSetupDialog With {.PageSettings = New PageSettings(New PrinterSettings With {.PrinterName = printer})}
+            dialog.PageSettings.PaperSize = New PaperSize(printer, paperSize.Width, paperSize.Height)
+            If margins IsNot Nothing Then dialog.PageSettings.Margins = margins
+            If dialog.ShowDialog(Me) = DialogResult.OK Then margins = dialog.PageSettings.Margins
+        End Using
+    End Sub
+
+    Private Sub UpdateLicenseStatus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxLicenseKey.TextChanged
         ' The key is applied as it is typed, so IsLicensed and the logo follow each keystroke.
-        _mainSettings.LicenseKey = TwelfthTextBox.Text
+        _mainSettings.LicenseKey = TextBoxLicenseKey.Text
         If _mainSettings.IsLicensed Then
-            Me.LogoPicture.Image = My.Resources.ValidLicensed
+            Me.PictureBoxIsLicensed.Image = Resources2.ValidLicensed
         Else
-            Me.LogoPicture.Image = My.Resources.InvalidLicense
+            Me.PictureBoxIsLicensed.Image = Resources2.InvalidLicense
         End If
     End Sub
 
-    Private Sub PlayCallMessage(ByVal sender As Object, ByVal e As System.EventArgs) Handles TestCallMessageButton.Click
+    Private Sub PlayCallMessage(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonTestMessage.Click
         Try
             Dim Titles() As String = {"Mr", "Mrs", "Dr", "Prof"}
             Dim Fnames() As String = {"Robert", "Johnatan", "Emma", "Olivia"}
             Dim RND As New Random
             ' Builds a sample call from a random title, first name and number. Random.Next(n)
             ' returns 0 to n-1, so the number is 0 to 999.
-            Dim Msg As New LabEngine.CallMessage(SixteenthTextBox.Text, Titles(RND.Next(Titles.Length)), Fnames(RND.Next(Fnames.Length)), RND.Next(1000).ToString)
+            Dim Msg As New LabEngine.CallMessage(TextBoxCallMessage.Text, Titles(RND.Next(Titles.Length)), Fnames(RND.Next(Fnames.Length)), RND.Next(1000).ToString)
 
             Dim tokens() As String
             Dim selectedVoice As String
 
-            tokens = SixthComboBox.SelectedItem.ToString.Split(":")
+            tokens = ComboBoxTTSVoice.SelectedItem.ToString.Split(":")
             selectedVoice = tokens(0)
 
             _speechSynthesizer.SelectVoice(selectedVoice)
             ' Uses the same shift as the sample speech, so both speak at the same rate for a given
             ' trackbar position.
-            _speechSynthesizer.Rate = LevelTrackBar.Value - 10
+            _speechSynthesizer.Rate = TrackBarVoiceRate.Value - 10
             ' The wait cursor stays on while Play runs.
             Me.Cursor = Cursors.WaitCursor
             Msg.Play(_speechSynthesizer, False)
@@ -229,7 +241,7 @@ Partial Public Class FormMain
         End Try
     End Sub
 
-    Private Sub OnBrowseFileClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BrowseFileButton.Click
+    Private Sub OnBrowseFileClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonAudioFile.Click
         Dim OpenFileDialog As New OpenFileDialog
         Try
             With OpenFileDialog
@@ -296,20 +308,20 @@ Partial Public Class FormMain
 
     Private Sub OnVoiceSelectionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' The test controls are enabled only while a voice is selected.
-        Dim valid As Boolean = (SixthComboBox.SelectedIndex > -1)
-        SixthButton.Enabled = valid
-        FifteenthTextBox.Enabled = valid
-        LevelTrackBar.Enabled = valid
-        Dim voiceName As String = SixthComboBox.SelectedItem.ToString
+        Dim valid As Boolean = (ComboBoxTTSVoice.SelectedIndex > -1)
+        ButtonTestVoice.Enabled = valid
+        TextBoxTestVoicePrompt.Enabled = valid
+        TrackBarVoiceRate.Enabled = valid
+        Dim voiceName As String = ComboBoxTTSVoice.SelectedItem.ToString
         Dim tokens() As String = voiceName.Split(":")
         Dim selectedVoice As String = tokens(0)
 
         If voiceName.Contains(StringDecoder.GetString(1227)) OrElse voiceName.Contains("English") Then
-            FifteenthTextBox.Text = StringDecoder.GetString(5214) & selectedVoice & StringDecoder.GetString(5301)
+            TextBoxTestVoicePrompt.Text = StringDecoder.GetString(5214) & selectedVoice & StringDecoder.GetString(5301)
         ElseIf voiceName.Contains(StringDecoder.GetString(1212)) OrElse voiceName.Contains("Português") Then
-            FifteenthTextBox.Text = StringDecoder.GetString(5319) & selectedVoice & StringDecoder.GetString(5366)
+            TextBoxTestVoicePrompt.Text = StringDecoder.GetString(5319) & selectedVoice & StringDecoder.GetString(5366)
         Else
-            FifteenthTextBox.Text = StringDecoder.GetString(5214) & selectedVoice & StringDecoder.GetString(5301)
+            TextBoxTestVoicePrompt.Text = StringDecoder.GetString(5214) & selectedVoice & StringDecoder.GetString(5301)
         End If
     End Sub
 
@@ -320,7 +332,7 @@ Partial Public Class FormMain
                                         If e.UpdateAvailable Then
                                             InitializeLinkLabel()
                                         Else
-                                            HelpLinkLabel.Text = StringDecoder.GetString(5850)
+                                            LinkLabelUpdate.Text = StringDecoder.GetString(5850)
                                         End If
                                     End Sub))
     End Sub
