@@ -51,10 +51,18 @@ Public Class ColorWheel
         AddHandler Me.SizeChanged, AddressOf ColorWheel_SizeChanged
     End Sub
 
-    Public ReadOnly Property Color() As System.Drawing.Color
+    Public Property Color() As System.Drawing.Color
         Get
             Return _ColorHLSRGB.Color
         End Get
+        Set(ByVal value As System.Drawing.Color)
+            _ColorHLSRGB = New ColorSpace.HLSRGB(value)
+            _Alpha = value.A
+            _Brightness = _ColorHLSRGB.HLS.Luminance
+            _CurrentLocation = New Point(LocationByHue(_ColorHLSRGB.Hue), LocationByBrightness(_ColorHLSRGB.HLS.Saturation))
+            UpdateSlidersFromRGB()
+            CalculateAreas()
+        End Set
     End Property
 
     Private Sub ColorWheel_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
@@ -429,6 +437,19 @@ Public Class ColorWheel
             g.FillRectangle(b, r)
         End Using
         g.DrawRectangle(Pens.Gray, r)
+
+    End Sub
+
+    ''' <summary>
+    ''' Runs after Resize has set _Area: the field fills it but for a KnobSize-wide side bar on
+    ''' the right and a KnobSize-high alpha bar below, each PointerSize away to leave room for
+    ''' its pointer.
+    ''' </summary>
+    Private Sub ColorWheel_SizeChanged(ByVal sender As Object, ByVal e As EventArgs)
+
+        _WheelRectangle = New Rectangle(_Area.X, _Area.Y, Max(_Area.Width - KnobSize - PointerSize, 1), Max(_Area.Height - KnobSize - PointerSize, 1))
+        _SaturationElementRectangle = New Rectangle(_WheelRectangle.Right + PointerSize, _Area.Y, KnobSize, _WheelRectangle.Height)
+        _BrightnessElementRectangle = New Rectangle(_Area.X, _WheelRectangle.Bottom + PointerSize, _WheelRectangle.Width, KnobSize)
 
     End Sub
 
