@@ -709,11 +709,11 @@ Partial Public Class FormDesigner
                     For Each item In ncliSelectedItems
                         Dim loRectangle As Rectangle
                         If TypeOf item Is Field Then
-                            loRectangle = CType(item, Field)(True)
+                            loRectangle = CType(item, Field).Bounds(True)
                         ElseIf TypeOf item Is FieldType Then
                             Dim f As FieldType = CType(item, FieldType)
                             If ncliSelectedItems.Contains(f.Parent) = False Then
-                                objGraphics.DrawRectangle(If(isFirst, mpobjPenLevel1, mpobjPenLevel2), f.Parent(True))
+                                objGraphics.DrawRectangle(If(isFirst, mpobjPenLevel1, mpobjPenLevel2), f.Parent.Bounds(True))
                             End If
                             loRectangle = f.Bounds
                         End If
@@ -1098,7 +1098,7 @@ Partial Public Class FormDesigner
             Next
             If ncliSelectedItems.Count > 0 Then Return
             oRectangle = New Rectangle(ptLocation, ncsizELinkMaxSize)
-            If oField(True).IntersectsWith(oRectangle) Then
+            If oField.Bounds(True).IntersectsWith(oRectangle) Then
                 ncliSelectedItems.Add(oField)
                 Return
             End If
