@@ -13,6 +13,23 @@ Public Class LabEngineTests
 
 
     <Fact>
+    Public Sub SettingsLoadBackWhatWasSavedAndNothingFromAMissingOrBrokenFile()
+        Dim path = IO.Path.GetTempFileName()
+        Dim settings As New MainSettings With {.CompanyName = "Lab", .ReceiptsPrinterMargins = New Printing.Margins(1, 2, 3, 4)}
+        settings.Taxes.Add(New MainSettings.Tax("VAT", 18))
+        settings.Save(path)
+        Dim loaded = MainSettings.Load(path)
+        Assert.Equal("Lab", loaded.CompanyName)
+        Assert.Equal(New Printing.Margins(1, 2, 3, 4), loaded.ReceiptsPrinterMargins)
+        Assert.Equal(18, loaded.Taxes.Single.Percentage)
+        Assert.False(loaded.IsLicensed)
+        IO.File.WriteAllText(path, "not settings")
+        Assert.Null(MainSettings.Load(path))
+        IO.File.Delete(path)
+        Assert.Null(MainSettings.Load(path))
+    End Sub
+
+    <Fact>
     Public Sub LogInAcceptsOnlyTheOperatorsPassword()
         ResetDatabase()
         Dim opId As Integer
