@@ -46,21 +46,21 @@ Partial Public Class FormDesigner
     Private mpptDrawLinkPoint2 As Point
     Private mpptTemp As Point
     Private mpptDrawLinkPoint1 As Point
-    Private mpobjPenLevel0 As Pen
-    Private mpobjBrushLevel0 As SolidBrush
-    Private mpobjPenLevel1 As Pen
-    Private mpobjPenLevel2 As Pen
-    Private mpobjPenLevel3 As Pen
-    Private mpobjPenLevel4 As Pen
+    Private mpobjPenLevel0 As New Pen(Color.SteelBlue)
+    Private mpobjBrushLevel0 As New SolidBrush(Color.FromArgb(40, Color.SteelBlue))
+    Private mpobjPenLevel1 As New Pen(Color.SlateGray, 2)
+    Private mpobjPenLevel2 As New Pen(Color.DarkGray)
+    Private mpobjPenLevel3 As New Pen(Color.Blue)
+    Private mpobjPenLevel4 As New Pen(Color.CornflowerBlue)
     Private mpobjProject As Project
     Private ncblnDoLink As Boolean
     Private ncblnDoUnlink As Boolean
-    Private ncliSelectedItems As List(Of BaseItem)
+    Private ncliSelectedItems As New List(Of BaseItem)
     ''' <summary>
     ''' Bounds of every item from the last paint, used for hit-testing.
     ''' </summary>
-    Private ncdicAllItems As Dictionary(Of BaseItem, Rectangle)
-    Private ncsizELinkMaxSize As Size
+    Private ncdicAllItems As New Dictionary(Of BaseItem, Rectangle)
+    Private ncsizELinkMaxSize As New Size(1, 1)
     ''' <summary>
     ''' Ruler band size from the last paint; it is empty when the ruler is hidden.
     ''' </summary>
@@ -75,12 +75,12 @@ Partial Public Class FormDesigner
     ''' </summary>
     Private Shared mdblZoom As Object = 0.01
     Private mpobjItemForLinking As BaseItem
-    Private mlistCopiedTypes As List(Of BaseItem)
+    Private mlistCopiedTypes As New List(Of BaseItem)
 
 #End Region
 
     Public mEnableUndoRedo As Boolean
-    Private mlistProjects As List(Of Project)
+    Private mlistProjects As New List(Of Project)
     ''' <summary>
     ''' Index of the current snapshot in mlistProjects, where index 0 is the oldest.
     ''' </summary>
@@ -152,7 +152,7 @@ Partial Public Class FormDesigner
 
 #Region " From Designer "
 
-    Private Sub _pictureBox_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub _pictureBox_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
         ' This is function running when "drop" event is fired
         Dim dropPoint As Point = New Point(e.X, e.Y)
         ' Drag coordinates are screen-based, so they are converted to client coordinates and then
@@ -199,7 +199,7 @@ Partial Public Class FormDesigner
         Invalidate()
     End Sub
 
-    Private Sub _pictureBox_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub _pictureBox_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragEnter
         e.Effect = DragDropEffects.None
         Dim sDataFormat As String
         For Each sDataFormat In e.Data.GetFormats()
@@ -212,7 +212,7 @@ Partial Public Class FormDesigner
             End If
         Next
     End Sub
-    Private Sub FormDesigner_Load(sender As Object, e As EventArgs)
+    Private Sub FormDesigner_Load(sender As Object, e As EventArgs) Handles Me.Load
         ' Set the WM_ERASEBKGND message flag to false
         SetStyle(ControlStyles.AllPaintingInWmPaint, True)
         SetStyle(ControlStyles.OptimizedDoubleBuffer, True)
@@ -343,6 +343,7 @@ Partial Public Class FormDesigner
                     If mpobjProject IsNot Nothing Then
                         AddProjectHandling()
                         mlistProjects.Add(CType(mpobjProject.Clone, Project))
+                        mblnRecordHistory = True
                     End If
                 End If
 
@@ -470,7 +471,7 @@ Partial Public Class FormDesigner
     ''' <param name="sender">The control that should be redrawn</param>
     ''' <param name="e">Parameters for drawing</param>
     ''' <remarks></remarks>
-    Private Sub _pictureBox_Paint(sender As Object, e As PaintEventArgs)
+    Private Sub _pictureBox_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
         ' PreRender and PostRender are raised even without a project; the other render events are
         ' raised only with one.
         RaiseEvent PreRender(sender, e)
@@ -831,7 +832,76 @@ Partial Public Class FormDesigner
         objGraphics.FillRectangle(Brushes.White, objRectangle)
     End Sub
 
-    Private Sub FormDesigner_MouseDown(sender As Object, e As MouseEventArgs)
+    ''' <summary>
+    ''' Picks what the press lands on: a handle of the selection, else the topmost item (run mode
+    ''' too), which the release handler below then acts on.
+    ''' </summary>
+    Private Sub FormDesigner_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
+        Dim pt As Point = ConvertPointToMatrixScale(e.Location)
+        mpptTemp = pt
+        mpptDrawLinkPoint2 = pt
+        If myMode = Modes.Design Then
+            UpdateCurrentMovingEdge(pt)
+            If mptCurrentMovingEdge = ResizeHandle.None2 Then
+                Draw(pt)
+                If ncliSelectedItems.Count > 0 Then mptCurrentMovingEdge = ResizeHandle.Move
+            End If
+        ElseIf myMode = Modes.Run Then
+            Draw(pt)
+        End If
+        Focus()
+    End Sub
+
+    ''' <summary>
+    ''' A left drag in design mode moves the selection (Move), resizes it by the grabbed handle,
+    ''' or, from empty space, draws the selection band; otherwise the cursor follows the handles.
+    ''' </summary>
+    Private Sub FormDesigner_MouseMove(sender As Object, e As MouseEventArgs) Handles Me.MouseMove
+        Dim pt As Point = ConvertPointToMatrixScale(e.Location)
+        mpptDrawLinkPoint1 = pt
+        If ncblnDoLink Then Invalidate()
+        If myMode <> Modes.Design Then Return
+        If e.Button <> Windows.Forms.MouseButtons.Left Then
+            UpdateCurrentMovingEdge(pt)
+            Return
+        End If
+        If Not mpblnDoMovingEdges AndAlso pt = mpptDrawLinkPoint2 Then Return
+        mpblnDoMovingEdges = True
+        If mptCurrentMovingEdge = ResizeHandle.None2 Then
+            Dim s As Point = mpptDrawLinkPoint2
+            ngSelectionStartPoint = Rectangle.FromLTRB(Math.Min(s.X, pt.X), Math.Min(s.Y, pt.Y), Math.Max(s.X, pt.X), Math.Max(s.Y, pt.Y))
+        ElseIf ncliSelectedItems.Count > 0 AndAlso mptCurrentMovingEdge <> ResizeHandle.Pivot Then
+            ' Handles 1 to 9 read as a 3x3 grid: column 0/2 moves the left/right edge, row 0/2 the
+            ' top/bottom edge, and the centre (Move) shifts the whole selection.
+            Dim col As Integer = (mptCurrentMovingEdge - 1) Mod 3, row As Integer = (mptCurrentMovingEdge - 1) \ 3
+            Dim cur As Rectangle = ncliSelectedItems.Select(Function(o) o.Bounds).Aggregate(AddressOf Rectangle.Union)
+            Dim dx As Integer = pt.X - mpptTemp.X, dy As Integer = pt.Y - mpptTemp.Y
+            If mpobjProject.Settings.SnapToGrid Then
+                ' The dragged edge lands on the grid, rounded as a dropped field's location is.
+                Dim ex As Integer = If(col = 2, cur.Right, cur.Left) + dx, ey As Integer = If(row = 2, cur.Bottom, cur.Top) + dy
+                dx = ex - ex Mod mpobjProject.Settings.GridSize.Width - If(col = 2, cur.Right, cur.Left)
+                dy = ey - ey Mod mpobjProject.Settings.GridSize.Height - If(row = 2, cur.Bottom, cur.Top)
+            End If
+            mpptTemp.Offset(dx, dy)
+            For Each oItem In ncliSelectedItems
+                ' A part whose field is selected too moves with its field.
+                If TypeOf oItem Is FieldType AndAlso ncliSelectedItems.Contains(CType(oItem, FieldType).Parent) Then Continue For
+                Dim r As Rectangle = oItem.Bounds
+                If mptCurrentMovingEdge = ResizeHandle.Move Then
+                    r.Offset(dx, dy)
+                Else
+                    If col = 0 Then r.X += dx : r.Width -= dx
+                    If col = 2 Then r.Width += dx
+                    If row = 0 Then r.Y += dy : r.Height -= dy
+                    If row = 2 Then r.Height += dy
+                End If
+                If TypeOf oItem Is Field Then CType(oItem, Field).Bounds(True) = r Else oItem.Bounds = r
+            Next
+        End If
+        Invalidate()
+    End Sub
+
+    Private Sub FormDesigner_MouseUp(sender As Object, e As MouseEventArgs) Handles Me.MouseUp
         If myMode = Modes.Design Then 'designer mode
             If mpblnDoMovingEdges Then
                 ' The flag is cleared before AddStatusToList, because that method records nothing
@@ -1202,7 +1272,7 @@ Partial Public Class FormDesigner
         Return points(0)
     End Function
 
-    Private Sub FormDesigner_SwitchModeKeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub FormDesigner_SwitchModeKeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         If myMode <> Modes.ViewOnly Then
             ' F5 toggles between design and run; view-only mode never switches here.
             If e.KeyCode = Keys.F5 Then
@@ -1737,7 +1807,7 @@ Partial Public Class FormDesigner
 
     End Function
 
-    Private Sub FormDesigner_PreviewKeyDown(sender As Object, e As PreviewKeyDownEventArgs)
+    Private Sub FormDesigner_PreviewKeyDown(sender As Object, e As PreviewKeyDownEventArgs) Handles Me.PreviewKeyDown
         If myMode <> Modes.Run Then Exit Sub
         If ncliSelectedItems.Count = 0 Then Exit Sub
 
@@ -1770,7 +1840,7 @@ Partial Public Class FormDesigner
 #End Region
 
 #Region " Scrollbar "
-    Private Sub FormDesigner_MouseWheel(sender As Object, e As MouseEventArgs)
+    Private Sub FormDesigner_MouseWheel(sender As Object, e As MouseEventArgs) Handles Me.MouseWheel
         ' A standard wheel notch of 120 gives 24. With Ctrl held that changes the zoom by 0.024;
         ' otherwise it scrolls 24 units.
         Dim delta As Double = e.Delta / 5
