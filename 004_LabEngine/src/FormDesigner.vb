@@ -1830,6 +1830,8 @@ Partial Public Class FormDesigner
                 OpenEditor(CType(ncliSelectedItems(0), FieldType))
 
         End Select
+        ' The arrows stay with the designer instead of moving the focus to another control.
+        If e.KeyCode >= Keys.Left AndAlso e.KeyCode <= Keys.Down Then e.IsInputKey = True
 
         If selectedItem IsNot Nothing Then
             SelectItem(selectedItem)
