@@ -558,6 +558,9 @@ Public Class AdvancedListView
         DropDown
         EditBox
         DoubleClick
+        Text = TextBox
+        EnableTextBox = TextBox
+        StringEdit = TextBox
     End Enum
 
 #End Region

@@ -140,6 +140,8 @@ Partial Public Class FormDesigner
         Design = 0
         Run = 1
         ViewOnly = 2
+        Selection = ViewOnly
+        Runtime = Run
     End Enum
 
     Public Enum SearchDirection

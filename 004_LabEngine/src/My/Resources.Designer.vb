@@ -651,4 +651,12 @@ Namespace My.Resources
             End Get
         End Property
     End Module
+    ' The strings of several parts; LabAdmin names a new privilege textNew.
+    Public Class MultiLanguage
+        Public Shared ReadOnly Property textNew() As String
+            Get
+                Return ResourceManager.GetString("textNew")
+            End Get
+        End Property
+    End Class
 End Namespace

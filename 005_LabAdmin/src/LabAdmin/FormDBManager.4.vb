@@ -5,7 +5,7 @@ Imports System.Threading
 
 Namespace LabAdmin
 Partial Public Class FormDBManager
-    Inherits Form
+    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Fills in missing defaults on startup. Each step checks for existing rows first (empty table

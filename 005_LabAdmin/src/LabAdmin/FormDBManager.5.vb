@@ -280,7 +280,7 @@ Partial Public Class FormDBManager
 	End Sub
 
 
-	Private Sub AddLabelType(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnLabelAdd.Click
+	Private Sub AddLabelType(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddMenuItem.Click
 		Dim value As String
 
 		value = InputBox(EncodedStrings.ReadString(6163), EncodedStrings.ReadString(6202), "")
@@ -311,7 +311,7 @@ Partial Public Class FormDBManager
 
 	End Sub
 
-	Private Sub RenameLabelType(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnLabelRename.Click
+	Private Sub RenameLabelType(ByVal sender As Object, ByVal e As System.EventArgs) Handles EditMenuItem.Click
 		Dim actualItem As label_types = Nothing
 
 		Select Case MainTabControl.SelectedTab.Name
@@ -344,7 +344,7 @@ Partial Public Class FormDBManager
 		End If
 	End Sub
 
-	Private Sub OnPlaceholderEvent(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnLabelDelete.Click
+	Private Sub OnPlaceholderEvent(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeleteMenuItem.Click
 	End Sub
 
 	Private Sub ShowLogin()
@@ -375,7 +375,7 @@ Partial Public Class FormDBManager
 		End Using
 	End Sub
 
-	Private Sub ResetTestFormData(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnResetTestForms.Click
+	Private Sub ResetTestFormData(ByVal sender As Object, ByVal e As System.EventArgs) Handles UpdateClientsTestsFormsMenuItem.Click
 		If MsgBox(EncodedStrings.ReadString(6293), MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then
 			' Only forms with state False are reset, and ToList loads them before their data rows
 			' are queried.

@@ -149,7 +149,7 @@ Partial Public Class FormDBManager
         Return p
     End Function
 
-    Private Sub AddForm(sender As System.Object, e As System.EventArgs) Handles addFormButton.Click
+    Private Sub AddForm(sender As System.Object, e As System.EventArgs) Handles TwelfthActionButton.Click
         ' Cleared so that no edits are saved to the previously selected form while the list is
         ' rebuilt.
         _checkedItem = Nothing
@@ -326,7 +326,7 @@ Partial Public Class FormDBManager
         SyncCategoryChecks()
     End Sub
 
-    Private Sub AddCategory(sender As Object, e As System.EventArgs) Handles addCategoryButton.Click
+    Private Sub AddCategory(sender As Object, e As System.EventArgs) Handles FourteenthActionButton.Click
         Dim c As New LabEngine.forms_categories
         c.name = My.Resources.Form__varForm
         Dim nc = TextHelpers.CurrentLabData.Data.forms_categories.Add(c)

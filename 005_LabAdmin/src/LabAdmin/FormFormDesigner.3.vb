@@ -212,7 +212,7 @@ Partial Public Class FormFormDesigner
 
         AddHandler MenuItem18.Click, AddressOf AlignSelectedMode0Clicked
         AddHandler MenuItem19.Click, AddressOf AlignSelectedMode1Clicked
-        AddHandler MenuItem23.Click, AddressOf AlignSelectedMode2Clicked
+        AddHandler MenuItem20.Click, AddressOf AlignSelectedMode2Clicked
         AddHandler MenuItem21.Click, AddressOf AlignSelectedMode3Clicked
         AddHandler MenuItem22.Click, AddressOf AlignSelectedMode4Clicked
         AddHandler MenuItem23.Click, AddressOf AlignSelectedMode5Clicked
@@ -278,7 +278,7 @@ Partial Public Class FormFormDesigner
             Designer.SelectItem(CType(e.Node.Tag, BaseItem))
         End If
     End Sub
-    Private Sub OnPrintPreviewClicked(sender As System.Object, e As System.EventArgs) Handles PrintPreviewMenuItem.Click
+    Private Sub OnPrintPreviewClicked(sender As System.Object, e As System.EventArgs) Handles MenuItem14.Click
         Try
             Using dlg As New CoolPrintPreviewDialog()
                 dlg.ShowInTaskbar = False
@@ -291,7 +291,7 @@ Partial Public Class FormFormDesigner
         End Try
         Designer.Invalidate()
     End Sub
-    Private Sub OnPageSetupClicked(sender As System.Object, e As System.EventArgs) Handles PageSetupMenuItem.Click
+    Private Sub OnPageSetupClicked(sender As System.Object, e As System.EventArgs) Handles MenuItem15.Click
         Try
             Using dlg As New PageSetupDialog()
                 dlg.Document = _projectPrinter
@@ -310,7 +310,7 @@ Partial Public Class FormFormDesigner
             MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
-    Private Sub OnPrintClicked(sender As System.Object, e As System.EventArgs) Handles PrintMenuItem.Click
+    Private Sub OnPrintClicked(sender As System.Object, e As System.EventArgs) Handles CloseProjectMenu.Click
         Try
             _projectPrinter.Print()
         Catch ex As Exception

@@ -5,10 +5,8 @@ Imports Actions
 
 Namespace LabAdmin
 Partial Public Class FormFormDesigner
-    Inherits Form
+    Inherits System.Windows.Forms.Form
 
-    Public Property IsTemplate As Boolean
-    Public Property Project As Project
 
     ''' <summary>
     ''' Shades the page margins on top of the rendered form, using page coordinates that start at
@@ -51,7 +49,7 @@ Partial Public Class FormFormDesigner
 
     End Sub
 
-    Private Sub ShowSearchReplace(sender As Object, e As EventArgs) Handles ButtonInsertTemplate.Click
+    Private Sub ShowSearchReplace(sender As Object, e As EventArgs) Handles ImportMenu.Click
 
         ' The window is created once and reused, so its handlers are attached only here and are
         ' not added again on later opens.
@@ -71,7 +69,7 @@ Partial Public Class FormFormDesigner
 
     End Sub
 
-    Private Sub ImportTemplateFields(sender As Object, e As EventArgs) Handles ButtonAddSysTemplate.Click
+    Private Sub ImportTemplateFields(sender As Object, e As EventArgs) Handles ProjectPropertiesMenu.Click
 
         ' The template project is rebuilt from the current lab data on each click.
         Dim sysProject As Project = Project.GetTemplateProject(TextHelpers.CurrentLabData)
@@ -240,7 +238,7 @@ Partial Public Class FormFormDesigner
     End Sub
 
     Private Sub RunEditOperation0()
-        Designer.EditSelected(LabEngine.FormDesigner.EditOperation.Cut)
+        Designer.EditSelected(LabEngine.FormDesigner.EditOperation.Undo)
     End Sub
 
     Private Sub HandleEditOperation1Click(sender As Object, e As EventArgs)
@@ -248,7 +246,7 @@ Partial Public Class FormFormDesigner
     End Sub
 
     Private Sub RunEditOperation1()
-        Designer.EditSelected(LabEngine.FormDesigner.EditOperation.Copy)
+        Designer.EditSelected(LabEngine.FormDesigner.EditOperation.Redo)
     End Sub
 
     Private Sub HandleEditOperation2Click(sender As Object, e As EventArgs)
@@ -256,7 +254,7 @@ Partial Public Class FormFormDesigner
     End Sub
 
     Private Sub RunEditOperation2()
-        Designer.EditSelected(LabEngine.FormDesigner.EditOperation.Paste)
+        Designer.EditSelected(LabEngine.FormDesigner.EditOperation.Cut)
     End Sub
 
     Private Sub HandleEditOperation3Click(sender As Object, e As EventArgs)
@@ -264,7 +262,7 @@ Partial Public Class FormFormDesigner
     End Sub
 
     Private Sub RunEditOperation3()
-        Designer.EditSelected(LabEngine.FormDesigner.EditOperation.Delete)
+        Designer.EditSelected(LabEngine.FormDesigner.EditOperation.Copy)
     End Sub
 
     Private Sub HandleEditOperation4Click(sender As Object, e As EventArgs)
@@ -272,7 +270,7 @@ Partial Public Class FormFormDesigner
     End Sub
 
     Private Sub RunEditOperation4()
-        Designer.EditSelected(LabEngine.FormDesigner.EditOperation.SelectAll)
+        Designer.EditSelected(LabEngine.FormDesigner.EditOperation.Paste)
     End Sub
 
     Private Sub HandleEditOperation5Click(sender As Object, e As EventArgs)
@@ -280,7 +278,7 @@ Partial Public Class FormFormDesigner
     End Sub
 
     Private Sub RunEditOperation5()
-        Designer.EditSelected(LabEngine.FormDesigner.EditOperation.Duplicate)
+        Designer.EditSelected(LabEngine.FormDesigner.EditOperation.Delete)
     End Sub
 
     Private Sub HandleLinkClick(sender As Object, e As EventArgs)

@@ -44,7 +44,7 @@ Partial Public Class FormFormDesigner
                     selField = DirectCast(FieldNode.Tag, Field)
                     If Designer.Project.Fields.Contains(selField) Then
                         For Each TypeNode As Object In FieldNode.Nodes
-                            selType = CType(TypeNode.Type, FieldTypes.FieldType)
+                            selType = CType(TypeNode.Tag, FieldTypes.FieldType)
                             If Not selField.Types.Contains(selType) Then
                                 ' Field's type was deleted
                                 FileTree.Nodes.Remove(TypeNode)

@@ -198,9 +198,9 @@ Partial Public Class FormFormDesigner
         ' Each icon's key is the field type's name. Tree nodes can then pick their icon by type
         ' name instead of by position.
         For Each ftyp As LabEngine.IFieldType In LabEngine.Project.GetAvailableFieldTypes(Nothing, True)
-            ' The resource name is "Text" followed by the type name. A field type with no matching
-            ' resource gets no real picture.
-            Me.IconList.Images.Add(ftyp.Type.ToString, Actions.Resources2.ResourceManager.GetObject("Text" + ftyp.Type.ToString))
+            ' The resource name is "FieldType_" followed by the type name. A field type with no
+            ' matching resource gets no real picture.
+            Me.IconList.Images.Add(ftyp.Type.ToString, Actions.Resources2.ResourceManager.GetObject("FieldType_" + ftyp.Type.ToString))
         Next
         ' The image list is attached only after it is filled, so the tree never binds to a partial
         ' icon set.

@@ -12,8 +12,8 @@ Partial Public Class MinDistanceBetweenRectsSides
     ''' <param name="r2">The second rectangle.</param>
     ''' <returns>Minimum distance points.</returns>
     Public Shared Function GetMinDistancePoints(ByVal r1 As Rectangle, ByVal r2 As Rectangle) As Point()
-        Dim p1() = GetRectPoints(r1)
-        Dim p2() = GetRectPoints(r2)
+        Dim p1() = LabEngine.MinDistanceBetweenRectsSides.GetRectPoints(r1)
+        Dim p2() = LabEngine.MinDistanceBetweenRectsSides.GetRectPoints(r2)
 
         Dim num As Double
         Dim min_num As Double = Double.MaxValue

@@ -1,0 +1,189 @@
+Imports LabEngine
+
+Namespace LabAdmin
+Partial Public Class FormFormDesigner
+    Inherits System.Windows.Forms.Form
+
+    ' The handlers OnDesignerLoad wires to the menus and tool strips, each named by its item.
+    Private Sub RefreshDesignerState()
+        UpdateFields()
+    End Sub
+
+    Private Sub SearchReplace1_ItemsFound(sender As Object, e As SearchReplace.ItemsFoundEventArgs)
+        Designer.SetSelectedItems(e.Items)
+    End Sub
+
+    Private Sub SearchReplace1_FormClosed(sender As Object, e As FormClosedEventArgs)
+        _searchReplace = Nothing
+    End Sub
+
+    Private Sub SelectFieldsReplace()
+        Designer.SelectItems(FormDesigner.ItemsSelectionMode.All, GetType(Field))
+    End Sub
+
+    Private Sub SelectFieldsRemoveClicked(sender As Object, e As EventArgs)
+        Designer.SelectItems(FormDesigner.ItemsSelectionMode.None, GetType(Field))
+    End Sub
+
+    Private Sub SelectFieldsAppendClicked(sender As Object, e As EventArgs)
+        Designer.SelectItems(FormDesigner.ItemsSelectionMode.Invert, GetType(Field))
+    End Sub
+
+    Private Sub SelectFieldTypesReplaceClicked(sender As Object, e As EventArgs)
+        Designer.SelectItems(FormDesigner.ItemsSelectionMode.All, GetType(FieldTypes.FieldType))
+    End Sub
+
+    Private Sub SelectFieldTypesRemoveClicked(sender As Object, e As EventArgs)
+        Designer.SelectItems(FormDesigner.ItemsSelectionMode.None, GetType(FieldTypes.FieldType))
+    End Sub
+
+    Private Sub SelectFieldTypesAppendClicked(sender As Object, e As EventArgs)
+        Designer.SelectItems(FormDesigner.ItemsSelectionMode.Invert, GetType(FieldTypes.FieldType))
+    End Sub
+
+    Private Sub AddFieldTypeClicked(sender As Object, e As EventArgs)
+        Designer.SelectItems(FormDesigner.ItemsSelectionMode.ByFieldType, CType(sender, ToolStripItem).Tag.GetType)
+    End Sub
+
+    Private Sub AlignSelectedMode0Clicked(sender As Object, e As EventArgs)
+        Designer.AlignSelected(FormDesigner.ItemsFormatMode.Lefts)
+    End Sub
+
+    Private Sub AlignSelectedMode1Clicked(sender As Object, e As EventArgs)
+        Designer.AlignSelected(FormDesigner.ItemsFormatMode.Centers)
+    End Sub
+
+    Private Sub AlignSelectedMode2Clicked(sender As Object, e As EventArgs)
+        Designer.AlignSelected(FormDesigner.ItemsFormatMode.Rights)
+    End Sub
+
+    Private Sub AlignSelectedMode3Clicked(sender As Object, e As EventArgs)
+        Designer.AlignSelected(FormDesigner.ItemsFormatMode.Tops)
+    End Sub
+
+    Private Sub AlignSelectedMode4Clicked(sender As Object, e As EventArgs)
+        Designer.AlignSelected(FormDesigner.ItemsFormatMode.Middles)
+    End Sub
+
+    Private Sub AlignSelectedMode5Clicked(sender As Object, e As EventArgs)
+        Designer.AlignSelected(FormDesigner.ItemsFormatMode.Bottoms)
+    End Sub
+
+    Private Sub AlignSelectedMode6Clicked(sender As Object, e As EventArgs)
+        Designer.AlignSelected(FormDesigner.ItemsFormatMode.SameWidth)
+    End Sub
+
+    Private Sub AlignSelectedMode7Clicked(sender As Object, e As EventArgs)
+        Designer.AlignSelected(FormDesigner.ItemsFormatMode.SameHeight)
+    End Sub
+
+    Private Sub AlignSelectedMode8Clicked(sender As Object, e As EventArgs)
+        Designer.AlignSelected(FormDesigner.ItemsFormatMode.SameWidthAndHeight)
+    End Sub
+
+    Private Sub AlignSelectedMode9Clicked(sender As Object, e As EventArgs)
+        Designer.AlignSelected(FormDesigner.ItemsFormatMode.HorizontalMakeEqual)
+    End Sub
+
+    Private Sub AlignSelectedMode10Clicked(sender As Object, e As EventArgs)
+        Designer.AlignSelected(FormDesigner.ItemsFormatMode.HorizontalIncrease)
+    End Sub
+
+    Private Sub AlignSelectedMode11Clicked(sender As Object, e As EventArgs)
+        Designer.AlignSelected(FormDesigner.ItemsFormatMode.HorizontalDecrease)
+    End Sub
+
+    Private Sub AlignSelectedMode12Clicked(sender As Object, e As EventArgs)
+        Designer.AlignSelected(FormDesigner.ItemsFormatMode.HorizontalRemove)
+    End Sub
+
+    Private Sub AlignSelectedMode13Clicked(sender As Object, e As EventArgs)
+        Designer.AlignSelected(FormDesigner.ItemsFormatMode.VerticalMakeEqual)
+    End Sub
+
+    Private Sub AlignSelectedMode14Clicked(sender As Object, e As EventArgs)
+        Designer.AlignSelected(FormDesigner.ItemsFormatMode.VerticalIncrease)
+    End Sub
+
+    Private Sub AlignSelectedMode15Clicked(sender As Object, e As EventArgs)
+        Designer.AlignSelected(FormDesigner.ItemsFormatMode.VerticalDecrease)
+    End Sub
+
+    Private Sub AlignSelectedMode16Clicked(sender As Object, e As EventArgs)
+        Designer.AlignSelected(FormDesigner.ItemsFormatMode.VerticalRemove)
+    End Sub
+
+    Private Sub AlignSelectedMode17Clicked(sender As Object, e As EventArgs)
+        Designer.AlignSelected(FormDesigner.ItemsFormatMode.AutoValuePadding)
+    End Sub
+
+    Private Sub ShowNagClicked(sender As Object, e As EventArgs)
+        Call New FormNag With {.CloseOnClick = True}.ShowDialog(Me)
+    End Sub
+
+    Private Sub RunFirstCommandClicked(sender As Object, e As EventArgs)
+        NewProject()
+    End Sub
+
+    Private Sub RunSecondCommandClicked(sender As Object, e As EventArgs)
+        OpenProject()
+    End Sub
+
+    Private Sub ApplyFlagOffClicked(sender As Object, e As EventArgs)
+        SaveProject(False)
+    End Sub
+
+    Private Sub ApplyFlagOnClicked(sender As Object, e As EventArgs)
+        SaveProjectAs(True)
+    End Sub
+
+    Private Sub SetModeOneClicked(sender As Object, e As EventArgs)
+        Designer.Mode = FormDesigner.Modes.Run
+    End Sub
+
+    Private Sub EditSelectedOperation0Clicked(sender As Object, e As EventArgs)
+        Designer.EditSelected(FormDesigner.EditOperation.Undo)
+    End Sub
+
+    Private Sub EditSelectedOperation1Clicked(sender As Object, e As EventArgs)
+        Designer.EditSelected(FormDesigner.EditOperation.Redo)
+    End Sub
+
+    Private Sub EditSelectedOperation2Clicked(sender As Object, e As EventArgs)
+        Designer.EditSelected(FormDesigner.EditOperation.Cut)
+    End Sub
+
+    Private Sub EditSelectedOperation3Clicked(sender As Object, e As EventArgs)
+        Designer.EditSelected(FormDesigner.EditOperation.Copy)
+    End Sub
+
+    Private Sub EditSelectedOperation4Clicked(sender As Object, e As EventArgs)
+        Designer.EditSelected(FormDesigner.EditOperation.Paste)
+    End Sub
+
+    Private Sub AlignSelectedAltMode0Clicked(sender As Object, e As EventArgs)
+        Designer.AlignSelected(FormDesigner.ItemsFormatMode.Lefts)
+    End Sub
+
+    Private Sub AlignSelectedAltMode1Clicked(sender As Object, e As EventArgs)
+        Designer.AlignSelected(FormDesigner.ItemsFormatMode.Centers)
+    End Sub
+
+    Private Sub AlignSelectedAltMode2Clicked(sender As Object, e As EventArgs)
+        Designer.AlignSelected(FormDesigner.ItemsFormatMode.Rights)
+    End Sub
+
+    Private Sub Button04Clicked(sender As Object, e As EventArgs)
+        Designer.AlignSelected(FormDesigner.ItemsFormatMode.Tops)
+    End Sub
+
+    Private Sub Button05Clicked(sender As Object, e As EventArgs)
+        Designer.AlignSelected(FormDesigner.ItemsFormatMode.Middles)
+    End Sub
+
+    Private Sub Button06Clicked(sender As Object, e As EventArgs)
+        Designer.AlignSelected(FormDesigner.ItemsFormatMode.Bottoms)
+    End Sub
+
+End Class
+End Namespace
