@@ -34,8 +34,8 @@ Partial Public Class FormDBManager
         ' if no fields exist yet, add a default one
         If TextHelpers.CurrentLabData.Data.clients_labels.Count = 0 Then
             Dim newLabel As New clients_labels
-            newLabel.labelId = TextHelpers.CurrentLabData.Data.labels.First.id
-            newLabel.clientId = newClient.id
+            newLabel.label = TextHelpers.CurrentLabData.Data.labels.First
+            newLabel.client = newClient
             newLabel.value = EncodedStrings.ReadString(604) & newLabel.label.name & EncodedStrings.ReadString(615)
 
             Dim addedLabel = TextHelpers.CurrentLabData.Data.clients_labels.Add(newLabel)

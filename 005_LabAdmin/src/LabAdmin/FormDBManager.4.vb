@@ -200,6 +200,7 @@ Partial Public Class FormDBManager
                         aLabel.name = LabelName
                         aLabel.typeId = aLabelTypeID
                         LabEntities.labels.Add(aLabel)
+                        LabEntities.SaveChanges()
 
                     End If
 
@@ -242,6 +243,7 @@ Partial Public Class FormDBManager
                         aLabel.name = LabelName
                         aLabel.typeId = aLabelTypeID
                         LabEntities.labels.Add(aLabel)
+                        LabEntities.SaveChanges()
 
                     End If
 
@@ -276,6 +278,7 @@ Partial Public Class FormDBManager
         _workerThread = New Thread(AddressOf Me.RunWatermarkFade)
         ' A background thread does not keep the process alive after the form closes.
         _workerThread.IsBackground = True
+        _workerThread.Start()
 
         ' The timer fires once after 100 ms. Timeout.Infinite as the period stops it from
         ' repeating.

@@ -66,6 +66,8 @@ Partial Class FormDBManager
             Return
         End If
         _checkedItem.Checked = e.Item.Checked
+        CType(e.Item.Tag, LabEngine.form).active = e.Item.Checked
+        Actions.TextHelpers.CurrentLabData.Data.SaveChanges()
     End Sub
 
     Private Sub HandleReloadClick2(sender As Object, e As EventArgs)
