@@ -1,0 +1,56 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports LabEngine
+Imports Xunit
+
+' In-process: the designer window of a stored form, shown and pumped so its Load wires the menus.
+Public Class LabAdminDesignerTests
+
+    Private Shared Function Member(Of T)(target As Object, name As String) As T
+        Return CType(target.GetType.GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target), T)
+    End Function
+
+    Private Shared Sub Pump(seconds As Double)
+        Dim until = Now.AddSeconds(seconds)
+        While Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+    End Sub
+
+    <Fact>
+    Public Sub AlignRightsAndSaveMenusActOnTheStoredForm()
+        ResetDatabase()
+        Using db As New LabData
+            GetType(LabAdmin.FormFormDesigner).Assembly.GetType("Actions.TextHelpers").GetField("CurrentLabData").SetValue(Nothing, db)
+            Dim stored As New LabEngine.form With {.name = "Blood", .guid = Guid.NewGuid.ToString, .data = New Project(db, True).ToByteArray(True)}
+            Using f As New LabAdmin.FormFormDesigner
+                f.Show()
+                f.Form = stored
+                Dim saved As Integer = 0
+                AddHandler f.FormSaved, Sub() saved += 1
+                Pump(1.5)
+                Dim designer = Member(Of FormDesigner)(f, "_Designer")
+                Dim types As New List(Of BaseItem)
+                For Each x In {20, 60}
+                    Dim fld As New Field(designer.Project)
+                    Dim t As New FieldTypes.Text(designer.Project) With {.Location = New Drawing.Point(x, x), .Size = New Drawing.Size(100 + x, 20)}
+                    fld.Types.Add(t)
+                    designer.Project.Fields.Add(fld)
+                    types.Add(t)
+                Next
+                designer.SetSelectedItems(types)
+                ' Format > Align > Rights, once never wired.
+                Member(Of ToolStripMenuItem)(f, "_MenuItem20").PerformClick()
+                Assert.Equal(types(0).Location.X + types(0).Size.Width, types(1).Location.X + types(1).Size.Width)
+                ' File > Save writes the layout into the stored form.
+                Member(Of ToolStripMenuItem)(f, "_MenuItem04").PerformClick()
+                Assert.Equal(1, saved)
+                Assert.Equal(2, Project.FromByteArray(db, stored.data, True, True).Fields.Count)
+                Pump(0.5)
+                f.Close()
+            End Using
+        End Using
+    End Sub
+
+End Class
