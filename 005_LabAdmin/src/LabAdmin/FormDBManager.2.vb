@@ -23,7 +23,7 @@ Partial Public Class FormDBManager
         If adjustColumns Then AdjustListColumns(ClientList)
     End Sub
 
-    Private Sub AddClient(ByVal sender As Object, ByVal e As EventArgs) Handles AddClientButton.Click
+    Private Sub AddClient(ByVal sender As Object, ByVal e As EventArgs) Handles TenthActionButton.Click
         _selectedClientItem = Nothing
 
         ' create new client
@@ -34,8 +34,8 @@ Partial Public Class FormDBManager
         ' if no fields exist yet, add a default one
         If TextHelpers.CurrentLabData.Data.clients_labels.Count = 0 Then
             Dim newLabel As New clients_labels
-            newLabel.labelId = TextHelpers.CurrentLabData.Data.labels.First.id
-            newLabel.clientId = newClient.id
+            newLabel.label = TextHelpers.CurrentLabData.Data.labels.First
+            newLabel.client = newClient
             newLabel.value = EncodedStrings.ReadString(604) & newLabel.label.name & EncodedStrings.ReadString(615)
 
             Dim addedLabel = TextHelpers.CurrentLabData.Data.clients_labels.Add(newLabel)
@@ -59,7 +59,7 @@ Partial Public Class FormDBManager
         LoadClients(newClient.id)
     End Sub
 
-    Private Sub DeleteClient(ByVal sender As Object, ByVal e As EventArgs) Handles DeleteClientButton.Click
+    Private Sub DeleteClient(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonClientCopy.Click
         ' remove client item
         If MsgBox(EncodedStrings.ReadString(621), MsgBoxStyle.Question Or MsgBoxStyle.YesNo) <> vbYes Then Exit Sub
 
