@@ -361,6 +361,7 @@ Partial Public Class FormDBManager
 			' First throws if the operator has no name label.
 			FormHeaderControl.OperatorName = TextHelpers.CurrentLabData.GetOperatorLabelsByType(_currentOperator, PredefinedFieldTypes.Name, -1).First.value
 			Me.Enabled = True
+			GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI")?.GetMethod("EnableWindow", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)?.Invoke(Nothing, {Handle, True})
 
 			' RefreshView runs last, after the operator is known and the handlers are wired.
 			ConfigureClientsList()

@@ -16,7 +16,9 @@ Partial Class FormDBManager
 
     Private Sub RefreshOnUiThread()
         ' Invoke runs RestoreWindowState on the thread that owns the form's handle and waits for
-        ' it to finish; touching controls from another thread would throw.
+        ' it to finish; touching controls from another thread would throw. Mono raises Load while
+        ' it still creates the handle, and until then runs Invoke on the calling thread: wait.
+        If Not Me.InvokeRequired Then _refreshTimer.Change(100, -1) : Exit Sub
         Me.Invoke(New MethodInvoker(AddressOf RestoreWindowState))
     End Sub
 
