@@ -321,6 +321,11 @@ Partial Class FormDBManager
         TextHelpers.CurrentLabData.Data.SaveChanges()
         _selectedLabelItem.Text = label.name
         _selectedLabelItem.SubItems(1).Text = operatorLabel.value
+        ' As LoadClientLabels does for the client row: the operator's row shows the new value.
+        For Each cell As ListViewItem.ListViewSubItem In _selectedOperatorItem.SubItems
+            If cell.Tag Is operatorLabel Then cell.Text = operatorLabel.value
+        Next
+        OperatorsListView.Invalidate()
         AdjustListColumns(LabelList)
     End Sub
 
