@@ -54,7 +54,7 @@ Partial Public Class FormFormDesigner
         ' that doesn't exist yet, including the empty name set by NewProject, falls through to
         ' Save As.
         If _form Is Nothing OrElse saveToFile Then
-            If System.IO.File.Exists(_fileName) Then
+            If System.IO.File.Exists(ProjectFileName) Then
                 WriteProjectToFile(saveToFile)
             Else
                 SaveProjectAs(False)
@@ -70,7 +70,7 @@ Partial Public Class FormFormDesigner
             For Each templateField As Field In Designer.Project.GetAllFields
                 templateField.IsTemplate = True
             Next
-            Designer.Project.Save(_fileName)
+            Designer.Project.Save(ProjectFileName)
             If Me.IsTemplate Then
                 ' Each stored form is loaded, its template fields are replaced by the current
                 ' designer fields, and it is written back. SaveChanges runs once after the loop,
@@ -107,7 +107,7 @@ Partial Public Class FormFormDesigner
             ' When a stored form is being edited, its name is offered as the file name.
             svd.FileName = If(Not _form Is Nothing, _form.name, "")
             If svd.ShowDialog(Me) = DialogResult.OK Then
-                _fileName = svd.FileName
+                ProjectFileName = svd.FileName
                 WriteProjectToFile(saveToFile)
             End If
         End Using
@@ -115,14 +115,14 @@ Partial Public Class FormFormDesigner
     Private Sub NewProject()
         Dim erg = ConfirmSaveChanges(False)
         Designer.Project = New LabEngine.Project(Actions.TextHelpers.CurrentLabData, True)
-        _fileName = ""
+        ProjectFileName = ""
     End Sub
     Private Sub OpenProject()
         Using nfd As New OpenFileDialog
             nfd.Filter = Actions.EncodedStrings.ReadString(13275)
             If nfd.ShowDialog(Me) = DialogResult.OK Then
-                _fileName = nfd.FileName
-                Designer.Project = LabEngine.Project.Load(Actions.TextHelpers.CurrentLabData, _fileName)
+                ProjectFileName = nfd.FileName
+                Designer.Project = LabEngine.Project.Load(Actions.TextHelpers.CurrentLabData, ProjectFileName)
                 ' When editing a stored form, the loaded layout is marked changed so it gets
                 ' written back into that form.
                 If Not Me._form Is Nothing Then Designer.Project.HasChanged = True

@@ -138,7 +138,6 @@ Partial Public Class FormFormDesigner
     Friend WithEvents InsertTemplateToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 
     Private _form As LabEngine.form
-    Private _fileName As String
     Private _isModified As Boolean
     Private _paperSize As System.Drawing.Size
     Private _isPrintPreview As Boolean
