@@ -26,7 +26,7 @@ Public Module Suite
     Public Sub ResetDatabase()
         Using c As New MySqlConnection(ServerConnectionString())
             c.Open()
-            Call New MySqlCommand("DROP DATABASE IF EXISTS labtest; CREATE DATABASE labtest", c).ExecuteNonQuery()
+            Call New MySqlCommand("SET sql_notes = 0; DROP DATABASE IF EXISTS labtest; CREATE DATABASE labtest", c).ExecuteNonQuery()
         End Using
         LabData.FinalizeUpgrade()
     End Sub
