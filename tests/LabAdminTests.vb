@@ -10,6 +10,8 @@ Public Class LabAdminTests
         Using db As New LabData
             Seed(db, "Ann", "Bob")
         End Using
+        ' LabSetup's start upgrades a database that already has its tables and rows.
+        LabData.FinalizeUpgrade()
         Using folder As New ProgramFolder
             folder.Start("LabAdmin.exe")
             ' The privilege rows are the last thing seeded before the client labels.

@@ -1,5 +1,8 @@
 -- LabData schema (MariaDB / MySQL). Load into an existing database: mysql labdata < schema.sql
 -- Matches LabData.ssdl; tables are created parents first so the foreign keys resolve.
+-- Notes are off: MySql.Data 6.9.5 fails reading the results of a batch that leaves notes.
+
+SET sql_notes = 0;
 
 CREATE TABLE IF NOT EXISTS operators_types (
   id int NOT NULL AUTO_INCREMENT,
