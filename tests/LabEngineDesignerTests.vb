@@ -122,6 +122,10 @@ Public Class LabEngineDesignerTests
         d.SelectItem(d.Project.Fields(1).Types(0))
         d.EditSelected(FormDesigner.EditOperation.Cut)
         Assert.Equal(1, d.Project.Fields.Count)
+        ' Undo brings back the cut field, and the move stays.
+        d.EditSelected(FormDesigner.EditOperation.Undo)
+        Assert.Equal(2, d.Project.Fields.Count)
+        Assert.Equal(New Point(90, 40), d.Project.Fields(0).Types(0).Location)
         Close()
     End Sub
 

@@ -1720,8 +1720,10 @@ Partial Public Class FormDesigner
     End Sub
 
     Private Sub AddProjectHandling()
-        ' Each call adds another set of handlers to the project.
+        ' Each call adds another set of handlers to the project. Every change is a snapshot in the
+        ' undo history, unless AddStatusToList holds it back.
         AddHandler mpobjProject.ProjectChanged, Sub(sender As Object, e As PropertyChangedEventArgs) Invalidate()
+        AddHandler mpobjProject.ProjectChanged, Sub() AddStatusToList()
         AddHandler mpobjProject.RepaintRequest, Sub() Invalidate()
         AddHandler mpobjProject.Settings.PropertyChanged, Sub() Invalidate()
     End Sub
