@@ -126,6 +126,14 @@ Public Class LabEngineDesignerTests
         d.EditSelected(FormDesigner.EditOperation.Undo)
         Assert.Equal(2, d.Project.Fields.Count)
         Assert.Equal(New Point(90, 40), d.Project.Fields(0).Types(0).Location)
+        Assert.True(d.Project.HasChanged)
+        ' An edit after an undo drops the redo and leaves the history behind it as it was.
+        d.SelectItem(d.Project.Fields(0))
+        d.EditSelected(FormDesigner.EditOperation.Delete)
+        d.EditSelected(FormDesigner.EditOperation.Undo)
+        Assert.Equal(2, d.Project.Fields.Count)
+        d.EditSelected(FormDesigner.EditOperation.Redo)
+        Assert.Equal(1, d.Project.Fields.Count)
         Close()
     End Sub
 
@@ -133,11 +141,14 @@ Public Class LabEngineDesignerTests
     Public Sub AFieldTypeDroppedFromTheToolboxBecomesASelectedField()
         Host()
         d.Paint()
-        d.Drop(New FieldTypes.CheckBox(p), 303, 207)
+        Dim toolboxItem As New FieldTypes.CheckBox(p)
+        d.Drop(toolboxItem, 303, 207)
         Dim dropped = p.Fields.Last.Types.Single
         Assert.Equal(3, p.Fields.Count)
         Assert.Equal(New Point(300, 200), dropped.Location)
         Assert.Same(dropped, d.SelectedItems.Single)
+        ' Each drop of the one toolbox item is a part of its own, which links can tell apart.
+        Assert.NotEqual(toolboxItem.GUID, dropped.GUID)
         Close()
     End Sub
 

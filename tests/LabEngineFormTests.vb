@@ -31,6 +31,8 @@ Public Class LabEngineFormTests
     <Fact>
     Public Sub ProjectWithEveryFieldTypeLoadsBackEqualFromBytesFileAndClone()
         Dim p = NewProject(Nothing)
+        ' The field's outer bounds follow its last part, wherever it was placed.
+        p.Fields(0).Types(6).Location = New Point(40, 900)
         Dim file = Path.GetTempFileName()
         p.Save(file)
         ' An unset text is written as <X /> and comes back as "", written as <X></X>.

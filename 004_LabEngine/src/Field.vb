@@ -176,6 +176,8 @@ Public Class Field
                 End If
             Next
         Next
+        ' Loading sets the parts' bounds without events, so the outer bounds follow them here.
+        t.UpdateBounds()
 
         Return t
     End Function

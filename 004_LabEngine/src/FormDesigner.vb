@@ -176,6 +176,7 @@ Partial Public Class FormDesigner
             If sDataFormat.Contains("LabEngine.") Then
                 loObject = CType(CType(e.Data.GetData(sDataFormat), FieldTypes.FieldType).Clone, FieldTypes.FieldType)
                 loObject.Project = mpobjProject
+                loObject.GUID = Guid.NewGuid
                 loObject.Caption = "TXT " & loObject.Type.ToString & " Control"
                 loObject.Location = objectLocation
                 ' The target field comes from the selection that DragEnter made at the entry
@@ -1573,9 +1574,10 @@ Partial Public Class FormDesigner
             Case EditOperation.Undo
                 If mint > 0 Then
                     mint -= 1
-                    ' The stored snapshot itself becomes the live project, so edits made after an
-                    ' undo change that history entry in place. ProjectChanged is not raised here.
-                    mpobjProject = mlistProjects(mint)
+                    ' A copy of the stored snapshot becomes the live project, so edits made after
+                    ' an undo leave the history entry as it was. ProjectChanged is not raised here.
+                    mpobjProject = CType(mlistProjects(mint).Clone, Project)
+                    mpobjProject.HasChanged = True
                     AddProjectHandling()
                     ncliSelectedItems.Clear()
                     RaiseEvent SelectionChanged(Me, New System.EventArgs())
@@ -1583,7 +1585,8 @@ Partial Public Class FormDesigner
             Case EditOperation.Redo
                 If mint < mlistProjects.Count - 1 Then
                     mint += 1
-                    mpobjProject = mlistProjects(mint)
+                    mpobjProject = CType(mlistProjects(mint).Clone, Project)
+                    mpobjProject.HasChanged = True
                     AddProjectHandling()
                     ncliSelectedItems.Clear()
                     RaiseEvent SelectionChanged(Me, New System.EventArgs())
@@ -1750,10 +1753,9 @@ Partial Public Class FormDesigner
             mlistProjects.AddRange(projs)
             mint -= 1
         Else
-            ' Trims trailing snapshots until at most one lies past the new index. With no pending
-            ' redo nothing is removed and the clone lands exactly at mint. For example, 3 entries
-            ' and mint 2 become mint 3 with the clone at index 3.
-            While mint < mlistProjects.Count - 1
+            ' Trims the pending redo snapshots, so the clone lands exactly at mint. For example,
+            ' 3 entries and mint 2 become mint 3 with the clone at index 3.
+            While mint < mlistProjects.Count
                 mlistProjects.Remove(mlistProjects.Last)
             End While
         End If
