@@ -57,6 +57,14 @@ Public Class LabEngineFormTests
                 Assert.True(drawn, t.Type.ToString)
             Next
             Assert.DoesNotContain(Color.Red.ToArgb, From x In Enumerable.Range(0, bmp.Width) From y In Enumerable.Range(0, 300) Select bmp.GetPixel(x, y).ToArgb)
+
+            ' The first page shows the form's top inside the page's margins.
+            Using page As New Bitmap(850, 1100), pg = Graphics.FromImage(page)
+                pg.Clear(Color.White)
+                Call New PagePrinter With {.Project = p}.PrintPage(pg, New Rectangle(100, 100, 650, 900))
+                Dim inked = Function(b As Bitmap, left As Integer, top As Integer) (From x In Enumerable.Range(0, 300) From y In Enumerable.Range(0, 900) Where b.GetPixel(left + x, top + y).ToArgb <> Color.White.ToArgb).Count
+                Assert.Equal(inked(bmp, 0, 0), inked(page, 100, 100))
+            End Using
         End Using
 
         ' cups-pdf writes to ~/PDF; a project taller than a page prints on two pages.
@@ -67,6 +75,13 @@ Public Class LabEngineFormTests
         printer.Print()
         Assert.True(WaitFor(Function() Directory.Exists(pdfDir) AndAlso Directory.GetFiles(pdfDir).Length > before, 30))
     End Sub
+
+    Private Class PagePrinter
+        Inherits ProjectPrinter
+        Public Sub PrintPage(g As Graphics, margins As Rectangle)
+            OnPrintPage(New Printing.PrintPageEventArgs(g, margins, New Rectangle(0, 0, 850, 1100), New Printing.PageSettings))
+        End Sub
+    End Class
 
     <Fact>
     Public Sub InitBindingsValuesFillsBoundPartsFromClientAndOperatorLabels()

@@ -33,11 +33,12 @@ Public Class ProjectPrinter
         Dim G As Graphics = e.Graphics
 
         Dim projectRectangleOfPageArea As Rectangle = e.MarginBounds
-        ' Each page shifts the drawing up one margin height, e.g. margin top 100 and height 1000:
-        ' page index 1 draws at Y = 100 - 1000 = -900, clipped to the margins.
+        ' The form starts at the left margin. Each page shifts the drawing up one margin height,
+        ' e.g. margin top 100 and height 1000: page index 1 draws at Y = 100 - 1000 = -900,
+        ' clipped to the margins.
         projectRectangleOfPageArea.Y = e.MarginBounds.Top - e.MarginBounds.Height * Me.m_currentPageIndex
         G.Clip = New Region(e.MarginBounds)
-        G.TranslateTransform(0, projectRectangleOfPageArea.Y)
+        G.TranslateTransform(projectRectangleOfPageArea.X, projectRectangleOfPageArea.Y)
         Me.m_project.Render(G)
         G.ResetTransform()
         G.ResetClip()
