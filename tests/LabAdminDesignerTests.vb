@@ -19,7 +19,7 @@ Public Class LabAdminDesignerTests
     End Sub
 
     <Fact>
-    Public Sub AlignRightsAndSaveMenusActOnTheStoredForm()
+    Public Sub AlignRightsSaveAndPrintAfterPreviewMenusActOnTheStoredForm()
         ResetDatabase()
         Using db As New LabData
             GetType(LabAdmin.FormFormDesigner).Assembly.GetType("Actions.TextHelpers").GetField("CurrentLabData").SetValue(Nothing, db)
@@ -47,6 +47,18 @@ Public Class LabAdminDesignerTests
                 Member(Of ToolStripMenuItem)(f, "_MenuItem04").PerformClick()
                 Assert.Equal(1, saved)
                 Assert.Equal(2, Project.FromByteArray(db, stored.data, True, True).Fields.Count)
+                ' File > Print after File > Print preview (closed here once it is shown) reaches the printer.
+                Dim closer As New Timer With {.Interval = 1500, .Enabled = True}
+                AddHandler closer.Tick, Sub()
+                                            closer.Stop()
+                                            Application.OpenForms.OfType(Of LabAdmin.CoolPrintPreviewDialog).Single.Close()
+                                        End Sub
+                Member(Of ToolStripMenuItem)(f, "_MenuItem14").PerformClick()
+                Member(Of LabEngine.ProjectPrinter)(f, "_projectPrinter").PrinterSettings.PrinterName = "PDF"
+                Dim pdfDir = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
+                Dim before = IO.Directory.GetFiles(pdfDir).Length
+                Member(Of ToolStripMenuItem)(f, "_CloseProjectMenu").PerformClick()
+                Assert.True(WaitFor(Function() IO.Directory.GetFiles(pdfDir).Length > before, 30))
                 Pump(0.5)
                 f.Close()
             End Using
