@@ -19,7 +19,7 @@ Public Class LabAdminDesignerTests
     End Sub
 
     <Fact>
-    Public Sub AlignRightsSaveAndPrintAfterPreviewMenusActOnTheStoredForm()
+    Public Sub AlignRightsSavePrintAfterPreviewAndNewMenusActOnTheDesignedForm()
         ResetDatabase()
         Using db As New LabData
             GetType(LabAdmin.FormFormDesigner).Assembly.GetType("Actions.TextHelpers").GetField("CurrentLabData").SetValue(Nothing, db)
@@ -59,6 +59,17 @@ Public Class LabAdminDesignerTests
                 Dim before = IO.Directory.GetFiles(pdfDir).Length
                 Member(Of ToolStripMenuItem)(f, "_CloseProjectMenu").PerformClick()
                 Assert.True(WaitFor(Function() IO.Directory.GetFiles(pdfDir).Length > before, 30))
+                Pump(0.5)
+                f.Close()
+            End Using
+            ' File > New, in a designer window of no stored form: the printer follows the new form.
+            Using f As New LabAdmin.FormFormDesigner
+                f.Show()
+                Pump(1)
+                ' Nothing unsaved, so New asks nothing.
+                Member(Of FormDesigner)(f, "_Designer").Project.HasChanged = False
+                Member(Of ToolStripMenuItem)(f, "_MenuItem02").PerformClick()
+                Assert.Same(Member(Of FormDesigner)(f, "_Designer").Project, Member(Of LabEngine.ProjectPrinter)(f, "_projectPrinter").Project)
                 Pump(0.5)
                 f.Close()
             End Using

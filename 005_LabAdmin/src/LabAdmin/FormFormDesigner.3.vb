@@ -114,7 +114,7 @@ Partial Public Class FormFormDesigner
     End Sub
     Private Sub NewProject()
         Dim erg = ConfirmSaveChanges(False)
-        Designer.Project = New LabEngine.Project(Actions.TextHelpers.CurrentLabData, True)
+        Project = New LabEngine.Project(Actions.TextHelpers.CurrentLabData, True)
         ProjectFileName = ""
     End Sub
     Private Sub OpenProject()
@@ -122,7 +122,7 @@ Partial Public Class FormFormDesigner
             nfd.Filter = Actions.EncodedStrings.ReadString(13275)
             If nfd.ShowDialog(Me) = DialogResult.OK Then
                 ProjectFileName = nfd.FileName
-                Designer.Project = LabEngine.Project.Load(Actions.TextHelpers.CurrentLabData, ProjectFileName)
+                Project = LabEngine.Project.Load(Actions.TextHelpers.CurrentLabData, ProjectFileName)
                 ' When editing a stored form, the loaded layout is marked changed so it gets
                 ' written back into that form.
                 If Not Me._form Is Nothing Then Designer.Project.HasChanged = True
