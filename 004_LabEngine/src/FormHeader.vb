@@ -80,8 +80,8 @@ Public Class FormHeader
     While (True)
       RefreshDateAndTime()
       ' The strings are rebuilt and a repaint is requested every 500 ms, until the thread is
-      ' aborted.
-      Invalidate()
+      ' aborted. The request goes through the control's own thread, as AnalogClock's does.
+      If IsHandleCreated Then BeginInvoke(New MethodInvoker(AddressOf Invalidate))
       Threading.Thread.Sleep(500)
     End While
   End Sub
