@@ -12,7 +12,7 @@ export MONO_IOMAP=all
 export LAB_SPEECH_DIR=${LAB_SPEECH_DIR:-/tmp/labsuite-speech}
 
 install() {
-  local pkgs="mono-complete mariadb-server xvfb libgdiplus espeak-ng cups printer-driver-cups-pdf poppler-utils"
+  local pkgs="mono-complete mariadb-server xvfb libgdiplus espeak-ng cups printer-driver-cups-pdf"
   dpkg -s $pkgs >/dev/null 2>&1 && return
   apt-get update
   DEBIAN_FRONTEND=noninteractive apt-get install -y $pkgs
@@ -23,7 +23,7 @@ build() {
 }
 
 database() {
-  if ! mysqladmin --protocol=tcp -h127.0.0.1 -ulab -plab ping >/dev/null 2>&1; then
+  if ! mysql --protocol=tcp -h127.0.0.1 -ulab -plab -e '' labdata >/dev/null 2>&1; then
     if [ ! -d "$DBDIR/mysql" ]; then
       mkdir -p "$DBDIR"
       mariadb-install-db --user=root --datadir="$DBDIR" >/dev/null

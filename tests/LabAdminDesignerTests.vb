@@ -40,7 +40,7 @@ Public Class LabAdminDesignerTests
                     types.Add(t)
                 Next
                 designer.SetSelectedItems(types)
-                ' Format > Align > Rights, once never wired.
+                ' Format > Align > Rights lines up the right edges.
                 Member(Of ToolStripMenuItem)(f, "_MenuItem20").PerformClick()
                 Assert.Equal(types(0).Location.X + types(0).Size.Width, types(1).Location.X + types(1).Size.Width)
                 ' File > Save writes the layout into the stored form.
@@ -56,9 +56,9 @@ Public Class LabAdminDesignerTests
                 Member(Of ToolStripMenuItem)(f, "_MenuItem14").PerformClick()
                 Member(Of LabEngine.ProjectPrinter)(f, "_projectPrinter").PrinterSettings.PrinterName = "PDF"
                 Dim pdfDir = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
-                Dim before = IO.Directory.GetFiles(pdfDir).Length
+                Dim before = If(IO.Directory.Exists(pdfDir), IO.Directory.GetFiles(pdfDir).Length, 0)
                 Member(Of ToolStripMenuItem)(f, "_CloseProjectMenu").PerformClick()
-                Assert.True(WaitFor(Function() IO.Directory.GetFiles(pdfDir).Length > before, 30))
+                Assert.True(WaitFor(Function() IO.Directory.Exists(pdfDir) AndAlso IO.Directory.GetFiles(pdfDir).Length > before, 30))
                 Pump(0.5)
                 f.Close()
             End Using

@@ -331,7 +331,7 @@ Public Class AdvancedListView
         _oldSubItemValue = _selectedSubItem2.Text
 
         Select Case _selectedSubItem2.EditMode
-            Case SubItemEditMode.TextBox, SubItemEditMode.EditBox, SubItemEditMode.DoubleClick
+            Case SubItemEditMode.TextBox, SubItemEditMode.DoubleClick
                 ' The first sub-item's Bounds cover the whole row, so the editor takes the row's
                 ' bounds and is narrowed to column 0.
                 If _selectedSubItem2.IsFirst Then
@@ -556,8 +556,8 @@ Public Class AdvancedListView
         None
         TextBox
         DropDown
-        EditBox
         DoubleClick
+        EditBox = TextBox
         Text = TextBox
         EnableTextBox = TextBox
         StringEdit = TextBox

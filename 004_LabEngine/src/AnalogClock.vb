@@ -45,8 +45,7 @@ Public Class AnalogClock
     Private Sub ClockUpdaterEngine()
         Do
             ' Asks for a repaint twice a second, so the second hand is at most about half a second
-            ' behind the clock. The request goes through the control's own thread: Mono's
-            ' Invalidate from this thread fails now and then and ends the program.
+            ' behind the clock. The repaint is asked for on the control's own thread.
             If IsHandleCreated Then BeginInvoke(New MethodInvoker(AddressOf Invalidate))
             Threading.Thread.Sleep(500)
         Loop
