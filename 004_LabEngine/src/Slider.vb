@@ -2,7 +2,8 @@ Imports System.ComponentModel
 Imports System.Drawing.Drawing2D
 
 ''' <summary>
-''' Owner-drawn slider: groove, highlight, ticks, knob and value text. Setting Value from code
+''' Owner-drawn slider: groove, highlight and knob; the tick and text settings that ColorWheel's
+''' designer turns off are kept but not drawn. Setting Value from code
 ''' raises no event; the mouse raises Scrolling while it drags and ValueChanged when it lets go,
 ''' and each key raises both.
 ''' </summary>
@@ -15,7 +16,6 @@ Public Class Slider
         Vertical
     End Enum
 
-    ''' <summary>Full highlights the whole groove, Value only the part before the knob.</summary>
     Public Enum HighlightModeConstants
         None
         Value
@@ -193,57 +193,18 @@ Public Class Slider
         g.FillRectangle(SystemBrushes.ControlLight, groove)
 
         If HighlightMode <> HighlightModeConstants.None AndAlso groove.Width > 0 AndAlso groove.Height > 0 Then
-            Dim lit = groove
-            If HighlightMode = HighlightModeConstants.Value Then
-                If Horizontal Then
-                    lit.Width = KnobOffset()
-                Else
-                    lit.Y += KnobOffset()
-                    lit.Height -= KnobOffset()
-                End If
-            End If
-            If lit.Width > 0 AndAlso lit.Height > 0 Then
-                If HighlightStyle = HighlightStyleConstants.Gradient Then
-                    ' The gradient spans the whole groove, from Min to Max.
-                    Using b As New LinearGradientBrush(groove, If(Horizontal, HighlightColor, HighlightColorEnd), If(Horizontal, HighlightColorEnd, HighlightColor), If(Horizontal, LinearGradientMode.Horizontal, LinearGradientMode.Vertical))
-                        g.FillRectangle(b, lit)
-                    End Using
-                Else
-                    Using b As New SolidBrush(HighlightColor)
-                        g.FillRectangle(b, lit)
-                    End Using
-                End If
-            End If
+            ' The wheel's sliders light the whole groove with a gradient from Min to Max.
+            Using b As New LinearGradientBrush(groove, If(Horizontal, HighlightColor, HighlightColorEnd), If(Horizontal, HighlightColorEnd, HighlightColor), If(Horizontal, LinearGradientMode.Horizontal, LinearGradientMode.Vertical))
+                g.FillRectangle(b, groove)
+            End Using
         End If
         g.DrawRectangle(SystemPens.ControlDark, groove)
-
-        If TickStyle <> TickStyleConstants.NoTicks AndAlso TickFrequency > 0 AndAlso _max > _min Then
-            For v = _min To _max Step TickFrequency
-                Dim at = KnobThickness \ 2 + CInt((v - _min) * Travel / (_max - _min))
-                If Not Horizontal Then at = Height - at
-                If TickStyle <> TickStyleConstants.BottomRight Then DrawTick(g, at, 0)
-                If TickStyle <> TickStyleConstants.TopLeft Then DrawTick(g, at, across - 3)
-            Next
-        End If
-
-        If TextVisible Then
-            Dim flags = If(TextAlign = TextAlignConstants.TopLeft, TextFormatFlags.Left Or TextFormatFlags.Top, TextFormatFlags.Right Or TextFormatFlags.Bottom)
-            TextRenderer.DrawText(g, CStr(_value), Font, ClientRectangle, ForeColor, flags)
-        End If
 
         If KnobVisible Then
             Dim knob = AlongAxis(KnobOffset(), KnobThickness, 0, across - 1)
             Dim image As Image = If(Focused OrElse _dragging, ImageCollections.KnobSelected, ImageCollections.knob_unsel)
             If image IsNot Nothing Then g.DrawImage(image, knob)
             g.DrawRectangle(If(Focused, SystemPens.Highlight, SystemPens.ControlDarkDark), knob)
-        End If
-    End Sub
-
-    Private Sub DrawTick(g As Graphics, along As Integer, across As Integer)
-        If Horizontal Then
-            g.DrawLine(SystemPens.ControlDark, along, across, along, across + 2)
-        Else
-            g.DrawLine(SystemPens.ControlDark, across, along, across + 2, along)
         End If
     End Sub
 
