@@ -1,4 +1,3 @@
-Imports System.Windows.Forms.Design
 Imports LabEngine
 Imports Xunit
 
@@ -227,34 +226,15 @@ Public Class LabEngineDesignerTests
         Close()
     End Sub
 
-    ''' <summary>Stands in for the property grid around the border editor's drop-down.</summary>
-    Private Class DropDownHost
-        Implements IServiceProvider, IWindowsFormsEditorService
-        Public Function GetService(serviceType As Type) As Object Implements IServiceProvider.GetService
-            Return Me
-        End Function
-        Public Sub DropDownControl(control As Control) Implements IWindowsFormsEditorService.DropDownControl
-            Using f As New System.Windows.Forms.Form
-                f.Controls.Add(control)
-                f.Show()
-                Application.DoEvents()
-                CType(control.Controls.Find("CheckBoxTopLeft", True).Single, CheckBox).Checked = False
-                CType(control.Controls.Find("CheckBoxBottomRight", True).Single, CheckBox).Checked = True
-                f.Controls.Remove(control)
-            End Using
-        End Sub
-        Public Sub CloseDropDown() Implements IWindowsFormsEditorService.CloseDropDown
-        End Sub
-        Public Function ShowDialog(dialog As System.Windows.Forms.Form) As DialogResult Implements IWindowsFormsEditorService.ShowDialog
-            Return DialogResult.None
-        End Function
-    End Class
-
     <Fact>
     Public Sub BorderEditorEditsAFieldsRoundedCorners()
         Dim border = New Field(New Project(Nothing, False)).BoundsBorder
         border.RadiusEdges = RectangleEdgeFilter.TopLeft Or RectangleEdgeFilter.TopRight
-        border.RadiusEdges = CType(New BorderEditor().EditValue(Nothing, New DropDownHost, border.RadiusEdges), RectangleEdgeFilter)
+        Dim host As New DropDownHost(Sub(control)
+                                         CType(control.Controls.Find("CheckBoxTopLeft", True).Single, CheckBox).Checked = False
+                                         CType(control.Controls.Find("CheckBoxBottomRight", True).Single, CheckBox).Checked = True
+                                     End Sub)
+        border.RadiusEdges = CType(New BorderEditor().EditValue(Nothing, host, border.RadiusEdges), RectangleEdgeFilter)
         Assert.Equal(RectangleEdgeFilter.TopRight Or RectangleEdgeFilter.BottomRight, border.RadiusEdges)
     End Sub
 

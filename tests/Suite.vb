@@ -123,4 +123,39 @@ Public Module Suite
         Return False
     End Function
 
+    ''' <summary>
+    ''' Stands in for the property grid around a type editor's drop-down: shows the drop-down on a
+    ''' form and lets the test act on it there.
+    ''' </summary>
+    Public Class DropDownHost
+        Implements IServiceProvider, Windows.Forms.Design.IWindowsFormsEditorService
+
+        Private ReadOnly _act As Action(Of Control)
+
+        Public Sub New(act As Action(Of Control))
+            _act = act
+        End Sub
+
+        Public Function GetService(serviceType As Type) As Object Implements IServiceProvider.GetService
+            Return Me
+        End Function
+
+        Public Sub DropDownControl(control As Control) Implements Windows.Forms.Design.IWindowsFormsEditorService.DropDownControl
+            Using f As New System.Windows.Forms.Form
+                f.Controls.Add(control)
+                f.Show()
+                Application.DoEvents()
+                _act(control)
+                f.Controls.Remove(control)
+            End Using
+        End Sub
+
+        Public Sub CloseDropDown() Implements Windows.Forms.Design.IWindowsFormsEditorService.CloseDropDown
+        End Sub
+
+        Public Function ShowDialog(dialog As System.Windows.Forms.Form) As DialogResult Implements Windows.Forms.Design.IWindowsFormsEditorService.ShowDialog
+            Return DialogResult.None
+        End Function
+    End Class
+
 End Module
