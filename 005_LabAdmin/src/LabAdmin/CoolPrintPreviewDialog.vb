@@ -6,8 +6,8 @@ Public Class CoolPrintPreviewDialog
     Inherits PrintPreviewDialog
 
     ''' <summary>
-    ''' Mono's preview leaves its own print controller on the document, so a print after it went
-    ''' into the preview again; closing gives the document a standard one back.
+    ''' Closing gives the document a standard print controller, as Mono's preview leaves its own
+    ''' on it.
     ''' </summary>
     Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)
         MyBase.OnFormClosed(e)

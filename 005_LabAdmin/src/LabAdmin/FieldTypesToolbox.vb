@@ -1,7 +1,7 @@
 Namespace LabAdmin
 ''' <summary>
 ''' The field types that can be dragged onto the form, one row per type of
-''' Project.GetAvailableFieldTypes with its FieldType_ icon; a drag carries the type object, whose
+''' Project.GetAvailableFieldTypes; a drag carries the type object, whose
 ''' data format names a LabEngine class as the designer's drop expects.
 ''' </summary>
 Public Class FieldTypesToolbox
@@ -9,9 +9,7 @@ Public Class FieldTypesToolbox
 
     Public Sub New()
         View = View.List
-        SmallImageList = New ImageList()
         For Each ftyp As LabEngine.IFieldType In LabEngine.Project.GetAvailableFieldTypes(Nothing, True)
-            SmallImageList.Images.Add(ftyp.Type.ToString, CType(Actions.Resources2.ResourceManager.GetObject("FieldType_" & ftyp.Type.ToString), Image))
             Items.Add(ftyp.Type.ToString, ftyp.Type.ToString).Tag = ftyp
         Next
     End Sub

@@ -90,7 +90,7 @@ Partial Public Class FormDBManager
         EditGroup.Enabled = False
 
         AddHandler NameTextBox.TextChanged, AddressOf HandleTypesChanged
-        AddHandler ValueTextBox.TextChanged, AddressOf HandleSaveClick
+        AddHandler ValueTextBox.TextChanged, AddressOf HandleTypesChanged
         AddHandler LabelList2.SelectedIndexChanged, AddressOf HandleTypeFilter
         AddHandler AddButton2.Click, AddressOf HandleTypeSelected
         AddHandler ClientLabelTypeComboBox.SelectedIndexChanged, AddressOf HandleApplyClick

@@ -24,15 +24,7 @@ Partial Class FormDBManager
         Return clientLabel.labelId
     End Function
 
-    Private Shared Function GetLabelIdKey(clientLabel As clients_labels) As Integer
-        Return clientLabel.labelId
-    End Function
-
     Private Sub HandleTypesChanged(sender As Object, e As EventArgs)
-        SaveLabel()
-    End Sub
-
-    Private Sub HandleSaveClick(sender As Object, e As EventArgs)
         SaveLabel()
     End Sub
 

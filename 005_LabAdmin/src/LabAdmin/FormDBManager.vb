@@ -198,7 +198,7 @@ Partial Public Class FormDBManager
             item.Tag = currentClient
             Dim isFirst As Boolean = True
             ' Cells are ordered by GetLabelId, while headers come from the first client's labels
-            ' ordered by GetLabelIdKey. Cell n lines up with column n only when every client has
+            ' ordered by GetLabelId. Cell n lines up with column n only when every client has
             ' the same labels in the same order. A client with no labels gets a row with empty
             ' text and no cells.
             For Each clientLabel As clients_labels In currentClient.clients_labels.OrderBy(New Func(Of clients_labels, Integer)(AddressOf GetLabelId))
@@ -234,7 +234,7 @@ Partial Public Class FormDBManager
         ClientList.Columns.Clear()
         ' Guards First(), which throws on an empty sequence.
         If TextHelpers.CurrentLabData.Data.clients.Count() > 0 Then
-            For Each clientLabel As clients_labels In TextHelpers.CurrentLabData.Data.clients.First().clients_labels.OrderBy(New Func(Of clients_labels, Integer)(AddressOf GetLabelIdKey))
+            For Each clientLabel As clients_labels In TextHelpers.CurrentLabData.Data.clients.First().clients_labels.OrderBy(New Func(Of clients_labels, Integer)(AddressOf GetLabelId))
                 ClientList.Columns.Add(clientLabel.label.name).Tag = clientLabel.labelId
             Next
         End If

@@ -230,22 +230,22 @@ Partial Public Class FormFormDesigner
         AddHandler MenuItem29.Click, AddressOf AlignSelectedMode17Clicked
         AddHandler ExportMenu.Click, AddressOf ShowNagClicked
 
-        AddHandler Button07.Click, AddressOf RunFirstCommandClicked
-        AddHandler Button08.Click, AddressOf RunSecondCommandClicked
-        AddHandler Button09.Click, AddressOf ApplyFlagOffClicked
-        AddHandler Button10.Click, AddressOf ApplyFlagOnClicked
+        AddHandler Button07.Click, AddressOf HandleSaveClick
+        AddHandler Button08.Click, AddressOf HandleExportClick
+        AddHandler Button09.Click, AddressOf HandleLayoutModeOffClick
+        AddHandler Button10.Click, AddressOf HandleLayoutModeOnClick
         AddHandler SaveButton.Click, AddressOf SetModeOneClicked
-        AddHandler Button14.Click, AddressOf EditSelectedOperation0Clicked
-        AddHandler Button15.Click, AddressOf EditSelectedOperation1Clicked
-        AddHandler Button11.Click, AddressOf EditSelectedOperation2Clicked
-        AddHandler Button12.Click, AddressOf EditSelectedOperation3Clicked
-        AddHandler Button13.Click, AddressOf EditSelectedOperation4Clicked
-        AddHandler Button01.Click, AddressOf AlignSelectedAltMode0Clicked
-        AddHandler Button02.Click, AddressOf AlignSelectedAltMode1Clicked
-        AddHandler Button03.Click, AddressOf AlignSelectedAltMode2Clicked
-        AddHandler Button04.Click, AddressOf Button04Clicked
-        AddHandler Button05.Click, AddressOf Button05Clicked
-        AddHandler Button06.Click, AddressOf Button06Clicked
+        AddHandler Button14.Click, AddressOf HandleEditOperation0Click
+        AddHandler Button15.Click, AddressOf HandleEditOperation1Click
+        AddHandler Button11.Click, AddressOf HandleEditOperation2Click
+        AddHandler Button12.Click, AddressOf HandleEditOperation3Click
+        AddHandler Button13.Click, AddressOf HandleEditOperation4Click
+        AddHandler Button01.Click, AddressOf AlignSelectedMode0Clicked
+        AddHandler Button02.Click, AddressOf AlignSelectedMode1Clicked
+        AddHandler Button03.Click, AddressOf AlignSelectedMode2Clicked
+        AddHandler Button04.Click, AddressOf AlignSelectedMode3Clicked
+        AddHandler Button05.Click, AddressOf AlignSelectedMode4Clicked
+        AddHandler Button06.Click, AddressOf AlignSelectedMode5Clicked
 
         Me.MainMenu.Location = New Point(0, 0)
         Me.ToolStrip02.Location = New Point(0, Me.MainMenu.Bottom)

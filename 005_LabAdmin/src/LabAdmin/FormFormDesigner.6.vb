@@ -121,68 +121,8 @@ Partial Public Class FormFormDesigner
         Call New FormNag With {.CloseOnClick = True}.ShowDialog(Me)
     End Sub
 
-    Private Sub RunFirstCommandClicked(sender As Object, e As EventArgs)
-        NewProject()
-    End Sub
-
-    Private Sub RunSecondCommandClicked(sender As Object, e As EventArgs)
-        OpenProject()
-    End Sub
-
-    Private Sub ApplyFlagOffClicked(sender As Object, e As EventArgs)
-        SaveProject(False)
-    End Sub
-
-    Private Sub ApplyFlagOnClicked(sender As Object, e As EventArgs)
-        SaveProjectAs(True)
-    End Sub
-
     Private Sub SetModeOneClicked(sender As Object, e As EventArgs)
         Designer.Mode = FormDesigner.Modes.Run
-    End Sub
-
-    Private Sub EditSelectedOperation0Clicked(sender As Object, e As EventArgs)
-        Designer.EditSelected(FormDesigner.EditOperation.Undo)
-    End Sub
-
-    Private Sub EditSelectedOperation1Clicked(sender As Object, e As EventArgs)
-        Designer.EditSelected(FormDesigner.EditOperation.Redo)
-    End Sub
-
-    Private Sub EditSelectedOperation2Clicked(sender As Object, e As EventArgs)
-        Designer.EditSelected(FormDesigner.EditOperation.Cut)
-    End Sub
-
-    Private Sub EditSelectedOperation3Clicked(sender As Object, e As EventArgs)
-        Designer.EditSelected(FormDesigner.EditOperation.Copy)
-    End Sub
-
-    Private Sub EditSelectedOperation4Clicked(sender As Object, e As EventArgs)
-        Designer.EditSelected(FormDesigner.EditOperation.Paste)
-    End Sub
-
-    Private Sub AlignSelectedAltMode0Clicked(sender As Object, e As EventArgs)
-        Designer.AlignSelected(FormDesigner.ItemsFormatMode.Lefts)
-    End Sub
-
-    Private Sub AlignSelectedAltMode1Clicked(sender As Object, e As EventArgs)
-        Designer.AlignSelected(FormDesigner.ItemsFormatMode.Centers)
-    End Sub
-
-    Private Sub AlignSelectedAltMode2Clicked(sender As Object, e As EventArgs)
-        Designer.AlignSelected(FormDesigner.ItemsFormatMode.Rights)
-    End Sub
-
-    Private Sub Button04Clicked(sender As Object, e As EventArgs)
-        Designer.AlignSelected(FormDesigner.ItemsFormatMode.Tops)
-    End Sub
-
-    Private Sub Button05Clicked(sender As Object, e As EventArgs)
-        Designer.AlignSelected(FormDesigner.ItemsFormatMode.Middles)
-    End Sub
-
-    Private Sub Button06Clicked(sender As Object, e As EventArgs)
-        Designer.AlignSelected(FormDesigner.ItemsFormatMode.Bottoms)
     End Sub
 
 End Class
