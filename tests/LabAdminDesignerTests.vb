@@ -18,6 +18,15 @@ Public Class LabAdminDesignerTests
         End While
     End Sub
 
+    ' Acts on the dialog that the next menu click shows, once it is up.
+    Private Shared Sub OnDialog(act As Action(Of System.Windows.Forms.Form))
+        Dim t As New Timer With {.Interval = 1500, .Enabled = True}
+        AddHandler t.Tick, Sub()
+                               t.Stop()
+                               act(Application.OpenForms.OfType(Of System.Windows.Forms.Form).Last)
+                           End Sub
+    End Sub
+
     <Fact>
     Public Sub AlignRightsSavePrintAfterPreviewAndNewMenusActOnTheDesignedForm()
         ResetDatabase()
@@ -43,10 +52,31 @@ Public Class LabAdminDesignerTests
                 ' Format > Align > Rights lines up the right edges.
                 Member(Of ToolStripMenuItem)(f, "_MenuItem20").PerformClick()
                 Assert.Equal(types(0).Location.X + types(0).Size.Width, types(1).Location.X + types(1).Size.Width)
+                ' Edit > Undo and Redo (Ctrl+Z, Ctrl+Y) put another project into the designer: the printer follows it.
+                Member(Of ToolStripMenuItem)(f, "_MenuItem08").PerformClick()
+                Member(Of ToolStripMenuItem)(f, "_MenuItem09").PerformClick()
+                Assert.Same(designer.Project, Member(Of LabEngine.ProjectPrinter)(f, "_projectPrinter").Project)
                 ' File > Save writes the layout into the stored form.
                 Member(Of ToolStripMenuItem)(f, "_MenuItem04").PerformClick()
                 Assert.Equal(1, saved)
                 Assert.Equal(2, Project.FromByteArray(db, stored.data, True, True).Fields.Count)
+                ' File > Page setup: Landscape chosen in the dialog turns the designed page.
+                OnDialog(Sub(d)
+                             CType(d.Controls.Find("radio_landscape", True)(0), RadioButton).Checked = True
+                             d.AcceptButton.PerformClick()
+                         End Sub)
+                Member(Of ToolStripMenuItem)(f, "_MenuItem15").PerformClick()
+                Assert.True(designer.Project.Size.Width > designer.Project.Size.Height)
+                ' File > Save as exports a copy of the stored form, which stays unsaved until File > Save.
+                Dim copy = IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString & ".lab")
+                OnDialog(Sub(d)
+                             d.Controls.OfType(Of ComboBox).First(Function(c) c.Text = "Blood").Text = copy
+                             d.AcceptButton.PerformClick()
+                         End Sub)
+                Member(Of ToolStripMenuItem)(f, "_MenuItem05").PerformClick()
+                Assert.True(IO.File.Exists(copy) AndAlso designer.Project.HasChanged)
+                IO.File.Delete(copy)
+                Member(Of ToolStripMenuItem)(f, "_MenuItem04").PerformClick()
                 ' File > Print after File > Print preview (closed here once it is shown) reaches the printer.
                 Dim closer As New Timer With {.Interval = 1500, .Enabled = True}
                 AddHandler closer.Tick, Sub()
@@ -64,12 +94,15 @@ Public Class LabAdminDesignerTests
             End Using
             ' File > New, in a designer window of no stored form: the printer follows the new form.
             Using f As New LabAdmin.FormFormDesigner
+                Member(Of FormDesigner)(f, "_Designer").Project.Name = "Old"
                 f.Show()
                 Pump(1)
                 ' Nothing unsaved, so New asks nothing.
                 Member(Of FormDesigner)(f, "_Designer").Project.HasChanged = False
                 Member(Of ToolStripMenuItem)(f, "_MenuItem02").PerformClick()
                 Assert.Same(Member(Of FormDesigner)(f, "_Designer").Project, Member(Of LabEngine.ProjectPrinter)(f, "_projectPrinter").Project)
+                ' The title follows too: the old form's name is gone.
+                Assert.DoesNotContain("Old", f.Text)
                 Pump(0.5)
                 f.Close()
             End Using

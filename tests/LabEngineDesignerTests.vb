@@ -106,6 +106,11 @@ Public Class LabEngineDesignerTests
         Host(undo:=True)
         d.Drag(100, 50, 150, 50)
         Assert.True(d.CanUndo)
+        ' Undo takes back the align alone, and the drag before it stays.
+        d.SetSelectedItems(New List(Of BaseItem) From {nameText, age})
+        d.AlignSelected(FormDesigner.ItemsFormatMode.Lefts)
+        d.EditSelected(FormDesigner.EditOperation.Undo)
+        Assert.Equal(New Point(90, 40), d.Project.Fields(0).Types(0).Location)
         d.EditSelected(FormDesigner.EditOperation.Undo)
         Assert.Equal(New Point(40, 40), d.Project.Fields(0).Types(0).Location)
         d.EditSelected(FormDesigner.EditOperation.Redo)
@@ -148,6 +153,11 @@ Public Class LabEngineDesignerTests
         Assert.Same(dropped, d.SelectedItems.Single)
         ' Each drop of the one toolbox item is a part of its own, which links can tell apart.
         Assert.NotEqual(toolboxItem.GUID, dropped.GUID)
+        ' A dropped value part follows its binding.
+        d.Drop(New FieldTypes.Text(p), 303, 257)
+        Dim text = p.GetAllFieldTypes(False).OfType(Of FieldTypes.Text).Last
+        text.Binding.Value = "7" : text.Binding.Source = Binding.BindSource.Clients
+        Assert.Equal("7", text.ValueFormated)
         Close()
     End Sub
 
@@ -160,6 +170,11 @@ Public Class LabEngineDesignerTests
         d.AlignSelected(FormDesigner.ItemsFormatMode.SameWidth)
         d.AlignSelected(FormDesigner.ItemsFormatMode.VerticalIncrease)
         Assert.Equal(New Rectangle(40, 110, 200, 30), age.Bounds)
+        ' Whole fields move with their parts.
+        age.Location = New Point(60, 110)
+        d.SetSelectedItems(New List(Of BaseItem) From {p.Fields(0), p.Fields(1)})
+        d.AlignSelected(FormDesigner.ItemsFormatMode.Lefts)
+        Assert.Equal(New Point(40, 110), age.Location)
         d.DoLink = True
         d.Click(100, 50) : d.Click(100, 120)
         Assert.Equal(age.GUID, nameText.ReferenceFieldType)

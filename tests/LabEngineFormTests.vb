@@ -33,12 +33,14 @@ Public Class LabEngineFormTests
         Dim p = NewProject(Nothing)
         ' The field's outer bounds follow its last part, wherever it was placed.
         p.Fields(0).Types(6).Location = New Point(40, 900)
+        CType(p.Fields(0).Types(1), Text).ValueWrittenLanguage = NumberToText.Languages.English
         Dim file = Path.GetTempFileName()
         p.Save(file)
         ' An unset text is written as <X /> and comes back as "", written as <X></X>.
         Dim xml = Function(pr As Project) System.Text.RegularExpressions.Regex.Replace(pr.ToXML.ToString, "<(\w+) />", "<$1></$1>")
         For Each copy In {Project.FromByteArray(Nothing, p.ToByteArray(True), True, False), Project.Load(Nothing, file), CType(p.Clone, Project)}
             Assert.Equal(7, copy.GetAllFieldTypes(True).Count)
+            Assert.Equal(NumberToText.Languages.English, CType(copy.Fields(0).Types(1), Text).ValueWrittenLanguage)
             Assert.Equal(xml(p), xml(copy))
         Next
         IO.File.Delete(file)

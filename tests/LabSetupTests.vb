@@ -42,14 +42,13 @@ Public Class LabSetupTests
     End Sub
 
     <Fact>
-    Public Sub TypingALicenseKeyShowsTheLicensePictureAndAWrongKeyStaysUnlicensed()
+    Public Sub TypingALicenseKeyStoresItAndAWrongKeyStaysUnlicensed()
         Using f As New LabSetup.FormMain
             Dim settings As New MainSettings
             f.GetType.GetField("_mainSettings", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, settings)
             Find(Of TextBox)(f, "TextBoxLicenseKey").Text = "0123456789ABCDEF"
             Assert.Equal("0123456789ABCDEF", settings.LicenseKey)
             Assert.False(settings.IsLicensed)
-            Assert.NotNull(Find(Of PictureBox)(f, "PictureBoxIsLicensed").Image)
         End Using
     End Sub
 

@@ -91,6 +91,11 @@ Public Class FormMain
 
   Private Sub FormMain_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
 
+    If settings Is Nothing Then
+      Application.Exit()
+      Return
+    End If
+
     AddHandler ButtonBrowse.Click, AddressOf SelectMonitoringFolder
     TextBoxMonitorFolder.Text = settings.MonitoringFolder
     StartMonitoring()

@@ -257,6 +257,9 @@ Public Class FormMain
                                 AddHandler control.ClientCalled, AddressOf CallClientUI_Click
 
                                 Me.FlowLayoutPanelContainer.Controls.Add(control)
+                                Me.FlowLayoutPanelContainer.Controls.SetChildIndex(control, i)
+                            Else
+                                Me.FlowLayoutPanelContainer.Controls.SetChildIndex(child, i)
                             End If
                         End Sub))
                 Catch

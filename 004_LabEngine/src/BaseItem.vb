@@ -102,7 +102,8 @@ Public MustInherit Class BaseItem
     Private Sub BindProject(ByVal NewProject As Project)
         _Project = NewProject
         ' Each Project assignment builds a new Binding for that project and subscribes to it,
-        ' replacing the previous Binding.
+        ' replacing the previous Binding. BindingChanged is overridable, so a part's own handling
+        ' (TypeValueBase's) stays joined to the new Binding too.
         _Binding = New Binding(_Project)
         AddHandler _Binding.PropertyChanged, AddressOf BindingChanged
     End Sub
@@ -335,7 +336,7 @@ Public MustInherit Class BaseItem
         Return Not (bi1 = bi2)
     End Operator
 
-    Private Sub BindingChanged(sender As Object, e As PropertyChangedEventArgs)
+    Protected Overridable Sub BindingChanged(sender As Object, e As PropertyChangedEventArgs)
         ' With no bind source nothing is handled, not even Value changes.
         If _Binding.Bind = Binding.BindSource.None Then Exit Sub
         ' Only the text before the first ':' is matched, so any suffix after a colon is ignored.

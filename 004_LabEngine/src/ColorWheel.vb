@@ -462,10 +462,12 @@ Public Class ColorWheel
     Private Sub UpdateSlidersFromRGB()
 
         ' Sliders hold 0..Max, which is 100 in the designer, so precision is lost on the way back:
-        ' red 200 becomes 78, which UpdateRGBFromSliders turns into 199.
-        RedSlider.Value = (_ColorHLSRGB.Red / 255) * RedSlider.Max
-        GreenSlider.Value = (_ColorHLSRGB.Green / 255) * GreenSlider.Max
-        BlueSlider.Value = (_ColorHLSRGB.Blue / 255) * BlueSlider.Max
+        ' red 200 becomes 78, which UpdateRGBFromSliders turns into 199. Each slider's
+        ' ValueChanged rebuilds _ColorHLSRGB from the text boxes, so the colour is read first.
+        Dim c = _ColorHLSRGB
+        RedSlider.Value = (c.Red / 255) * RedSlider.Max
+        GreenSlider.Value = (c.Green / 255) * GreenSlider.Max
+        BlueSlider.Value = (c.Blue / 255) * BlueSlider.Max
 
     End Sub
 

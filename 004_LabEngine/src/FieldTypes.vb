@@ -582,6 +582,7 @@ Partial Public Class FieldTypes
             Dim xvprefix As XName = ns.GetName("ValuePrefix")
             Dim xvpostfix As XName = ns.GetName("ValuePostfix")
             Dim xft As XName = ns.GetName("ValueFormatType")
+            Dim xwl As XName = ns.GetName("ValueWrittenLanguage")
             Dim xkinc As XName = ns.GetName("ReferenceFieldType")
 
             Dim eProperties = New XElement(xproperties)
@@ -610,6 +611,7 @@ Partial Public Class FieldTypes
             Dim ePrefix = New XElement(xvprefix, _cprefix_value)
             Dim ePostfix = New XElement(xvpostfix, _cpostfix_value)
             Dim eFormatType = New XElement(xft, _ftv_value.ToString)
+            Dim eWrittenLanguage = New XElement(xwl, _cwrittenlang_value.ToString)
             Dim eReferenceKind = New XElement(xkinc, _guidtypelink_value.ToString)
             eProperties.Add(eValue,
                     eValueForeColor,
@@ -622,6 +624,7 @@ Partial Public Class FieldTypes
                     ePrefix,
                     ePostfix,
                     eFormatType,
+                    eWrittenLanguage,
                     eReferenceKind)
             xml.Add(eProperties)
             Return xml
@@ -630,7 +633,8 @@ Partial Public Class FieldTypes
         ''' <summary>
         ''' Base fields load first. Most settings below go straight into fields, so nothing is
         ''' reformatted or notified until Value is assigned at the end. Padding, visibility,
-        ''' alignment and format type are the exceptions, because they go through setters.
+        ''' alignment, format type and written language are the exceptions, because they go
+        ''' through setters.
         ''' </summary>
         Public Overrides Sub SetFromXML(xml As System.Xml.Linq.XElement)
             Dim ns As XNamespace = ""
@@ -645,6 +649,7 @@ Partial Public Class FieldTypes
             Dim xmulti As XName = ns.GetName("ValueVisible")
             Dim xa As XName = ns.GetName("ValueAlignment")
             Dim xft As XName = ns.GetName("ValueFormatType")
+            Dim xwl As XName = ns.GetName("ValueWrittenLanguage")
             Dim xkinc As XName = ns.GetName("ReferenceFieldType")
             Dim xv As XName = ns.GetName("Value")
             MyBase.SetFromXML(xml)
@@ -665,11 +670,15 @@ Partial Public Class FieldTypes
             If [Enum].TryParse(xml.Elements(xproperties).Elements(xa).Value, tmpa) Then ValueAlignment = tmpa
 
             Dim tmpft As FormatTypes = FormatTypes.None
-            ' An unparseable name keeps the current format type. The setter runs
+            ' An unparseable name keeps the current format type or language. Their setters run
             ' FormatContents here against the value loaded so far, and the assignment of Value
             ' below repeats it.
             If [Enum].TryParse(xml.Elements(xproperties).Elements(xft).Value, tmpft) Then
                 ValueFormatType = tmpft
+            End If
+            Dim tmpwl As NumberToText.Languages = NumberToText.Languages.Spanish
+            If [Enum].TryParse(xml.Elements(xproperties).Elements(xwl).Value, tmpwl) Then
+                ValueWrittenLanguage = tmpwl
             End If
 
             ' Guid.Parse throws on malformed text, which ends the load before Value is
@@ -686,9 +695,11 @@ Partial Public Class FieldTypes
         ''' <summary>
         ''' While unbound, Value returns to the saved designer value and the backup is cleared.
         ''' While bound, the designer value is saved once and Value follows the binding. Only
-        ''' the text before the first ':' of the property name is matched.
+        ''' the text before the first ':' of the property name is matched. BaseItem subscribes
+        ''' this to every Binding it builds, so a part given a new Project keeps it.
         ''' </summary>
-        Private Sub Binding_PropertyChanged(sender As Object, e As PropertyChangedEventArgs)
+        Protected Overrides Sub BindingChanged(sender As Object, e As PropertyChangedEventArgs)
+            MyBase.BindingChanged(sender, e)
             Select Case e.PropertyName.Split(":"c)(0)
                 Case "Source", "Field", "SourceID"
                     If GetBinding().Bind = Binding.BindSource.None Then

@@ -1424,7 +1424,8 @@ Partial Public Class FormDesigner
         Dim smallJump As Integer = Integer.MaxValue
         Dim selectedItems As New List(Of BaseItem)
 
-        ' While this flag is set, AddStatusToList records nothing.
+        ' While this flag is set, AddStatusToList records nothing, so the whole step is recorded
+        ' once at the end, as a drag is on release.
         mpblnDoMovingEdges = True
         Select Case aMode
             Case ItemsFormatMode.HorizontalDecrease,
@@ -1495,43 +1496,47 @@ Partial Public Class FormDesigner
 
 
         For i As Integer = startat To selectedItems.Count - 1
+            ' Each mode sets r, which a field takes through Bounds(True) as a drag does, so its
+            ' parts move with it.
+            Dim r As Rectangle = selectedItems(i).Bounds
             Select Case aMode
                 Case ItemsFormatMode.Lefts
-                    selectedItems.Item(i).Location = New Point(rectCursor.Left, selectedItems(i).Location.Y)
+                    r.Location = New Point(rectCursor.Left, selectedItems(i).Location.Y)
                 Case ItemsFormatMode.Centers
-                    selectedItems.Item(i).Location = New Point(CInt(rectCursor.Left + rectCursor.Width / 2 - (selectedItems(i).Size.Width) / 2), selectedItems.Item(i).Location.Y)
+                    r.Location = New Point(CInt(rectCursor.Left + rectCursor.Width / 2 - (selectedItems(i).Size.Width) / 2), selectedItems.Item(i).Location.Y)
                 Case ItemsFormatMode.Rights
-                    selectedItems.Item(i).Location = New Point(rectCursor.Left + rectCursor.Width - selectedItems.Item(i).Size.Width, selectedItems.Item(i).Location.Y)
+                    r.Location = New Point(rectCursor.Left + rectCursor.Width - selectedItems.Item(i).Size.Width, selectedItems.Item(i).Location.Y)
                 Case ItemsFormatMode.Tops
-                    selectedItems.Item(i).Location = New Point(selectedItems(i).Location.X, rectCursor.Top)
+                    r.Location = New Point(selectedItems(i).Location.X, rectCursor.Top)
                 Case ItemsFormatMode.Middles
-                    selectedItems.Item(i).Location = New Point(selectedItems.Item(i).Location.X, CInt(rectCursor.Top + rectCursor.Height / 2 - selectedItems(i).Size.Height / 2))
+                    r.Location = New Point(selectedItems.Item(i).Location.X, CInt(rectCursor.Top + rectCursor.Height / 2 - selectedItems(i).Size.Height / 2))
                 Case ItemsFormatMode.Bottoms
-                    selectedItems.Item(i).Location = New Point(selectedItems.Item(i).Location.X, rectCursor.Top + rectCursor.Height - selectedItems.Item(i).Size.Height)
+                    r.Location = New Point(selectedItems.Item(i).Location.X, rectCursor.Top + rectCursor.Height - selectedItems.Item(i).Size.Height)
                 Case ItemsFormatMode.SameWidth
-                    selectedItems.Item(i).Size = New Size(rectCursor.Width, selectedItems(i).Size.Height)
+                    r.Size = New Size(rectCursor.Width, selectedItems(i).Size.Height)
                 Case ItemsFormatMode.SameHeight
-                    selectedItems.Item(i).Size = New Size(selectedItems.Item(i).Size.Width, rectCursor.Height)
+                    r.Size = New Size(selectedItems.Item(i).Size.Width, rectCursor.Height)
                 Case ItemsFormatMode.SameWidthAndHeight
-                    selectedItems.Item(i).Size = rectCursor.Size
+                    r.Size = rectCursor.Size
                 Case ItemsFormatMode.HorizontalMakeEqual,
                      ItemsFormatMode.HorizontalIncrease,
                      ItemsFormatMode.HorizontalDecrease,
                      ItemsFormatMode.HorizontalRemove
                     ' Each item is placed from the previous item's already-moved edge, so the
                     ' result depends on this loop's order.
-                    selectedItems.Item(i).Location = New Point(selectedItems(i - 1).Bounds.Right + smallJump, selectedItems(i).Bounds.Top)
+                    r.Location = New Point(selectedItems(i - 1).Bounds.Right + smallJump, selectedItems(i).Bounds.Top)
                 Case ItemsFormatMode.VerticalMakeEqual,
                      ItemsFormatMode.VerticalIncrease,
                      ItemsFormatMode.VerticalDecrease,
                      ItemsFormatMode.VerticalRemove
-                    selectedItems.Item(i).Location = New Point(selectedItems(i).Bounds.Left, selectedItems(i - 1).Bounds.Bottom + smallJump)
+                    r.Location = New Point(selectedItems(i).Bounds.Left, selectedItems(i - 1).Bounds.Bottom + smallJump)
                 Case ItemsFormatMode.AutoValuePadding
                     If (TypeOf selectedItems(i) Is TypeValueBase) Then
                         Dim fto As TypeValueBase = CType(selectedItems(i), TypeValueBase)
                         fto.ValuePadding = CType(hSize - tmpGraph.MeasureString(fto.FullString, fto.Font, 0, fto.TextFormat).Width, Integer)
                     End If
             End Select
+            If TypeOf selectedItems(i) Is Field Then CType(selectedItems(i), Field).Bounds(True) = r Else selectedItems(i).Bounds = r
         Next
         If (aMode = ItemsFormatMode.AutoValuePadding) Then
             tmpGraph.Dispose()
@@ -1541,6 +1546,7 @@ Partial Public Class FormDesigner
         Invalidate()
 
         mpblnDoMovingEdges = False
+        AddStatusToList()
     End Sub
 
     ''' <summary>

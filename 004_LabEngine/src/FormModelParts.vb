@@ -58,7 +58,6 @@ Partial Public Class FieldTypes
             _cpostfix_value = ""
             _vvisible_value = True
             _calign_value = ContentAlignment.TopLeft
-            AddHandler Binding.PropertyChanged, AddressOf Binding_PropertyChanged
         End Sub
     End Class
 

@@ -4,8 +4,8 @@ Imports System.Drawing.Drawing2D
 ''' <summary>
 ''' Owner-drawn slider: groove, highlight and knob; the tick and text settings that ColorWheel's
 ''' designer turns off are kept but not drawn. Setting Value from code
-''' raises no event; the mouse raises Scrolling while it drags and ValueChanged when it lets go,
-''' and each key raises both.
+''' raises ValueChanged when the value changes; the mouse raises Scrolling while it drags and
+''' ValueChanged when it lets go, and each key raises both.
 ''' </summary>
 <Designer(GetType(SliderDesigner))>
 Public Class Slider
@@ -92,8 +92,11 @@ Public Class Slider
             Return _value
         End Get
         Set(value As Integer)
+            Dim old = _value
             _value = Math.Max(_min, Math.Min(_max, value))
             Invalidate()
+            ' A drag raises it once, in OnMouseUp.
+            If _value <> old AndAlso Not _dragging Then RaiseEvent ValueChanged(Me, _value)
         End Set
     End Property
 
@@ -163,7 +166,6 @@ Public Class Slider
 
     Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
         MyBase.OnKeyDown(e)
-        Dim old = _value
         Select Case e.KeyCode
             Case Keys.Left, Keys.Down : ChangeByUser(_value - SmallChange)
             Case Keys.Right, Keys.Up : ChangeByUser(_value + SmallChange)
@@ -172,7 +174,6 @@ Public Class Slider
             Case Keys.Home : ChangeByUser(_min)
             Case Keys.End : ChangeByUser(_max)
         End Select
-        If _value <> old Then RaiseEvent ValueChanged(Me, _value)
     End Sub
 
     Protected Overrides Sub OnGotFocus(e As EventArgs)

@@ -10,7 +10,8 @@ Namespace Global.System.Speech.Synthesis
     ''' <summary>
     ''' Speaks through espeak-ng into WAV files (there is no sound device): each utterance becomes
     ''' yyyyMMdd-HHmmss-fff-counter.wav, with the spoken text beside it as .txt, in the folder named
-    ''' by LAB_SPEECH_DIR (default: speech under the temp folder). Async speech is queued in order.
+    ''' by LAB_SPEECH_DIR (default: speech under the temp folder). Async speech is queued in order, and
+    ''' each utterance lasts (State is Speaking) as long as its audio would play.
     ''' </summary>
     Public NotInheritable Class SpeechSynthesizer
         Implements IDisposable
@@ -112,6 +113,9 @@ Namespace Global.System.Speech.Synthesis
             If Voice IsNot Nothing Then args = "-v " & Voice.Id & " " & args
             If ssml Then args = "-m " & args
             RunEspeak(args, False)
+            ' Speech lasts as long as its audio: the WAV's data after its 44-byte header, at the byte rate at offset 28.
+            Dim wav = File.ReadAllBytes(baseName & ".wav")
+            Thread.Sleep(CInt((wav.Length - 44) * 1000L \ BitConverter.ToInt32(wav, 28)))
         End Sub
 
         Private Shared Function RunEspeak(args As String, readOutput As Boolean) As String

@@ -345,6 +345,34 @@ Partial Public Class FormDBManager
 	End Sub
 
 	Private Sub OnPlaceholderEvent(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeleteMenuItem.Click
+		Dim actualItem As label_types = Nothing
+
+		Select Case MainTabControl.SelectedTab.Name
+			Case SecondaryTabPage.Name
+				actualItem = CType(ClientLabelTypeComboBox.SelectedItem, label_types)
+			Case PrimaryTabPage.Name
+				actualItem = CType(LabelTypeComboBox.SelectedItem, label_types)
+		End Select
+
+		If actualItem Is Nothing Then Exit Sub
+		' A type that labels have stays, as an operator in use does.
+		If actualItem.labels.Any Then
+			MsgBox("The label type is in use and can't be removed.", vbOKOnly Or MsgBoxStyle.Information)
+			Exit Sub
+		End If
+
+		TextHelpers.CurrentLabData.Data.label_types.Remove(actualItem)
+		Dim res As Integer = TextHelpers.CurrentLabData.Data.SaveChanges
+
+		ReloadLabelTypeLists()
+
+
+		Select Case MainTabControl.SelectedTab.Name
+			Case SecondaryTabPage.Name
+				RefreshSelection2()
+			Case PrimaryTabPage.Name
+				RefreshSelection()
+		End Select
 	End Sub
 
 	Private Sub ShowLogin()
@@ -353,7 +381,7 @@ Partial Public Class FormDBManager
 			loginForm.DB = TextHelpers.CurrentLabData
 			Dim result As Windows.Forms.DialogResult = loginForm.ShowDialog(Me)
 			If result = Windows.Forms.DialogResult.Cancel Then
-				Close()
+				System.Windows.Forms.Application.Exit()
 				Exit Sub
 			End If
 

@@ -126,6 +126,9 @@ Partial Class FormDBManager
                 ' The preview is rebuilt from the data of the form stored in the item's Tag, not
                 ' from the designer's in-memory project.
                 FormDesignerView.Project = LabEngine.Project.FromByteArray(Actions.TextHelpers.CurrentLabData, DirectCast(pair.Key.Tag, LabEngine.form).data, True, True)
+                ' The selected form's name and description boxes show what was written, so the next
+                ' edit of either box doesn't write the old values back.
+                If pair.Key Is _checkedItem Then UpdateFormSelectionState()
                 Return
             End If
         Next

@@ -163,7 +163,7 @@ Partial Class FormDBManager
     End Sub
 
     ''' <summary>
-    ''' Twin of LoadClients: one row per operator, its labels as cells, the active flag as check.
+    ''' Fills the operators list: one row per operator, its labels as cells, the active flag as check.
     ''' </summary>
     Private Sub LoadOperators(Optional ByVal selectedOperatorId As Integer = 0)
         _isLoading = True
@@ -219,8 +219,8 @@ Partial Class FormDBManager
     End Sub
 
     ''' <summary>
-    ''' Twin of AddClient: the new operator gets the labels of the given operator (the first one
-    ''' when Nothing), each valued with its label name, and the current operator's type.
+    ''' Adds an operator with the labels of the given operator (the first one when Nothing), each
+    ''' valued with its label name, and the current operator's type.
     ''' </summary>
     Private Sub CreateLabel(ByVal template As [operator])
         If template Is Nothing Then template = TextHelpers.CurrentLabData.Data.operators.First
@@ -237,12 +237,14 @@ Partial Class FormDBManager
     End Sub
 
     ''' <summary>
-    ''' Twin of DeleteClient: refused while tests, forms or calls refer to the operator.
+    ''' Removes the selected operator and its labels after asking; refused while tests, forms or
+    ''' calls in the database refer to the operator.
     ''' </summary>
     Private Sub HandleDeleteOperatorClick(sender As Object, e As EventArgs)
         If MsgBox("Delete the selected operator?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo) <> vbYes Then Exit Sub
         Dim operatorToDelete As [operator] = _selectedOperatorItem.Tag
-        If operatorToDelete.clients_tests.Any OrElse operatorToDelete.forms.Any OrElse operatorToDelete.call_messages.Any OrElse operatorToDelete.tests_forms.Any OrElse operatorToDelete.tests_forms1.Any Then
+        Dim data = TextHelpers.CurrentLabData.Data
+        If data.clients_tests.Any(Function(a) a.operatorId = operatorToDelete.id) OrElse data.forms.Any(Function(a) a.operatorId = operatorToDelete.id) OrElse data.call_messages.Any(Function(a) a.operatorId = operatorToDelete.id) OrElse data.tests_forms.Any(Function(a) a.signOperatorId = operatorToDelete.id OrElse a.workOperatorId = operatorToDelete.id) Then
             MsgBox("The operator is in use and can't be deleted.", vbOKOnly Or MsgBoxStyle.Information)
             Exit Sub
         End If
@@ -255,7 +257,7 @@ Partial Class FormDBManager
     End Sub
 
     ''' <summary>
-    ''' Twin of LoadLabels2 for the selected operator.
+    ''' Fills the labels list with the selected operator's labels and values.
     ''' </summary>
     Private Sub LoadLabels(Optional ByVal selectLabelId As Integer = 0, Optional ByVal reloadOperators As Boolean = False)
         LabelList.Items.Clear()
@@ -279,7 +281,7 @@ Partial Class FormDBManager
     End Sub
 
     ''' <summary>
-    ''' Twin of RefreshSelection2: fills the name and value boxes from the selected label.
+    ''' Fills the name and value boxes from the selected label.
     ''' </summary>
     Private Sub RefreshSelection()
         _selectedLabelItem = Nothing
@@ -301,7 +303,7 @@ Partial Class FormDBManager
     End Sub
 
     ''' <summary>
-    ''' Twin of SaveLabel: writes the name and value boxes to the selected operator label.
+    ''' Writes the name and value boxes to the selected operator label.
     ''' </summary>
     Private Sub SaveLabelChanges()
         If _isClosing OrElse _selectedLabelItem Is Nothing Then Exit Sub
@@ -365,8 +367,7 @@ Partial Class FormDBManager
     End Sub
 
     ''' <summary>
-    ''' Twin of AddCategory: the new type gets one privilege row per privilege and category, none
-    ''' granted.
+    ''' Adds an operator type with one privilege row per privilege and category, none granted.
     ''' </summary>
     Private Sub HandleAddTypeClick(sender As Object, e As EventArgs)
         Dim newType As New operators_types With {.title = LabEngine.My.Resources.MultiLanguage.textNew}

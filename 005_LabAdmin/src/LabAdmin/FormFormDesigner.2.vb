@@ -163,8 +163,8 @@ Partial Public Class FormFormDesigner
             Button07.Enabled = False
             Button10.ToolTipText = Actions.EncodedStrings.ReadString(13154)
             Button08.Text = Actions.EncodedStrings.ReadString(13167)
-            ' Assigning Project wires the designer, printer, auto-save timer and menus to the
-            ' loaded project.
+            ' Assigning Project wires the designer, printer, auto-save timer, menus and title to
+            ' the loaded project.
             Project = LabEngine.Project.FromByteArray(Actions.TextHelpers.CurrentLabData, _form.data, True, True)
         End Set
         Get
@@ -189,6 +189,7 @@ Partial Public Class FormFormDesigner
             Designer.Focus()
             RefreshPropertyGridAndCommands()
             UpdateViewMenuChecks()
+            UpdateTitle()
         End Set
     End Property
 

@@ -70,7 +70,8 @@ Partial Public Class FormFormDesigner
             For Each templateField As Field In Designer.Project.GetAllFields
                 templateField.IsTemplate = True
             Next
-            Designer.Project.Save(ProjectFileName)
+            ' A stored form is only exported to the file, so it stays unsaved until File > Save.
+            If _form Is Nothing Then Designer.Project.Save(ProjectFileName) Else Designer.Project.ToXML.Save(ProjectFileName)
             If Me.IsTemplate Then
                 ' Each stored form is loaded, its template fields are replaced by the current
                 ' designer fields, and it is written back. SaveChanges runs once after the loop,
@@ -298,8 +299,8 @@ Partial Public Class FormFormDesigner
                 If dlg.ShowDialog(Me) = DialogResult.OK Then
                     ' In landscape the page size is swapped. For example, 210 x 297 becomes 297 x
                     ' 210.
-                    Dim pageSize As Size = ProjectPrinter.PageSizeToSize(Project, _printerSettings.DefaultPageSettings.PaperSize)
-                    If _printerSettings.DefaultPageSettings.Landscape Then
+                    Dim pageSize As Size = ProjectPrinter.PageSizeToSize(Project, dlg.PageSettings.PaperSize)
+                    If dlg.PageSettings.Landscape Then
                         Designer.Project.Size = New Size(pageSize.Height, pageSize.Width)
                     Else
                         Designer.Project.Size = pageSize

@@ -239,6 +239,9 @@ Partial Public Class FormFormDesigner
 
     Private Sub RunEditOperation0()
         Designer.EditSelected(LabEngine.FormDesigner.EditOperation.Undo)
+        ' Undo puts a copy of a history entry into the designer without notice, so the window
+        ' follows it like a newly opened project.
+        Project = Designer.Project
     End Sub
 
     Private Sub HandleEditOperation1Click(sender As Object, e As EventArgs)
@@ -247,6 +250,7 @@ Partial Public Class FormFormDesigner
 
     Private Sub RunEditOperation1()
         Designer.EditSelected(LabEngine.FormDesigner.EditOperation.Redo)
+        Project = Designer.Project
     End Sub
 
     Private Sub HandleEditOperation2Click(sender As Object, e As EventArgs)
