@@ -43,4 +43,49 @@ Public Class LabCallerManagerTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub APollPutsTheCalledRowFirstAndTheDiscardedOneBeforeTheWaitingOnes()
+        ResetDatabase()
+        Dim op As [operator]
+        Dim ids As New List(Of Integer)
+        Using db As New LabData
+            op = Seed(db, "Ana", "Jane Doe")
+            For receipt = 1 To 3
+                Dim ct As New clients_tests With {.client = db.Data.clients.First, .operator = op, .testDate = Now, .receiptNumber = receipt}
+                ct.call_messages.Add(New call_messages With {.operator = op})
+                db.Data.clients_tests.Add(ct)
+                db.Data.SaveChanges()
+                ids.Add(ct.call_messages.Single.id)
+            Next
+        End Using
+        ' The window after its login: the poll runs on its own thread and places the rows through Invoke.
+        Using f As New FormMain
+            Dim field = Function(name As String) f.GetType.GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            field("db").SetValue(f, New LabData)
+            field("loggedInOperator").SetValue(f, op)
+            Assert.NotEqual(IntPtr.Zero, f.Handle)
+            Dim poll As New Threading.Thread(Sub() f.GetType.GetMethod("MonitorLoop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, Nothing)) With {.IsBackground = True}
+            poll.Start()
+            Dim panel = CType(field("_FlowLayoutPanelContainer").GetValue(f), Windows.Forms.FlowLayoutPanel)
+            Dim order = Function() String.Join(" ", From row As UserControlClientUI In panel.Controls Select ids.IndexOf(row.CallMessageId))
+            Dim shows = Function(expected As String)
+                            Dim until = Now.AddSeconds(10)
+                            While Now < until AndAlso order() <> expected
+                                Windows.Forms.Application.DoEvents()
+                                Threading.Thread.Sleep(20)
+                            End While
+                            Return order()
+                        End Function
+            Assert.Equal("0 1 2", shows("0 1 2"))
+            ' The second is called and the first discarded.
+            Using db As New LabData
+                db.Data.call_messages.Find(ids(1)).status = 1
+                db.Data.call_messages.Find(ids(0)).status = 3
+                db.Data.SaveChanges()
+            End Using
+            Assert.Equal("1 0 2", shows("1 0 2"))
+            poll.Abort()
+        End Using
+    End Sub
+
 End Class

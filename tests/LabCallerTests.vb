@@ -22,6 +22,12 @@ Public Class LabCallerTests
                                         Return db.Data.call_messages.Single.status = 2
                                     End Using
                                 End Function, 60))
+            ' The announced row flashes red while its call is spoken.
+            Dim pixel As New Drawing.Bitmap(1, 1)
+            Assert.True(WaitFor(Function()
+                                    Drawing.Graphics.FromImage(pixel).CopyFromScreen(1000, 300, 0, 0, pixel.Size)
+                                    Return pixel.GetPixel(0, 0).ToArgb = Drawing.Color.Red.ToArgb
+                                End Function, 4))
             Dim speech = Path.Combine(folder.Dir, "speech")
             Assert.True(WaitFor(Function() Directory.GetFiles(speech, "*.wav").Any, 20))
             Dim said = File.ReadAllText(Directory.GetFiles(speech, "*.txt").Single)

@@ -92,7 +92,8 @@ Public Class FormMain
   Private Sub FormMain_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
 
     If settings Is Nothing Then
-      Application.Exit()
+      ' Exits once Load has returned: Mono still shows the minimized form after Load.
+      BeginInvoke(New MethodInvoker(AddressOf Application.Exit))
       Return
     End If
 
