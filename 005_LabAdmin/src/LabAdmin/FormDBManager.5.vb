@@ -297,29 +297,14 @@ Partial Public Class FormDBManager
 			TextHelpers.CurrentLabData.Data.label_types.Add(newLT)
 
 			Dim res As Integer = TextHelpers.CurrentLabData.Data.SaveChanges
-			ReloadLabelTypeLists()
-
-
-			Select Case MainTabControl.SelectedTab.Name
-				Case SecondaryTabPage.Name
-					RefreshSelection2()
-				Case PrimaryTabPage.Name
-					RefreshSelection()
-			End Select
+			ReloadLabelTypesAndSelection()
 
 		End If
 
 	End Sub
 
 	Private Sub RenameLabelType(ByVal sender As Object, ByVal e As System.EventArgs) Handles EditMenuItem.Click
-		Dim actualItem As label_types = Nothing
-
-		Select Case MainTabControl.SelectedTab.Name
-			Case SecondaryTabPage.Name
-				actualItem = CType(ClientLabelTypeComboBox.SelectedItem, label_types)
-			Case PrimaryTabPage.Name
-				actualItem = CType(LabelTypeComboBox.SelectedItem, label_types)
-		End Select
+		Dim actualItem As label_types = SelectedLabelType()
 
 		If actualItem Is Nothing Then Exit Sub
 
@@ -330,29 +315,14 @@ Partial Public Class FormDBManager
 				actualItem.name = value
 				Dim res As Integer = TextHelpers.CurrentLabData.Data.SaveChanges
 
-				ReloadLabelTypeLists()
-
-
-				Select Case MainTabControl.SelectedTab.Name
-					Case SecondaryTabPage.Name
-						RefreshSelection2()
-					Case PrimaryTabPage.Name
-						RefreshSelection()
-				End Select
+				ReloadLabelTypesAndSelection()
 
 			End If
 		End If
 	End Sub
 
 	Private Sub OnPlaceholderEvent(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeleteMenuItem.Click
-		Dim actualItem As label_types = Nothing
-
-		Select Case MainTabControl.SelectedTab.Name
-			Case SecondaryTabPage.Name
-				actualItem = CType(ClientLabelTypeComboBox.SelectedItem, label_types)
-			Case PrimaryTabPage.Name
-				actualItem = CType(LabelTypeComboBox.SelectedItem, label_types)
-		End Select
+		Dim actualItem As label_types = SelectedLabelType()
 
 		If actualItem Is Nothing Then Exit Sub
 		' A type that labels have stays, as an operator in use does.
@@ -364,9 +334,23 @@ Partial Public Class FormDBManager
 		TextHelpers.CurrentLabData.Data.label_types.Remove(actualItem)
 		Dim res As Integer = TextHelpers.CurrentLabData.Data.SaveChanges
 
+		ReloadLabelTypesAndSelection()
+	End Sub
+
+	' The label type chosen in the label type box of the page shown.
+	Private Function SelectedLabelType() As label_types
+		Select Case MainTabControl.SelectedTab.Name
+			Case SecondaryTabPage.Name
+				Return CType(ClientLabelTypeComboBox.SelectedItem, label_types)
+			Case PrimaryTabPage.Name
+				Return CType(LabelTypeComboBox.SelectedItem, label_types)
+		End Select
+		Return Nothing
+	End Function
+
+	' Reloads both label type lists and the selected label's boxes on the page shown.
+	Private Sub ReloadLabelTypesAndSelection()
 		ReloadLabelTypeLists()
-
-
 		Select Case MainTabControl.SelectedTab.Name
 			Case SecondaryTabPage.Name
 				RefreshSelection2()
