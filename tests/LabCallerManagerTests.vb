@@ -68,12 +68,12 @@ Public Class LabCallerManagerTests
             poll.Start()
             Dim panel = CType(field("_FlowLayoutPanelContainer").GetValue(f), Windows.Forms.FlowLayoutPanel)
             Dim order = Function() String.Join(" ", From row As UserControlClientUI In panel.Controls Select ids.IndexOf(row.CallMessageId))
+            ' The poll's Invoke calls run while the test pumps messages.
             Dim shows = Function(expected As String)
-                            Dim until = Now.AddSeconds(10)
-                            While Now < until AndAlso order() <> expected
-                                Windows.Forms.Application.DoEvents()
-                                Threading.Thread.Sleep(20)
-                            End While
+                            WaitFor(Function()
+                                        Windows.Forms.Application.DoEvents()
+                                        Return order() = expected
+                                    End Function, 10)
                             Return order()
                         End Function
             Assert.Equal("0 1 2", shows("0 1 2"))
