@@ -47,7 +47,7 @@ printer() {
 display() {
   if [ -z "${DISPLAY:-}" ]; then
     pgrep -x Xvfb >/dev/null || rm -f /tmp/.X91-lock /tmp/.X11-unix/X91
-    Xvfb :91 -screen 0 1280x1024x24 >/dev/null 2>&1 &
+    Xvfb :91 -screen 0 1280x1024x24 -noreset >/dev/null 2>&1 &
     export DISPLAY=:91
     sleep 1
   fi

@@ -98,13 +98,22 @@ Public Module Suite
             End Using
         End Function
 
+        ''' <summary>
+        ''' Kills until none is left: a program may start another (LabAutoAdmission starts LabCaller)
+        ''' while the first are killed, and a survivor would take the next test's single-instance start.
+        ''' </summary>
         Public Sub Dispose() Implements IDisposable.Dispose
-            For Each id In Running()
-                Try
-                    Process.GetProcessById(id).Kill()
-                Catch
-                End Try
-            Next
+            Dim ids = Running()
+            While ids.Count > 0
+                For Each id In ids
+                    Try
+                        Process.GetProcessById(id).Kill()
+                    Catch
+                    End Try
+                Next
+                Threading.Thread.Sleep(500)
+                ids = Running()
+            End While
         End Sub
     End Class
 
