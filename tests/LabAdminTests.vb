@@ -36,4 +36,31 @@ Public Class LabAdminTests
         End Using
     End Sub
 
+    ' In-process, on the clients page: the "+" menu's Remove on a type of the user's that two labels have.
+    <Fact>
+    Public Sub RemovingALabelTypeGivesItsLabelsBackTheSystemTypesTheyWereSeededWith()
+        ResetDatabase()
+        Using db As New LabData
+            GetType(LabAdmin.FormDBManager).Assembly.GetType("Actions.TextHelpers").GetField("CurrentLabData").SetValue(Nothing, db)
+            Seed(db, "Ann", "Bob")
+            Dim role As New label_types With {.name = "Role", .guid = Guid.NewGuid.ToString, .isSystemType = False}
+            For Each l In db.Data.labels.Where(Function(x) x.name <> "User Name").ToList
+                l.label_types = role
+            Next
+            db.Data.SaveChanges()
+            Using f As New LabAdmin.FormDBManager
+                Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                GetType(LabAdmin.FormDBManager).GetMethod("ReloadLabelTypeLists", flags).Invoke(f, Nothing)
+                CType(f.Controls.Find("ClientLabelTypeComboBox", True)(0), Windows.Forms.ComboBox).SelectedItem = role
+                ' A refusal's message box is closed, so a type that stays fails the test instead of waiting.
+                Using closer As New Windows.Forms.Timer With {.Interval = 3000, .Enabled = True}
+                    AddHandler closer.Tick, Sub() Windows.Forms.Application.OpenForms.OfType(Of Windows.Forms.Form).Last.Close()
+                    GetType(LabAdmin.FormDBManager).GetMethod("OnPlaceholderEvent", flags).Invoke(f, {Nothing, EventArgs.Empty})
+                End Using
+            End Using
+            Assert.False(db.Data.label_types.Any(Function(t) t.name = "Role"))
+            Assert.Equal({"Name Name", "Password Password", "User Name UserName"}, db.Data.labels.OrderBy(Function(l) l.name).Select(Function(l) l.name & " " & l.label_types.name).ToArray)
+        End Using
+    End Sub
+
 End Class

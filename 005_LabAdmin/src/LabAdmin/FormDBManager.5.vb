@@ -325,11 +325,18 @@ Partial Public Class FormDBManager
 		Dim actualItem As label_types = SelectedLabelType()
 
 		If actualItem Is Nothing Then Exit Sub
-		' A type that labels have stays, as an operator in use does.
-		If actualItem.labels.Any Then
+		' Labels are made only by the seeding, one per system type, in the same order as the types.
+		' So the labels of the removed type go back, in id order, to the system types that no label
+		' has; a type with more labels than such types stays, as an operator in use does.
+		Dim freeTypes = TextHelpers.CurrentLabData.Data.label_types.Where(Function(t) t.isSystemType AndAlso Not t.labels.Any).OrderBy(Function(t) t.id).ToList
+		Dim typeLabels = actualItem.labels.OrderBy(Function(l) l.id).ToList
+		If typeLabels.Count > freeTypes.Count Then
 			MsgBox("The label type is in use and can't be removed.", vbOKOnly Or MsgBoxStyle.Information)
 			Exit Sub
 		End If
+		For i As Integer = 0 To typeLabels.Count - 1
+			typeLabels(i).label_types = freeTypes(i)
+		Next
 
 		TextHelpers.CurrentLabData.Data.label_types.Remove(actualItem)
 		Dim res As Integer = TextHelpers.CurrentLabData.Data.SaveChanges
