@@ -1,9 +1,9 @@
 Imports LabEngine
 Imports Xunit
 
-' Run as a user would: LabAdmin seeds at start and then waits at the login dialog.
 Public Class LabAdminTests
 
+    ' Run as a user would: LabAdmin seeds at start and then waits at the login dialog.
     <Fact>
     Public Sub StartSeedsWhatTheDatabaseLacksAroundTheExistingOperatorAndClient()
         ResetDatabase()
