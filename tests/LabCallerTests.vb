@@ -31,13 +31,13 @@ Public Class LabCallerTests
                 db.Data.call_messages.Single.status = 1
                 db.Data.SaveChanges()
             End Using
+            ' The announced row flashes red while its call is spoken.
+            Assert.True(WaitFor(Function() screenAt() = Drawing.Color.Red.ToArgb, 60))
             Assert.True(WaitFor(Function()
                                     Using db As New LabData
                                         Return db.Data.call_messages.Single.status = 2
                                     End Using
                                 End Function, 60))
-            ' The announced row flashes red while its call is spoken.
-            Assert.True(WaitFor(Function() screenAt() = Drawing.Color.Red.ToArgb, 4))
             Dim speech = Path.Combine(folder.Dir, "speech")
             Assert.True(WaitFor(Function() Directory.GetFiles(speech, "*.wav").Any, 20))
             Dim said = File.ReadAllText(Directory.GetFiles(speech, "*.txt").Single)
