@@ -404,8 +404,8 @@ Public Class FormMain
         While True
             ' About 30 repaints per second, which also paces the flash counters in RenderUI.
             Thread.Sleep(33)
-            If Not pendingTable.SuspendLayout Then
-                Me.Invalidate()
+            If Not pendingTable.SuspendLayout AndAlso IsHandleCreated Then
+                BeginInvoke(New MethodInvoker(AddressOf Invalidate))
             End If
         End While
     End Sub

@@ -65,7 +65,7 @@ Partial Public Class FormDBManager
 			Thread.Sleep(33)
 			If _nameMaxLength > 0 Then
 				_nameMaxLength -= 1
-				FormDesignerView.Invalidate()
+				If FormDesignerView.IsHandleCreated Then FormDesignerView.BeginInvoke(New MethodInvoker(AddressOf FormDesignerView.Invalidate))
 			End If
 		End While
 	End Sub
