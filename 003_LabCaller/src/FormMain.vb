@@ -333,8 +333,11 @@ Public Class FormMain
             End While
             ' End Main Loop
         Else
-            MsgBox(msgErrorTTS, MsgBoxStyle.Critical)
-            Me.Close()
+            ' Shown from the form's own thread with the topmost display as owner, so it stays above it.
+            BeginInvoke(New MethodInvoker(Sub()
+                                              MessageBox.Show(Me, msgErrorTTS, My.Application.Info.AssemblyName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                              Me.Close()
+                                          End Sub))
         End If
     End Sub
 
