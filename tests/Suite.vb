@@ -15,18 +15,20 @@ Public Module Suite
 
     Public ReadOnly BinDir As String = AppDomain.CurrentDomain.BaseDirectory
 
+    Public ReadOnly TestDatabase As String = New MySqlConnectionStringBuilder(New EntityConnectionStringBuilder(ConfigurationManager.ConnectionStrings("LabDataEntities").ConnectionString).ProviderConnectionString).Database
+
     Public Function ServerConnectionString() As String
         Dim entity As New EntityConnectionStringBuilder(ConfigurationManager.ConnectionStrings("LabDataEntities").ConnectionString)
         Return New MySqlConnectionStringBuilder(entity.ProviderConnectionString) With {.Database = ""}.ConnectionString
     End Function
 
     ''' <summary>
-    ''' Drops and recreates labtest, then lets LabData bring it up to the shipped schema.
+    ''' Drops and recreates the tests' database (labtest), then lets LabData bring it up to the shipped schema.
     ''' </summary>
     Public Sub ResetDatabase()
         Using c As New MySqlConnection(ServerConnectionString())
             c.Open()
-            Call New MySqlCommand("SET sql_notes = 0; DROP DATABASE IF EXISTS labtest; CREATE DATABASE labtest", c).ExecuteNonQuery()
+            Call New MySqlCommand("SET sql_notes = 0; DROP DATABASE IF EXISTS " & TestDatabase & "; CREATE DATABASE " & TestDatabase, c).ExecuteNonQuery()
         End Using
         LabData.FinalizeUpgrade()
     End Sub
@@ -59,7 +61,7 @@ Public Module Suite
     End Function
 
     ''' <summary>
-    ''' Copies the build folder to a new folder whose configuration points at labtest, with
+    ''' Copies the build folder to a new folder whose configuration points at the tests' database, with
     ''' settings.dat changed by the caller; programs started there stop with Dispose.
     ''' </summary>
     Public Class ProgramFolder
@@ -73,7 +75,7 @@ Public Module Suite
             For Each f In Directory.GetFiles(BinDir)
                 Dim target = Path.Combine(Dir, Path.GetFileName(f))
                 If f.EndsWith(".config") Then
-                    File.WriteAllText(target, File.ReadAllText(f).Replace("database=labdata", "database=labtest"))
+                    File.WriteAllText(target, File.ReadAllText(f).Replace("database=labdata", "database=" & TestDatabase))
                 Else
                     File.Copy(f, target)
                 End If
