@@ -29,8 +29,8 @@ Public Class ColorEditor
     Public Overrides Sub PaintValue(ByVal e As PaintValueEventArgs)
         Dim g As Graphics = e.Graphics
         Dim bounds As Rectangle = e.Bounds
-        ' A 20x14 cell gives an 18-pixel square inset by one pixel.
-        Dim diameter As Integer = Math.Max(bounds.Width, bounds.Height) - 2
+        ' A 20x14 cell gives a 12-pixel square inset by one pixel.
+        Dim diameter As Integer = Math.Min(bounds.Width, bounds.Height) - 2
         ' For any other value type this stays the default color with alpha 0, so only the
         ' transparency pattern shows.
         Dim current As Color
@@ -86,11 +86,11 @@ Public Class ColorConverter
                 _conversiveType = GetType(Color)
             End If
             If (c.IsNamedColor) Then
-                Return String.Format("'{0}'", c.Name)
+                Return c.Name
             Else
-                ' Unnamed colors become eight hex digits in ARGB order, e.g. A=255, R=16, G=32,
-                ' B=48 gives "#FF102030".
-                Return String.Format("#{0:X2}{1:X2}{2:X2}{3:X2}", c.A, c.R, c.G, c.B)
+                ' Unnamed colors become their four parts in ARGB order, as ConvertFrom reads them,
+                ' e.g. A=255, R=16, G=32, B=48 gives "255,16,32,48".
+                Return String.Format("{0},{1},{2},{3}", c.A, c.R, c.G, c.B)
             End If
         Else
             Return MyBase.ConvertTo(value, destinationType)
