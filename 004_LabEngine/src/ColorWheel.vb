@@ -29,10 +29,10 @@ Public Class ColorWheel
     Private _Brightness As Single = 0.5
 
     ''' <summary>
-    ''' Starts at 0, so until the alpha bar is dragged every colour picked on the field carries
-    ''' alpha 0.
+    ''' Starts opaque, so until the alpha bar is dragged every colour picked on the field carries
+    ''' alpha 255.
     ''' </summary>
-    Private _Alpha As Integer = 0
+    Private _Alpha As Integer = 255
 
     Private _dragTarget As DragTarget = DragTarget.None
 
@@ -516,9 +516,8 @@ Public Class ColorWheel
 
         _UpdatingDisplay = True
 
-        ' A failed parse leaves that channel at 0. Values outside 0..255 make FromArgb throw
-        ' ArgumentException.
-        _ColorHLSRGB = New ColorSpace.HLSRGB(Me.Color.FromArgb(_ColorHLSRGB.Alpha, r, g, b))
+        ' A failed parse leaves that channel at 0. Values outside 0..255 are clamped to that range.
+        _ColorHLSRGB = New ColorSpace.HLSRGB(Me.Color.FromArgb(_ColorHLSRGB.Alpha, Min(Max(r, 0), 255), Min(Max(g, 0), 255), Min(Max(b, 0), 255)))
 
         _UpdatingDisplay = False
 
