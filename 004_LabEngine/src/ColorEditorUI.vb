@@ -87,7 +87,7 @@ Public Class ColorEditorUI
                             colorSwatchSize * 2, colorSwatchSize)
         End Using
 
-        myBounds.Width -= colorSwatchSize * 2 - 2
+        myBounds.Width -= colorSwatchSize * 2 + 2
         ' Text starts two pixels right of the double-width swatch.
         myBounds.X += colorSwatchSize * 2 + 2
         Using b As New SolidBrush(textColor)
