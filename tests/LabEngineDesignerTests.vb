@@ -253,4 +253,13 @@ Public Class LabEngineDesignerTests
         Assert.Equal(RectangleEdgeFilter.TopRight Or RectangleEdgeFilter.BottomRight, border.RadiusEdges)
     End Sub
 
+    <Fact>
+    Public Sub BorderEditorPaintsTheCornersInsideTheValueBox()
+        Using bmp As New Bitmap(80, 40), g = Graphics.FromImage(bmp)
+            g.Clear(Color.White)
+            Call New BorderEditor().PaintValue(New System.Drawing.Design.PaintValueEventArgs(Nothing, RectangleEdgeFilter.TopLeft, g, New Rectangle(40, 20, 20, 16)))
+            Assert.Equal(Color.Black.ToArgb, bmp.GetPixel(44, 24).ToArgb)
+        End Using
+    End Sub
+
 End Class

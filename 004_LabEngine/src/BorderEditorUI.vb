@@ -124,7 +124,7 @@ Public Class BorderEditor
         Dim graphics As Graphics = e.Graphics
         Dim bounds As Rectangle = e.Bounds
         Dim spacing As Integer = 2
-        Dim pnt As Point = New Point(spacing + 1, spacing + 1)
+        Dim pnt As Point = New Point(bounds.X + spacing + 1, bounds.Y + spacing + 1)
         ' Each corner cell takes roughly half the larger side. For 20x16 bounds, sz = 18 and
         ' childsize = (7, 5), since the height loses a further 2.
         Dim sz As Integer = System.Math.Max(bounds.Width, bounds.Height) - 2
@@ -145,7 +145,7 @@ Public Class BorderEditor
             Else
                 graphics.FillRectangle(bgBrush, New Rectangle(pnt, childsize))
             End If
-            pnt.X = spacing + 1
+            pnt.X = bounds.X + spacing + 1
             pnt.Y = bounds.Bottom - childsize.Height - spacing
             If (state And RectangleEdgeFilter.BottomLeft) = RectangleEdgeFilter.BottomLeft Then
                 graphics.FillRectangle(textBrush, New Rectangle(pnt, childsize))
