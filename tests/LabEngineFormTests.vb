@@ -47,6 +47,12 @@ Public Class LabEngineFormTests
     End Sub
 
     <Fact>
+    Public Sub AnUnsetItemEqualsNothing()
+        Dim item As Field = Nothing
+        Assert.True(item = Nothing)
+    End Sub
+
+    <Fact>
     Public Sub RenderDrawsEveryPartAndProjectPrinterPrintsToPdf()
         Dim p = NewProject(Nothing)
         Using bmp As New Bitmap(p.Size.Width, p.Size.Height), g = Graphics.FromImage(bmp)

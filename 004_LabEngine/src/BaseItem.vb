@@ -329,8 +329,8 @@ Public MustInherit Class BaseItem
         Return _Description
     End Function
     Public Shared Operator =(ByVal bi1 As BaseItem, ByVal bi2 As BaseItem) As Boolean
-        ' bi1 must not be Nothing, because Equals is called on it.
-        Return bi1.Equals(bi2)
+        ' Two Nothing items are equal and Nothing equals no item; otherwise Equals decides.
+        Return Object.Equals(bi1, bi2)
     End Operator
     Public Shared Operator <>(ByVal bi1 As BaseItem, ByVal bi2 As BaseItem) As Boolean
         Return Not (bi1 = bi2)
