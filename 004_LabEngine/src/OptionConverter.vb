@@ -59,7 +59,10 @@ Public Class OptionConverter
     ''' the instance is not a Binding.
     ''' </summary>
     Public Overrides Function GetStandardValuesSupported(context As ITypeDescriptorContext) As Boolean
-        Try : ds = context.Instance
+        Try
+            ' The handler goes on the edited Binding once, however often the grid asks.
+            If ds IsNot Nothing Then RemoveHandler ds.PropertyChanged, AddressOf pp
+            ds = context.Instance
             update()
             AddHandler ds.PropertyChanged, AddressOf pp
             Return True
