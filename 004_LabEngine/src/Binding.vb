@@ -357,8 +357,10 @@ Public Class Binding
     End Sub
 
     Public Function Clone() As Object Implements ICloneable.Clone
-        ' The clone is the XML form, not a Binding. Rebuild one with SetFromXML.
-        Return Me.ToXML()
+        ' The copy goes through the XML round trip, so only what ToXML writes is copied.
+        Dim b As New Binding(_prj)
+        b.SetFromXML(Me.ToXML())
+        Return b
     End Function
 #End Region
 
