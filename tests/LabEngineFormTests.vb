@@ -114,6 +114,18 @@ Public Class LabEngineFormTests
         Assert.Equal("Mil Doscientos Treinta y Cuatro", t.ValueFormated)
         t.Value = "21000"
         Assert.Equal("Veintiuno Mil", t.ValueFormated)
+        t.ValueWrittenLanguage = NumberToText.Languages.English
+        t.Value = "300"
+        Assert.Equal("Three Hundred", t.ValueFormated)
+        ' The decimals keep their leading zero, whatever the machine's decimal separator.
+        Assert.Equal("Twelve point Zero Five ", NumberToText.Convert(12.05, NumberToText.Languages.English))
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-ES")
+        Try
+            Assert.Equal("Twelve point Five ", NumberToText.Convert(12.5, NumberToText.Languages.English))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 
 End Class

@@ -20,9 +20,11 @@ Public Class NumberToText
         End If
 
         ' 12.5 gives "12" here and "5" from _GetDecimalPart; the decimal digits are spelled as a
-        ' whole number.
-        IntegerPart = _GetIntegerPart(number)
-        DecimalPart = _GetDecimalPart(number)
+        ' whole number, after one zero word for each leading zero. The text is read with the
+        ' invariant culture, whose decimal separator is fd.
+        IntegerPart = _GetIntegerPart(number.ToString(Globalization.CultureInfo.InvariantCulture))
+        DecimalPart = _GetDecimalPart(number.ToString(Globalization.CultureInfo.InvariantCulture))
+        Dim LeadingZeros As Integer = DecimalPart.Length - DecimalPart.TrimStart("0"c).Length
 
         Select Case language
             Case Languages.Spanish
@@ -31,14 +33,16 @@ Public Class NumberToText
                 ' added then.
                 If DecimalPart <> "0" Then
                     EW = EW & My.Resources.space & _
-                        If(decimalPointName = "", My.Resources.decimalPoint, decimalPointName) & Spanish.Num2Txt(DecimalPart) & My.Resources.space
+                        If(decimalPointName = "", My.Resources.decimalPoint, decimalPointName) & _
+                        String.Concat(Enumerable.Repeat(Spanish.Num2Txt("0") & My.Resources.space, LeadingZeros)) & Spanish.Num2Txt(DecimalPart) & My.Resources.space
                 End If
                 If IsNegative Then EW = My.Resources.negative & EW
             Case Languages.English
                 EW = English.Num2Txt(IntegerPart)
                 If DecimalPart <> "0" Then
                     EW = EW & My.Resources.space & _
-                        If(decimalPointName = "", My.Resources.decimalPoint1, decimalPointName) & English.Num2Txt(DecimalPart) & My.Resources.space
+                        If(decimalPointName = "", My.Resources.decimalPoint1, decimalPointName) & _
+                        String.Concat(Enumerable.Repeat(English.Num2Txt("0") & My.Resources.space, LeadingZeros)) & English.Num2Txt(DecimalPart) & My.Resources.space
                 End If
                 If IsNegative Then EW = My.Resources.negative1 & EW
         End Select
@@ -348,8 +352,8 @@ Public Class NumberToText
                 Case 8 : result = If(isTens, My.Resources.eighty, My.Resources.sevent1)
                 Case 9 : result = If(isTens, My.Resources.nint, My.Resources.eight1)
             End Select
-            ' A space is always appended, so callers join the result without adding one.
-            Return result & My.Resources.space
+            ' A space is appended to any text, so callers join the result without adding one.
+            Return If(result <> "", result & My.Resources.space, "")
         End Function
 
         Private Shared Function UnitsToText(ByVal digit As Integer, ByVal isLastDigit As Boolean) As String
