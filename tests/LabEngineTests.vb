@@ -73,4 +73,35 @@ Public Class LabEngineTests
         End Using
     End Sub
 
+    Private Shared Function Field(Of T)(target As Object, name As String) As T
+        Return CType(target.GetType.GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(target), T)
+    End Function
+
+    <Fact>
+    Public Sub MultiColumnDropDownSurvivesItsFormClosingBeforeItsHandleAndACancelledClosing()
+        ' On a tab page never shown the drop-down gets no handle, so it has no list form yet.
+        Using f As New Windows.Forms.Form, tabs As New TabControl, dd As New MultiColumnDropDown
+            f.Controls.Add(tabs)
+            tabs.TabPages.AddRange({New TabPage, New TabPage})
+            tabs.TabPages(1).Controls.Add(dd)
+            f.Show()
+            Application.DoEvents()
+            f.Close()
+        End Using
+        ' An unsaved-changes prompt cancels the closing: the form stays and its list still opens.
+        Using f As New Windows.Forms.Form, dd As New MultiColumnDropDown
+            f.Controls.Add(dd)
+            Dim cancel As System.ComponentModel.CancelEventHandler = Sub(s, e) e.Cancel = True
+            AddHandler f.Closing, cancel
+            f.Show()
+            Application.DoEvents()
+            f.Close()
+            dd.Items.Add(New MultiColumnDropDown.Item("Alpha"))
+            dd.Status = MultiColumnDropDown.DropDownStatus.Expanded
+            Assert.Equal(MultiColumnDropDown.DropDownStatus.Expanded, dd.Status)
+            RemoveHandler f.Closing, cancel
+            f.Close()
+        End Using
+    End Sub
+
 End Class

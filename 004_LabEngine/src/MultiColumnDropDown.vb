@@ -466,6 +466,8 @@ Public Class MultiColumnDropDown
     End Sub
 
     Private Sub DestroyHost()
+        ' There is no host form yet when this control's handle was never created.
+        If m_hostForm Is Nothing Then Exit Sub
         m_hostForm.Close()
         m_hostForm.Dispose()
     End Sub
@@ -665,12 +667,12 @@ Public Class MultiColumnDropDown
 
     ''' <summary>
     ''' The host form sits in screen coordinates, so the list collapses when the owner form moves.
-    ''' The host form is destroyed when the owner closes.
+    ''' The host form is destroyed when the owner has closed, so not when its closing is cancelled.
     ''' </summary>
     Private Sub MultiColumnDropDown_ParentChanged(sender As Object, e As EventArgs) Handles Me.ParentChanged
         Dim ownerForm = FindForm()
         If ownerForm Is Nothing Then Exit Sub
-        AddHandler ownerForm.Closing, AddressOf ParentForm_Closing
+        AddHandler ownerForm.Closed, AddressOf ParentForm_Closing
         AddHandler ownerForm.Move, AddressOf ParentForm_Move
     End Sub
 
@@ -757,7 +759,7 @@ Public Class MultiColumnDropDown
         PaintBorder(g, rect)
     End Sub
 
-    Private Sub ParentForm_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs)
+    Private Sub ParentForm_Closing(sender As Object, e As EventArgs)
         DestroyHost()
     End Sub
 
