@@ -104,4 +104,37 @@ Public Class LabEngineTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AdvancedListViewEditsTheClickedCellOfAScrolledListAndStopsPollingWhenDisposed()
+        Dim list As New AdvancedListView With {.View = View.Details, .Size = New Size(150, 100)}
+        Using f As New Windows.Forms.Form
+            f.Controls.Add(list)
+            For Each align In {HorizontalAlignment.Left, HorizontalAlignment.Left, HorizontalAlignment.Right}
+                list.Columns.Add("", 100, align)
+            Next
+            Dim item As New AdvancedListView.AdvancedListViewItem("a")
+            item.SubItems.Add(New AdvancedListView.AdvancedListViewSubItem(item, "b"))
+            item.SubItems.Add(New AdvancedListView.AdvancedListViewSubItem(item, "c"))
+            list.Items.Add(item)
+            list.EnableSubItemEdit(True, AdvancedListView.SubItemEditMode.TextBox) = True
+            f.Show()
+            Application.DoEvents()
+            item.Selected = True
+            ' Scrolled 100 to the right, x = 120 is over the third column.
+            Field(Of ScrollBar)(list, "h_scroll").Value = 100
+            Application.DoEvents()
+            Dim at As New MouseEventArgs(MouseButtons.Left, 1, 120, item.Bounds.Top + 2, 0)
+            Dim raise = Sub(c As Control, name As String, e As EventArgs) GetType(Control).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
+            raise(list, "OnMouseMove", at)
+            raise(list, "OnMouseClick", at)
+            raise(list, "OnMouseClick", at)
+            Dim editor = Field(Of TextBox)(list, "textBox")
+            Assert.Equal(HorizontalAlignment.Right, editor.TextAlign)
+            raise(editor, "OnKeyDown", New KeyEventArgs(Keys.Escape))
+            Threading.Thread.Sleep(50)
+            Application.DoEvents()
+        End Using
+        Assert.True(Field(Of Threading.Thread)(list, "_mouseDetector").Join(2000))
+    End Sub
+
 End Class

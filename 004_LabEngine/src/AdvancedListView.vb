@@ -231,10 +231,11 @@ Public Class AdvancedListView
                 comboBox.Visible = False
 
                 If _selectedSubItem2 IsNot Nothing Then
-                    ' Finds the column under X from running width totals. Example: widths 100 and
-                    ' 80 put X = 150 in the second column (100 to 180). At X = 100 the later
-                    ' column wins.
-                    _columnsTotalWidth = 0
+                    ' Finds the column under X from running width totals, starting at the row's
+                    ' left edge, which is left of 0 when the list is scrolled sideways. Example:
+                    ' widths 100 and 80 put X = 150 in the second column (100 to 180). At X = 100
+                    ' the later column wins.
+                    _columnsTotalWidth = Me.SelectedItems(0).Bounds.X
 
                     For Each column As ColumnHeader In Me.Columns
                         If e.X >= _columnsTotalWidth AndAlso e.X <= _columnsTotalWidth + column.Width Then
@@ -408,10 +409,10 @@ Public Class AdvancedListView
 
     ''' <summary>
     ''' Polls every 5 ms and moves the visible editor through Invoke on the UI thread, so its left
-    ''' edge follows the cell when the list scrolls sideways.
+    ''' edge follows the cell when the list scrolls sideways. It stops once the list is disposed.
     ''' </summary>
     Private Sub DetectMouse()
-        While True
+        While Not IsDisposed
             Threading.Thread.Sleep(5)
 
             If textBox.Visible Then
