@@ -106,7 +106,7 @@ Public Class RawPrinterHelper
     ''' length must fit in an Integer.
     ''' </summary>
     Public Shared Function SendFileToPrinter(szPrinterName As String, szFileName As String) As Boolean
-        Dim fs As FileStream = New FileStream(szFileName, FileMode.Open)
+        Dim fs As FileStream = New FileStream(szFileName, FileMode.Open, FileAccess.Read)
         Dim br As BinaryReader = New BinaryReader(fs)
         Dim bytes() As Byte = New Byte(CInt(fs.Length - 1)) {}
         Dim bSuccess As Boolean = False
@@ -145,7 +145,7 @@ Public Class RawPrinterHelper
         Dim bSuccess As Boolean = SendBytesToPrinter(szPrinterName, pBytes, dwCount)
         Marshal.FreeCoTaskMem(pBytes)
 
-        Return True
+        Return bSuccess
     End Function
 
 End Class
