@@ -73,7 +73,7 @@ Public Class LabEngineTests
         End Using
     End Sub
 
-    Private Shared Function Field(Of T)(target As Object, name As String) As T
+    Private Shared Function Member(Of T)(target As Object, name As String) As T
         Return CType(target.GetType.GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(target), T)
     End Function
 
@@ -121,20 +121,20 @@ Public Class LabEngineTests
             Application.DoEvents()
             item.Selected = True
             ' Scrolled 100 to the right, x = 120 is over the third column.
-            Field(Of ScrollBar)(list, "h_scroll").Value = 100
+            Member(Of ScrollBar)(list, "h_scroll").Value = 100
             Application.DoEvents()
             Dim at As New MouseEventArgs(MouseButtons.Left, 1, 120, item.Bounds.Top + 2, 0)
             Dim raise = Sub(c As Control, name As String, e As EventArgs) GetType(Control).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
             raise(list, "OnMouseMove", at)
             raise(list, "OnMouseClick", at)
             raise(list, "OnMouseClick", at)
-            Dim editor = Field(Of TextBox)(list, "textBox")
+            Dim editor = Member(Of TextBox)(list, "textBox")
             Assert.Equal(HorizontalAlignment.Right, editor.TextAlign)
             raise(editor, "OnKeyDown", New KeyEventArgs(Keys.Escape))
             Threading.Thread.Sleep(50)
             Application.DoEvents()
         End Using
-        Assert.True(Field(Of Threading.Thread)(list, "_mouseDetector").Join(2000))
+        Assert.True(Member(Of Threading.Thread)(list, "_mouseDetector").Join(2000))
     End Sub
 
 End Class
