@@ -73,4 +73,68 @@ Public Class LabEngineTests
         End Using
     End Sub
 
+    Private Shared Function Member(Of T)(target As Object, name As String) As T
+        Return CType(target.GetType.GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(target), T)
+    End Function
+
+    <Fact>
+    Public Sub MultiColumnDropDownSurvivesItsFormClosingBeforeItsHandleAndACancelledClosing()
+        ' On a tab page never shown the drop-down gets no handle, so it has no list form yet.
+        Using f As New Windows.Forms.Form, tabs As New TabControl, dd As New MultiColumnDropDown
+            f.Controls.Add(tabs)
+            tabs.TabPages.AddRange({New TabPage, New TabPage})
+            tabs.TabPages(1).Controls.Add(dd)
+            f.Show()
+            Application.DoEvents()
+            f.Close()
+        End Using
+        ' An unsaved-changes prompt cancels the closing: the form stays and its list still opens.
+        Using f As New Windows.Forms.Form, dd As New MultiColumnDropDown
+            f.Controls.Add(dd)
+            Dim cancel As System.ComponentModel.CancelEventHandler = Sub(s, e) e.Cancel = True
+            AddHandler f.Closing, cancel
+            f.Show()
+            Application.DoEvents()
+            f.Close()
+            dd.Items.Add(New MultiColumnDropDown.Item("Alpha"))
+            dd.Status = MultiColumnDropDown.DropDownStatus.Expanded
+            Assert.Equal(MultiColumnDropDown.DropDownStatus.Expanded, dd.Status)
+            RemoveHandler f.Closing, cancel
+            f.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AdvancedListViewEditsTheClickedCellOfAScrolledListAndStopsPollingWhenDisposed()
+        Dim list As New AdvancedListView With {.View = View.Details, .Size = New Size(150, 100)}
+        Using f As New Windows.Forms.Form
+            f.Controls.Add(list)
+            For Each align In {HorizontalAlignment.Left, HorizontalAlignment.Left, HorizontalAlignment.Right}
+                list.Columns.Add("", 100, align)
+            Next
+            Dim item As New AdvancedListView.AdvancedListViewItem("a")
+            item.SubItems.Add(New AdvancedListView.AdvancedListViewSubItem(item, "b"))
+            item.SubItems.Add(New AdvancedListView.AdvancedListViewSubItem(item, "c"))
+            list.Items.Add(item)
+            list.EnableSubItemEdit(True, AdvancedListView.SubItemEditMode.TextBox) = True
+            f.Show()
+            Application.DoEvents()
+            item.Selected = True
+            ' Scrolled 100 to the right, x = 120 is over the third column.
+            Member(Of ScrollBar)(list, "h_scroll").Value = 100
+            Application.DoEvents()
+            Dim at As New MouseEventArgs(MouseButtons.Left, 1, 120, item.Bounds.Top + 2, 0)
+            Dim raise = Sub(c As Control, name As String, e As EventArgs) GetType(Control).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
+            raise(list, "OnMouseMove", at)
+            raise(list, "OnMouseClick", at)
+            raise(list, "OnMouseClick", at)
+            Dim editor = Member(Of TextBox)(list, "textBox")
+            Assert.Equal(HorizontalAlignment.Right, editor.TextAlign)
+            raise(editor, "OnKeyDown", New KeyEventArgs(Keys.Escape))
+            Threading.Thread.Sleep(50)
+            Application.DoEvents()
+        End Using
+        Assert.True(Member(Of Threading.Thread)(list, "_mouseDetector").Join(2000))
+    End Sub
+
 End Class
