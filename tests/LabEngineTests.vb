@@ -11,6 +11,20 @@ Public Class LabEngineTests
         Assert.Equal({"/a/b.wav"}, m.AudioFiles)
     End Sub
 
+    <Fact>
+    Public Sub CallMessageSpeaksAPieceWithPausesAsAnSsmlDocument()
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid.ToString)
+        Environment.SetEnvironmentVariable("LAB_SPEECH_DIR", folder)
+        Using ss As New Speech.Synthesis.SpeechSynthesizer
+            ss.SelectVoice("English (America)")
+            Call New CallMessage("[Client], receipt [ReceiptNumber].", "Jane", "Ana", "123").Play(ss)
+        End Using
+        Dim ssml As New Xml.XmlDocument
+        ssml.Load(IO.Directory.GetFiles(folder, "*.txt").Single)
+        Assert.Equal("speak", ssml.DocumentElement.LocalName)
+        Assert.Equal("http://www.w3.org/2001/10/synthesis", ssml.DocumentElement.NamespaceURI)
+    End Sub
+
 
     <Fact>
     Public Sub SettingsLoadBackWhatWasSavedAndNothingFromAMissingOrBrokenFile()

@@ -75,9 +75,9 @@ Public Class CallMessage
                 PlayAudioFile.Play(Files(i - 1))
             Else
                 If item.Contains(VMTemplateMacText.Silence.GetText) OrElse item.Contains(VMTemplateMacText.TimeSilence.GetText) Then
-                    ' Items with silence markup must go through SpeakSsml, wrapped in a voice
-                    ' element carrying the current voice's culture.
-                    item = "<voice xml:lang=""" & ss.Voice.Culture.ToString & """ xml:gender=""" & ss.Voice.Name & """>" & item & "</voice>"
+                    ' Items with silence markup must go through SpeakSsml, wrapped in a speak root
+                    ' element in the current voice's culture and a voice element naming that voice.
+                    item = "<speak version=""1.0"" xmlns=""http://www.w3.org/2001/10/synthesis"" xml:lang=""" & ss.Voice.Culture.ToString & """><voice name=""" & ss.Voice.Name & """>" & item & "</voice></speak>"
                     If ayncSpeech Then
                         ss.SpeakSsmlAsync(item)
                     Else
