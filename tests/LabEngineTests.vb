@@ -25,6 +25,19 @@ Public Class LabEngineTests
         Assert.Equal("http://www.w3.org/2001/10/synthesis", ssml.DocumentElement.NamespaceURI)
     End Sub
 
+    <Fact>
+    Public Sub AltShowsEachShortcutsKeysInAUsableFont()
+        Using owner As New Windows.Forms.Form, button As New Button With {.Location = New Point(10, 50)}
+            owner.Controls.Add(button)
+            Call New ControlsShortcutKeys(owner).Shortcuts.Add(button, New ControlsShortcutKeys.KeyAction(Keys.Control Or Keys.S, Sub() Return))
+            owner.Show()
+            GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(owner, {New KeyEventArgs(Keys.Menu Or Keys.Alt)})
+            Dim hint = owner.Controls.OfType(Of Windows.Forms.Label).Single
+            Assert.True(hint.Font.GetHeight > 0)
+            Assert.Equal("CTRL+S", hint.Text)
+        End Using
+    End Sub
+
 
     <Fact>
     Public Sub SettingsLoadBackWhatWasSavedAndNothingFromAMissingOrBrokenFile()

@@ -115,7 +115,6 @@ Public Class ControlsShortcutKeys
                 lbl.Visible = True
                 lbl.BringToFront()
             Next
-            boldFont.Dispose()
             Me.m_showShortcuts = True
             Me.m_isShowingShortcuts = False
         End If
@@ -132,7 +131,7 @@ Public Class ControlsShortcutKeys
         If modifiers <> Keys.None Then
             sText = modifiers.ToString()
             If sText.Contains("Control") Then
-                sText = sText.Replace("Control", "+") + "+"
+                sText = sText.Replace("Control", "Ctrl") + "+"
             Else
                 sText += "+"
             End If
@@ -164,6 +163,8 @@ Public Class ControlsShortcutKeys
                     Dim lbl As System.Windows.Forms.Label = DirectCast(obj, System.Windows.Forms.Label)
                     If Object.Equals(lbl.Tag, Me) Then
                         kvp.Key.Parent.Controls.Remove(lbl)
+                        ' The labels share one bold font, released with them.
+                        lbl.Font.Dispose()
                         lbl.Dispose()
                         Exit For
                     End If
