@@ -106,10 +106,10 @@ Public Class ControlsShortcutKeys
                 ' Place the hint above the control, right-aligned if it passes the parent's right
                 ' edge, and below the control if it reaches the parent's top.
                 lbl.Location = New Point(kvp.Key.Left, kvp.Key.Top - lbl.Height)
-                If lbl.Right >= kvp.Key.Parent.Right Then
+                If lbl.Right >= kvp.Key.Parent.ClientSize.Width Then
                     lbl.Left = kvp.Key.Right - lbl.Width
                 End If
-                If lbl.Top <= kvp.Key.Parent.Top Then
+                If lbl.Top <= 0 Then
                     lbl.Top = kvp.Key.Bottom
                 End If
                 lbl.Visible = True
