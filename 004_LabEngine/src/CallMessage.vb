@@ -16,7 +16,8 @@ Public Class CallMessage
     Private Playing As Boolean
 
     Public Sub New(message As String, clientName As String, operatorName As String, receiptNumber As String)
-        Dim msg = message.Replace(VMTemplateMacText.Client.GetText, clientName).Replace(VMTemplateMacText.Operator.GetText, operatorName).Replace(VMTemplateMacText.ReceiptNumber.GetText, FlipTwos(receiptNumber))
+        ' The names are escaped for the SSML of pieces with silence markup; Play unescapes plain pieces.
+        Dim msg = message.Replace(VMTemplateMacText.Client.GetText, clientName.Replace("&", "&amp;").Replace("<", "&lt;")).Replace(VMTemplateMacText.Operator.GetText, operatorName.Replace("&", "&amp;").Replace("<", "&lt;")).Replace(VMTemplateMacText.ReceiptNumber.GetText, FlipTwos(receiptNumber))
         Dim nIndex, nEnd As Integer
         nIndex = 0
         Do
@@ -25,6 +26,7 @@ Public Class CallMessage
             ' The offset of 7 takes the begin tag as seven characters long, so the end tag is
             ' searched after it.
             nEnd = msg.IndexOf(VMTemplateMacText.EndAudioFilesTag.GetText, nIndex + 7)
+            If nEnd = -1 Then Exit Do
             Dim strBeginning = msg.Substring(0, nIndex)
             If strBeginning <> "" Then MessageList.Add(strBeginning)
             strBeginning = msg.Substring(nIndex + 7, nEnd - nIndex - 7)
@@ -84,6 +86,7 @@ Public Class CallMessage
                         ss.SpeakSsml(item)
                     End If
                 Else
+                    item = item.Replace("&lt;", "<").Replace("&amp;", "&")
                     If ayncSpeech Then
                         ss.SpeakAsync(item)
                     Else
