@@ -40,6 +40,13 @@ Public Class LabEngineTests
 
 
     <Fact>
+    Public Sub AutoUpdateReportsItsCheckToAHandlerGivenWhenMade()
+        Dim reported As New Threading.ManualResetEventSlim
+        Dim updater As New AutoUpdate(Sub(sender, e) reported.Set())
+        Assert.True(reported.Wait(20000))
+    End Sub
+
+    <Fact>
     Public Sub SettingsLoadBackWhatWasSavedAndNothingFromAMissingOrBrokenFile()
         Dim path = IO.Path.GetTempFileName()
         Dim settings As New MainSettings With {.CompanyName = "Lab", .ReceiptsPrinterMargins = New Printing.Margins(1, 2, 3, 4)}

@@ -19,9 +19,11 @@ Public Class AutoUpdate
     Event UpdateCheckCompleted(sender As Object, e As AutoUpdateEventArgs)
 
     ''' <summary>
-    ''' Constructor method. Starts background thread for automatic updates.
+    ''' Constructor method. Starts background thread for automatic updates. A handler given here is
+    ''' attached before the thread starts, so it hears even a check that finishes at once.
     ''' </summary>
-    Public Sub New()
+    Public Sub New(Optional updateCheckCompletedHandler As UpdateCheckCompletedEventHandler = Nothing)
+        If updateCheckCompletedHandler IsNot Nothing Then AddHandler UpdateCheckCompleted, updateCheckCompletedHandler
         updateCheckThread = New Thread(AddressOf CheckForUpdatesThread)
         ' Background, so a stalled web request never keeps the process alive on exit.
         updateCheckThread.IsBackground = True
