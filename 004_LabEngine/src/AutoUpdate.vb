@@ -100,30 +100,30 @@ Public Class AutoUpdate
 
     Private Function GetLatestVersionInfo() As Boolean
         Try
-            Dim wc As New Net.WebClient()
-            Dim responseStream As Stream = wc.OpenRead("https://downloads.example/home")
-            Dim reader As New StreamReader(responseStream)
-            Dim strHtml As String = reader.ReadToEnd()
-            Dim hDoc As New HtmlAgilityPack.HtmlDocument()
+            ' Using releases the client, stream and reader also when parsing throws.
+            Using wc As New Net.WebClient(), responseStream As Stream = wc.OpenRead("https://downloads.example/home"), reader As New StreamReader(responseStream)
+                Dim strHtml As String = reader.ReadToEnd()
+                Dim hDoc As New HtmlAgilityPack.HtmlDocument()
 
-            hDoc.LoadHtml(strHtml)
+                hDoc.LoadHtml(strHtml)
 
-            ' SelectNodes returns Nothing when nothing matches, and the resulting exception makes
-            ' this return False.
-            Dim elCol = hDoc.DocumentNode.SelectNodes("//table[@class='sites-layout-name-one-column sites-layout-hbox']/tr/td/div")
-            Dim i = 0
-            ' Cells come in groups of six per row: name, then date, then size.
-            For i = 0 To elCol.Count - 1 Step 6
-                If elCol(i).InnerText = "*.info" Then
-                    ' Date.Parse uses the current culture, so the page's date format must suit it.
-                    _latestVersionDate = Date.Parse(elCol(i + 1).InnerText.Trim)
-                    _latestVersionSize = GetSizeInBytes(elCol(i + 2).InnerText.Trim)
-                    Exit For
-                End If
-            Next
+                ' SelectNodes returns Nothing when nothing matches, and the resulting exception makes
+                ' this return False.
+                Dim elCol = hDoc.DocumentNode.SelectNodes("//table[@class='sites-layout-name-one-column sites-layout-hbox']/tr/td/div")
+                Dim i = 0
+                ' Cells come in groups of six per row: name, then date, then size.
+                For i = 0 To elCol.Count - 1 Step 6
+                    If elCol(i).InnerText Like "*.info" Then
+                        ' Date.Parse uses the current culture, so the page's date format must suit it.
+                        _latestVersionDate = Date.Parse(elCol(i + 1).InnerText.Trim)
+                        _latestVersionSize = GetSizeInBytes(elCol(i + 2).InnerText.Trim)
+                        Exit For
+                    End If
+                Next
 
-            responseStream.Close()
-            reader.Close()
+                responseStream.Close()
+                reader.Close()
+            End Using
         Catch ex As Exception
             Return False
         End Try
