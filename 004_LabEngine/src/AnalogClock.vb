@@ -34,7 +34,7 @@ Public Class AnalogClock
         ' loaded.
         mobjClockUpdater = New Threading.Thread(AddressOf ClockUpdaterEngine)
         ' A background thread does not keep the process alive, so closing the app does not wait on
-        ' this endless loop.
+        ' this loop, which ends once the control is disposed.
         mobjClockUpdater.IsBackground = True
         mobjClockUpdater.Start()
     End Sub
@@ -48,7 +48,7 @@ Public Class AnalogClock
             ' behind the clock. The repaint is asked for on the control's own thread.
             If IsHandleCreated Then BeginInvoke(New MethodInvoker(AddressOf Invalidate))
             Threading.Thread.Sleep(500)
-        Loop
+        Loop Until IsDisposed
 
     End Sub
 
