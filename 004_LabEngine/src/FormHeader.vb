@@ -23,6 +23,10 @@ Public Class FormHeader
     _textBrush.Dispose()
     _headerBrush.Dispose()
     _separatorPen.Dispose()
+    _fontTitle.Dispose()
+    _fontName.Dispose()
+    _fontMoonPhase.Dispose()
+    _fontCompany.Dispose()
   End Sub
 
   Private Sub FormHeader_Load(sender As Object, e As EventArgs) Handles Me.Load
