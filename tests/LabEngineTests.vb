@@ -11,6 +11,40 @@ Public Class LabEngineTests
         Assert.Equal({"/a/b.wav"}, m.AudioFiles)
     End Sub
 
+    <Fact>
+    Public Sub CallMessageSpeaksAPieceWithPausesAsAnSsmlDocument()
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid.ToString)
+        Environment.SetEnvironmentVariable("LAB_SPEECH_DIR", folder)
+        Using ss As New Speech.Synthesis.SpeechSynthesizer
+            ss.SelectVoice("English (America)")
+            Call New CallMessage("[Client], receipt [ReceiptNumber].", "Jane", "Ana", "123").Play(ss)
+        End Using
+        Dim ssml As New Xml.XmlDocument
+        ssml.Load(IO.Directory.GetFiles(folder, "*.txt").Single)
+        Assert.Equal("speak", ssml.DocumentElement.LocalName)
+        Assert.Equal("http://www.w3.org/2001/10/synthesis", ssml.DocumentElement.NamespaceURI)
+    End Sub
+
+    <Fact>
+    Public Sub AltShowsEachShortcutsKeysInAUsableFont()
+        Using owner As New Windows.Forms.Form, button As New Button With {.Location = New Point(10, 50)}
+            owner.Controls.Add(button)
+            Call New ControlsShortcutKeys(owner).Shortcuts.Add(button, New ControlsShortcutKeys.KeyAction(Keys.Control Or Keys.S, Sub() Return))
+            owner.Show()
+            GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(owner, {New KeyEventArgs(Keys.Menu Or Keys.Alt)})
+            Dim hint = owner.Controls.OfType(Of Windows.Forms.Label).Single
+            Assert.True(hint.Font.GetHeight > 0)
+            Assert.Equal("CTRL+S", hint.Text)
+        End Using
+    End Sub
+
+
+    <Fact>
+    Public Sub AutoUpdateReportsItsCheckToAHandlerGivenWhenMade()
+        Dim reported As New Threading.ManualResetEventSlim
+        Dim updater As New AutoUpdate(Sub(sender, e) reported.Set())
+        Assert.True(reported.Wait(20000))
+    End Sub
 
     <Fact>
     Public Sub SettingsLoadBackWhatWasSavedAndNothingFromAMissingOrBrokenFile()

@@ -16,7 +16,8 @@ Public Class CallMessage
     Private Playing As Boolean
 
     Public Sub New(message As String, clientName As String, operatorName As String, receiptNumber As String)
-        Dim msg = message.Replace(VMTemplateMacText.Client.GetText, clientName).Replace(VMTemplateMacText.Operator.GetText, operatorName).Replace(VMTemplateMacText.ReceiptNumber.GetText, FlipTwos(receiptNumber))
+        ' The names are escaped for the SSML of pieces with silence markup; Play unescapes plain pieces.
+        Dim msg = message.Replace(VMTemplateMacText.Client.GetText, clientName.Replace("&", "&amp;").Replace("<", "&lt;")).Replace(VMTemplateMacText.Operator.GetText, operatorName.Replace("&", "&amp;").Replace("<", "&lt;")).Replace(VMTemplateMacText.ReceiptNumber.GetText, FlipTwos(receiptNumber))
         Dim nIndex, nEnd As Integer
         nIndex = 0
         Do
@@ -25,6 +26,7 @@ Public Class CallMessage
             ' The offset of 7 takes the begin tag as seven characters long, so the end tag is
             ' searched after it.
             nEnd = msg.IndexOf(VMTemplateMacText.EndAudioFilesTag.GetText, nIndex + 7)
+            If nEnd = -1 Then Exit Do
             Dim strBeginning = msg.Substring(0, nIndex)
             If strBeginning <> "" Then MessageList.Add(strBeginning)
             strBeginning = msg.Substring(nIndex + 7, nEnd - nIndex - 7)
@@ -75,15 +77,16 @@ Public Class CallMessage
                 PlayAudioFile.Play(Files(i - 1))
             Else
                 If item.Contains(VMTemplateMacText.Silence.GetText) OrElse item.Contains(VMTemplateMacText.TimeSilence.GetText) Then
-                    ' Items with silence markup must go through SpeakSsml, wrapped in a voice
-                    ' element carrying the current voice's culture.
-                    item = "<voice xml:lang=""" & ss.Voice.Culture.ToString & """ xml:gender=""" & ss.Voice.Name & """>" & item & "</voice>"
+                    ' Items with silence markup must go through SpeakSsml, wrapped in a speak root
+                    ' element in the current voice's culture and a voice element naming that voice.
+                    item = "<speak version=""1.0"" xmlns=""http://www.w3.org/2001/10/synthesis"" xml:lang=""" & ss.Voice.Culture.ToString & """><voice name=""" & ss.Voice.Name & """>" & item & "</voice></speak>"
                     If ayncSpeech Then
                         ss.SpeakSsmlAsync(item)
                     Else
                         ss.SpeakSsml(item)
                     End If
                 Else
+                    item = item.Replace("&lt;", "<").Replace("&amp;", "&")
                     If ayncSpeech Then
                         ss.SpeakAsync(item)
                     Else

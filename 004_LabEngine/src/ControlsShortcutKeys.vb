@@ -106,16 +106,15 @@ Public Class ControlsShortcutKeys
                 ' Place the hint above the control, right-aligned if it passes the parent's right
                 ' edge, and below the control if it reaches the parent's top.
                 lbl.Location = New Point(kvp.Key.Left, kvp.Key.Top - lbl.Height)
-                If lbl.Right >= kvp.Key.Parent.Right Then
+                If lbl.Right >= kvp.Key.Parent.ClientSize.Width Then
                     lbl.Left = kvp.Key.Right - lbl.Width
                 End If
-                If lbl.Top <= kvp.Key.Parent.Top Then
+                If lbl.Top <= 0 Then
                     lbl.Top = kvp.Key.Bottom
                 End If
                 lbl.Visible = True
                 lbl.BringToFront()
             Next
-            boldFont.Dispose()
             Me.m_showShortcuts = True
             Me.m_isShowingShortcuts = False
         End If
@@ -132,7 +131,7 @@ Public Class ControlsShortcutKeys
         If modifiers <> Keys.None Then
             sText = modifiers.ToString()
             If sText.Contains("Control") Then
-                sText = sText.Replace("Control", "+") + "+"
+                sText = sText.Replace("Control", "Ctrl") + "+"
             Else
                 sText += "+"
             End If
@@ -164,6 +163,8 @@ Public Class ControlsShortcutKeys
                     Dim lbl As System.Windows.Forms.Label = DirectCast(obj, System.Windows.Forms.Label)
                     If Object.Equals(lbl.Tag, Me) Then
                         kvp.Key.Parent.Controls.Remove(lbl)
+                        ' The labels share one bold font, released with them.
+                        lbl.Font.Dispose()
                         lbl.Dispose()
                         Exit For
                     End If
