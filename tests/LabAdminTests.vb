@@ -63,4 +63,30 @@ Public Class LabAdminTests
         End Using
     End Sub
 
+    ' In-process, on the operators page: a password typed in the selected label's value box.
+    <Fact>
+    Public Sub APasswordTypedOnTheOperatorsPageIsStoredHashed()
+        ResetDatabase()
+        Using db As New LabData
+            GetType(LabAdmin.FormDBManager).Assembly.GetType("Actions.TextHelpers").GetField("CurrentLabData").SetValue(Nothing, db)
+            Dim op = Seed(db, "Ann", "Bob")
+            Using f As New LabAdmin.FormDBManager
+                Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                GetType(LabAdmin.FormDBManager).GetField("_currentOperator", flags).SetValue(f, op)
+                GetType(LabAdmin.FormDBManager).GetMethod("InitializeOperatorsPage", flags).Invoke(f, Nothing)
+                GetType(LabAdmin.FormDBManager).GetMethod("WireUpEvents", flags).Invoke(f, Nothing)
+                ' Mono's lists keep no selection before their handles are made.
+                Dim labels = CType(f.Controls.Find("LabelList", True)(0), Windows.Forms.ListView)
+                Assert.NotEqual(IntPtr.Zero, f.Controls.Find("OperatorsListView", True)(0).Handle)
+                Assert.NotEqual(IntPtr.Zero, labels.Handle)
+                GetType(LabAdmin.FormDBManager).GetMethod("LoadOperators", flags).Invoke(f, {op.id})
+                labels.Items.Cast(Of Windows.Forms.ListViewItem).Single(Function(i) i.Text = "Password").Selected = True
+                f.Controls.Find("EditorTextBox1", True)(0).Text = "new"
+            End Using
+            Dim stored = db.GetOperatorsLabelsByLabelType(LabData.PredefinedFieldTypes.Password).Single.value
+            Assert.NotEqual("new", stored)
+            Assert.True(LabData.VerifyPassword("new", stored))
+        End Using
+    End Sub
+
 End Class

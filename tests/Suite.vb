@@ -41,8 +41,8 @@ Public Module Suite
     End Function
 
     ''' <summary>
-    ''' One operator type, an operator with name, password ("secret") and user name (the name in
-    ''' lower case) labels, and a first client.
+    ''' One operator type, an operator with name, password ("secret", stored hashed) and user name
+    ''' (the name in lower case) labels, and a first client.
     ''' </summary>
     Public Function Seed(db As LabData, operatorName As String, clientName As String) As [operator]
         Dim name = AddLabel(db, LabData.PredefinedFieldTypes.Name)
@@ -50,7 +50,7 @@ Public Module Suite
         Dim userName = AddLabel(db, LabData.PredefinedFieldTypes.UserName)
         Dim op As New [operator] With {.guid = Guid.NewGuid.ToString, .active = True, .operators_types = New operators_types With {.title = "Lab"}}
         op.operators_labels.Add(New operators_labels With {.label = name, .value = operatorName})
-        op.operators_labels.Add(New operators_labels With {.label = password, .value = "secret"})
+        op.operators_labels.Add(New operators_labels With {.label = password, .value = LabData.HashPassword("secret")})
         op.operators_labels.Add(New operators_labels With {.label = userName, .value = operatorName.ToLower})
         db.Data.operators.Add(op)
         Dim c As New client With {.guid = Guid.NewGuid.ToString}

@@ -125,6 +125,32 @@ Public Class LabData
                                                          p.operators_privileges.guid = guid AndAlso p.value)
     End Function
 
+    ''' <summary>
+    ''' The stored form of an operator's password (the value of a label of the Password type): a new
+    ''' random salt and the PBKDF2 (SHA-256) hash of the password with it, in Base64.
+    ''' </summary>
+    Public Shared Function HashPassword(password As String) As String
+        Using pbkdf2 As New Security.Cryptography.Rfc2898DeriveBytes(password, 16, 100000, Security.Cryptography.HashAlgorithmName.SHA256)
+            Return Convert.ToBase64String(pbkdf2.Salt.Concat(pbkdf2.GetBytes(32)).ToArray)
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Whether the password hashes, with the stored salt, to the stored form HashPassword gave.
+    ''' </summary>
+    Public Shared Function VerifyPassword(password As String, stored As String) As Boolean
+        Dim bytes As Byte()
+        Try
+            bytes = Convert.FromBase64String(If(stored, ""))
+        Catch ex As FormatException
+            Return False
+        End Try
+        If bytes.Length <> 48 Then Return False
+        Using pbkdf2 As New Security.Cryptography.Rfc2898DeriveBytes(password, bytes.Take(16).ToArray, 100000, Security.Cryptography.HashAlgorithmName.SHA256)
+            Return pbkdf2.GetBytes(32).SequenceEqual(bytes.Skip(16))
+        End Using
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Data.Dispose()
     End Sub

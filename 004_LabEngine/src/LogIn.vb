@@ -41,7 +41,7 @@ Public Class LogIn
                 Dim selectedOperator = selectedOperators.Single.operatorId
                 Dim password = DB.GetOperatorsLabelsByLabelType(LabData.PredefinedFieldTypes.Password).Where(Function(f) f.operatorId = selectedOperator).Single.value
 
-                If password = TextBoxPassword.Text Then
+                If LabData.VerifyPassword(TextBoxPassword.Text, password) Then
                     DialogResult = Windows.Forms.DialogResult.OK
                     Me.Close()
                 End If

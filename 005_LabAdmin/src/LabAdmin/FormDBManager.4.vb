@@ -78,6 +78,8 @@ Partial Public Class FormDBManager
                         ' A name such as "DOMAIN\name" becomes "name". A name without a backslash
                         ' is kept whole.
                         If aOperatorLabel.value.Contains("\") Then aOperatorLabel.value = aOperatorLabel.value.Split("\")(1)
+                    Case LabEngine.LabData.PredefinedFieldTypes.Password.ToString
+                        aOperatorLabel.value = HashPassword(LabelValue)
                     Case Else
                         aOperatorLabel.value = LabelValue
                 End Select
@@ -255,6 +257,8 @@ Partial Public Class FormDBManager
 
                     If aFieldType = PredefinedFieldTypes.Gender Then
                         aOperatorLabel.value = "Undefined"
+                    ElseIf aFieldType = PredefinedFieldTypes.Password Then
+                        aOperatorLabel.value = HashPassword(DefaultLabelTypes(aFieldType, 3))
                     Else
                         aOperatorLabel.value = DefaultLabelTypes(aFieldType, 3)
                     End If

@@ -210,7 +210,8 @@ Partial Class FormDBManager
         ' Saves and reloads only when the text actually changed, so ending an edit without changes
         ' costs nothing.
         If operatorLabel.value <> e.NewText Then
-            operatorLabel.value = e.NewText
+            ' A password is stored as its hash.
+            operatorLabel.value = If(operatorLabel.label.label_types.guid = LabEngine.LabData.DefaultLabelTypes(LabEngine.LabData.PredefinedFieldTypes.Password, 1), LabEngine.LabData.HashPassword(e.NewText), e.NewText)
             Actions.TextHelpers.CurrentLabData.Data.SaveChanges()
             ' Reloads the labels before the columns are resized, so widths fit the new contents.
             LoadLabels(0, False)

@@ -220,7 +220,7 @@ Partial Class FormDBManager
 
     ''' <summary>
     ''' Adds an operator with the labels of the given operator (the first one when Nothing), each
-    ''' valued with its label name, and the current operator's type.
+    ''' valued with its label name (a password with the hash of it), and the current operator's type.
     ''' </summary>
     Private Sub CreateLabel(ByVal template As [operator])
         If template Is Nothing Then template = TextHelpers.CurrentLabData.Data.operators.First
@@ -229,7 +229,7 @@ Partial Class FormDBManager
         newOperator.operatorTypeId = _currentOperator.operatorTypeId
         newOperator.active = True
         For Each templateLabel In template.operators_labels.ToList
-            newOperator.operators_labels.Add(New operators_labels With {.labelId = templateLabel.labelId, .value = templateLabel.label.name})
+            newOperator.operators_labels.Add(New operators_labels With {.labelId = templateLabel.labelId, .value = If(templateLabel.label.label_types.guid = LabData.DefaultLabelTypes(LabData.PredefinedFieldTypes.Password, 1), LabData.HashPassword(templateLabel.label.name), templateLabel.label.name)})
         Next
         TextHelpers.CurrentLabData.Data.operators.Add(newOperator)
         TextHelpers.CurrentLabData.Data.SaveChanges()
@@ -311,7 +311,8 @@ Partial Class FormDBManager
         Dim currentOperator As [operator] = _selectedOperatorItem.Tag
         Dim operatorLabel = (From lbl In currentOperator.operators_labels Where lbl.labelId = label.id).First
         label.name = DescriptionTextBox.Text
-        operatorLabel.value = EditorTextBox1.Text
+        ' A password typed in the value box is stored as its hash; the stored hash left there is kept.
+        operatorLabel.value = If(operatorLabel.value <> EditorTextBox1.Text AndAlso label.label_types.guid = LabData.DefaultLabelTypes(LabData.PredefinedFieldTypes.Password, 1), LabData.HashPassword(EditorTextBox1.Text), EditorTextBox1.Text)
         TextHelpers.CurrentLabData.Data.SaveChanges()
         _selectedLabelItem.Text = label.name
         _selectedLabelItem.SubItems(1).Text = operatorLabel.value

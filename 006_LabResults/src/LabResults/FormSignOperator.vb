@@ -59,7 +59,7 @@ Public Class FormSignOperator
             If all.Any Then
                 Dim sel = all.First.operator
                 Dim password = DB.GetOperatorsLabelsByLabelType(LabData.PredefinedFieldTypes.PASSWORD).Where(Function(l) l.operatorId = sel.id).Single
-                If password.value = PasswordTextBox.Text Then
+                If LabData.VerifyPassword(PasswordTextBox.Text, password.value) Then
                     If DB.OperatorCanSignForm(sel, Form) Then
                         DialogResult = DialogResult.OK
                         Me.Close()
