@@ -44,6 +44,7 @@ Public Class LogIn
                 If LabData.VerifyPassword(TextBoxPassword.Text, password) Then
                     DialogResult = Windows.Forms.DialogResult.OK
                     Me.Close()
+                    Return
                 End If
             End If
 

@@ -63,6 +63,7 @@ Public Class FormSignOperator
                     If DB.OperatorCanSignForm(sel, Form) Then
                         DialogResult = DialogResult.OK
                         Me.Close()
+                        Return
                     Else
                         LabelError.Text = LabResources.StdStrInvalidCredentials.Replace("%f", Form.forms_categories.name)
                     End If
