@@ -34,6 +34,7 @@ Public Class LabEngineFormTests
         ' The field's outer bounds follow its last part, wherever it was placed.
         p.Fields(0).Types(6).Location = New Point(40, 900)
         CType(p.Fields(0).Types(1), Text).ValueWrittenLanguage = NumberToText.Languages.English
+        p.Fields(0).Types(0).WordWrap = True
         Dim file = Path.GetTempFileName()
         p.Save(file)
         ' An unset text is written as <X /> and comes back as "", written as <X></X>.
@@ -41,6 +42,7 @@ Public Class LabEngineFormTests
         For Each copy In {Project.FromByteArray(Nothing, p.ToByteArray(True), True, False), Project.Load(Nothing, file), CType(p.Clone, Project)}
             Assert.Equal(7, copy.GetAllFieldTypes(True).Count)
             Assert.Equal(NumberToText.Languages.English, CType(copy.Fields(0).Types(1), Text).ValueWrittenLanguage)
+            Assert.False(copy.Fields(0).Types(0).TextFormat.FormatFlags.HasFlag(StringFormatFlags.NoWrap))
             Assert.Equal(xml(p), xml(copy))
         Next
         IO.File.Delete(file)
@@ -76,6 +78,46 @@ Public Class LabEngineFormTests
         printer.PrinterSettings.PrinterName = "PDF"
         printer.Print()
         Assert.True(WaitFor(Function() Directory.Exists(pdfDir) AndAlso Directory.GetFiles(pdfDir).Length > before, 30))
+    End Sub
+
+    <Fact>
+    Public Sub RangeShowsItsLimitsAndMultiFillsOnlyItsOwnBounds()
+        Dim p As New Project(Nothing, False)
+        Dim range As New Range(p) With {.Caption = "Age", .Min = 2, .Max = 8}
+        Assert.Matches("^Age Min: 2[^M]* Max: 8", range.FullString)
+        Dim multi As New Multi(p) With {.Bounds = New Rectangle(100, 100, 100, 30), .ValueBackColor = Color.Red}
+        Using bmp As New Bitmap(300, 300), g = Graphics.FromImage(bmp)
+            multi.Render(g)
+            Assert.Equal(0, (From x In Enumerable.Range(0, 300) From y In Enumerable.Range(0, 300) Where Not multi.Bounds.Contains(x, y) AndAlso bmp.GetPixel(x, y).ToArgb = Color.Red.ToArgb).Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TableSyncsUnevenSubTablesDrawsPastASuspendedOneAndRemeasuresNewText()
+        Dim t As New Table
+        t.Columns.Add(New Table.Cell("A"))
+        t.AddCell("1") : t.AddCell("2")
+        For Each n In {1, 2}
+            Dim s As New Table
+            For i = 1 To n : s.Columns.Add(New Table.Cell("C" & i)) : s.AddCell("x") : Next
+            t.SubTables.Add(s)
+        Next
+        ' Sub-tables of one depth with 1 and 2 columns share their widths.
+        t.AutoSizeTable(True)
+        Assert.Equal(t.SubTables(1).Columns(0).CellWidth, t.SubTables(0).Columns(0).CellWidth)
+        ' The row after a suspended sub-table comes below the row before it.
+        t.SubTables(0).SuspendLayout = True
+        Using bmp As New Bitmap(200, 200), g = Graphics.FromImage(bmp)
+            t.Render(g, New Point(50, 50))
+            Assert.True(t.RenderedRects(2).Y > t.RenderedRects(1).Y)
+            ' Right-aligned text set after a draw still ends at its cell's right edge.
+            Dim cell As New Table.Cell("1", HorizontalAlignment.Right) With {.CellWidth = 100}
+            cell.Render(g, Point.Empty, 100)
+            cell.Text = "WWWWWWWW"
+            g.Clear(Color.White)
+            cell.Render(g, Point.Empty, 100)
+            Assert.Equal(0, (From x In Enumerable.Range(102, 98) From y In Enumerable.Range(0, 40) Where bmp.GetPixel(x, y).ToArgb <> Color.White.ToArgb).Count)
+        End Using
     End Sub
 
     Private Class PagePrinter

@@ -978,7 +978,10 @@ Partial Public Class FieldTypes
             If b.Length > 0 Then
                 Dim ms As System.IO.MemoryStream = New System.IO.MemoryStream(b)
                 Try
-                    bmp = New Bitmap(ms)
+                    ' A copy, because a bitmap needs its source stream open for its whole life.
+                    Using src As New Bitmap(ms)
+                        bmp = New Bitmap(src)
+                    End Using
                 Catch
                 End Try
                 ms.Close()
@@ -1177,11 +1180,11 @@ Partial Public Class FieldTypes
             End Select
 
             Dim b2 As New SolidBrush(ValueBackColor)
-            g.FillRectangle(b2, p.X + ValuePadding, InnerBounds.Top, InnerBounds.Right, InnerBounds.Bottom)
+            g.FillRectangle(b2, p.X + ValuePadding, InnerBounds.Top, InnerBounds.Right - p.X - ValuePadding, InnerBounds.Height)
             b2.Dispose()
 
             If _mode_value = SelectionMode.Single Then
-                Dim r = New Rectangle(p.X + ValuePadding, p.Y - ValueSize.Height - 8, rvalues.Width - s.Width - ValuePadding, p.Y)
+                Dim r = New Rectangle(p.X + ValuePadding, p.Y - ValueSize.Height - 8, rvalues.Width - s.Width - ValuePadding, ValueSize.Height + 8)
                 ValueBounds = r
                 Using p2 = New Pen(ForeColor)
                     g.DrawLine(p2, p.X + ValuePadding, p.Y, InnerBounds.Right(), p.Y)
@@ -1541,7 +1544,7 @@ Partial Public Class FieldTypes
                 Catch ex As Exception
                     s_max = _max_value
                 End Try
-                Dim tmp As String = "Min: {0}" & ValueCustomFormat & " Max: {1}" & ValueCustomFormat & "{3}"
+                Dim tmp As String = "{0} Min: {1}" & ValueCustomFormat & " Max: {2}" & ValueCustomFormat & "{3}"
                 Return String.Format(tmp, Caption, s_min, s_max, _unit_value)
             End Get
         End Property
@@ -2271,10 +2274,10 @@ exitproc:
             Dim tr4tbindex As Boolean = Integer.TryParse(xml.Elements(xtabindex).Value, _tindex)
             Dim tr4tbstop As Boolean = Boolean.TryParse(xml.Elements(xtabstop).Value, _stab)
             Dim tmpa As ContentAlignment = ContentAlignment.BottomLeft
-            ' Alignment and Padding go through their setters and notify; an unknown alignment
-            ' name keeps the current one.
+            ' Alignment, WordWrap and Padding go through their setters and notify; an unknown
+            ' alignment name keeps the current one.
             If [Enum].TryParse(xml.Elements(xalign).Value, tmpa) Then Alignment = tmpa
-            _wordwrap = Project.ParseString(Of Boolean)(xml.Elements(xwwrap).Value)
+            WordWrap = Project.ParseString(Of Boolean)(xml.Elements(xwwrap).Value)
             Padding = Project.ParseString(Of Padding)(xml.Elements(xpad).Value)
             _border_value.SetFromXML(xml.Elements(xborder)(0))
         End Sub

@@ -113,13 +113,17 @@ Public Class Table
     ''' depth; widths 80 and 120 leave 120.
     ''' </summary>
     Private Sub SyncCellWidth_Parent(t As Table, Optional level As Integer = 0)
-        If t.SubTables.Count <= level Then Exit Sub
+        If t.SubTables.Count = 0 Then Exit Sub
 
         Dim cellWidths() As Integer
         If Not _SyncCellWidth.ContainsKey(level) Then
-            ReDim cellWidths(t.SubTables(level).Columns.Count - 1)
+            ReDim cellWidths(-1)
             _SyncCellWidth.Add(level, cellWidths)
         End If
+        ' The array grows to the widest sub-table met at this depth.
+        cellWidths = _SyncCellWidth(level)
+        ReDim Preserve cellWidths(Math.Max(cellWidths.Length, t.SubTables.Max(Function(s) s.Columns.Count)) - 1)
+        _SyncCellWidth(level) = cellWidths
 
         For Each s In t.SubTables
             For c = 0 To s.Columns.Count - 1
@@ -204,8 +208,9 @@ Public Class Table
 
 #Region "Rendering"
     Public Function Render(g As Graphics, p As Point) As Point
-        ' Returns the default point (0,0) and leaves RenderedRects as they were.
-        If SuspendLayout Then Return Nothing
+        ' Returns the start point, so a parent goes on from there, and leaves RenderedRects as they
+        ' were.
+        If SuspendLayout Then Return p
 
         RenderedRects.Clear()
         ' With no cells, the header is not drawn either and RenderedRects stays empty.
@@ -300,6 +305,7 @@ Public Class Table
             End Get
             Set(value As String)
                 _text = value
+                _textwidth = 0
                 CalculateHeight()
             End Set
         End Property
@@ -321,6 +327,7 @@ Public Class Table
             End Get
             Set(value As Font)
                 _font = value
+                _textwidth = 0
                 CalculateHeight()
             End Set
         End Property
@@ -413,7 +420,7 @@ Public Class Table
                 End Using
             End If
 
-            ' Measured on the first draw only and reused afterwards.
+            ' Measured on the first draw after the text or font is set, and reused afterwards.
             If _textwidth = 0 Then _textwidth = CInt(g.MeasureString(_text, _font).Width)
             _stringFormat.Trimming = Trimming
             Using b As New SolidBrush(ForeColor)
