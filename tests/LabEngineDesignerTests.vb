@@ -175,6 +175,9 @@ Public Class LabEngineDesignerTests
         d.SetSelectedItems(New List(Of BaseItem) From {p.Fields(0), p.Fields(1)})
         d.AlignSelected(FormDesigner.ItemsFormatMode.Lefts)
         Assert.Equal(New Point(40, 110), age.Location)
+        ' A left click does not open the field menu.
+        d.Click(100, 50)
+        Assert.False(CType(GetType(FormDesigner).GetProperty("FieldOptionsMenu", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(d), ContextMenuStrip).Visible)
         d.DoLink = True
         d.Click(100, 50) : d.Click(100, 120)
         Assert.Equal(age.GUID, nameText.ReferenceFieldType)
@@ -224,7 +227,11 @@ Public Class LabEngineDesignerTests
     <Fact>
     Public Sub GridRulerAndZoomDrawAsTheSettingsSay()
         Host()
+        ' A settings change repaints the designer, with undo off too.
+        Dim repaints = 0
+        AddHandler d.Invalidated, Sub() repaints += 1
         p.Settings.GridColor = Color.Red
+        Assert.True(repaints > 0)
         Assert.True(d.Count(Color.Red) > 0)
         p.Settings.ShowGrid = False
         Assert.Equal(0, d.Count(Color.Red))

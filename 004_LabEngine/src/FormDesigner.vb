@@ -331,8 +331,8 @@ Partial Public Class FormDesigner
         Set(ByVal Value As Project)
 
             ' This is a reference comparison, so assigning the same project again changes nothing.
-            ' The history restarts with a clone of the new project at index 0, and repaint
-            ' handlers are attached only when undo is enabled.
+            ' The history restarts with a clone of the new project at index 0 when undo is enabled;
+            ' the repaint handlers are attached either way.
             If mpobjProject IsNot Value Then
                 ' Note the code for project changed
                 mpobjProject = Value
@@ -348,6 +348,8 @@ Partial Public Class FormDesigner
                         mlistProjects.Add(CType(mpobjProject.Clone, Project))
                         mblnRecordHistory = True
                     End If
+                ElseIf mpobjProject IsNot Nothing Then
+                    AddProjectHandling()
                 End If
 
 
@@ -927,8 +929,8 @@ Partial Public Class FormDesigner
                     Next childItem
                     ngSelectionStartPoint = Rectangle.Empty
                 End If
-            Else
-                ' Outside rubber-band mode, any mouse button here opens the field menu.
+            ElseIf e.Button = Windows.Forms.MouseButtons.Right Then
+                ' Outside rubber-band mode, the right button opens the field menu.
                 FieldOptionsMenu.Show(Me, e.Location)
             End If
         End If
