@@ -40,6 +40,7 @@ Public Class Field
             End Try
             ' The clip is restored before the border, so borders are drawn unclipped.
             g.Clip = clip_old
+            clip.Dispose()
             ft.BoundsBorder.Render(g, ft.Bounds)
         Next
         _bounds_border.Render(g, MyBase.Bounds)
@@ -62,6 +63,12 @@ Public Class Field
                     If _types.Count > 1 Then
                         ft.Location = New Point(Me.Bounds(True).Left, Me.Bounds(True).Bottom)
                     End If
+                Next
+            Case Collections.Specialized.NotifyCollectionChangedAction.Remove
+                For Each it In e.OldItems
+                    Dim ft = CType(it, FieldTypes.FieldType)
+                    RemoveHandler ft.PropertyChanged, AddressOf FieldType_PropertyChanged
+                    RemoveHandler ft.BoundsBorder.PropertyChanged, AddressOf FieldType_PropertyChanged
                 Next
         End Select
         ' This runs for every collection action, including removals.
@@ -91,7 +98,7 @@ Public Class Field
     Sub UpdateBounds()
         ' Example: parts (0,0,10,10) and (5,20,10,5) give (0,0,15,25). With no parts, X and Y stay
         ' Integer.MaxValue and the size is negative.
-        Dim left = Integer.MaxValue, top = Integer.MaxValue, right = 0, bottom = 0
+        Dim left = Integer.MaxValue, top = Integer.MaxValue, right = If(_types.Any, Integer.MinValue, 0), bottom = If(_types.Any, Integer.MinValue, 0)
         For Each etIt In _types
             left = Math.Min(left, etIt.Bounds.X)
             top = Math.Min(top, etIt.Bounds.Y)
