@@ -57,7 +57,7 @@ Public Class FormLogViewer
         Do
             Application.DoEvents()
             Thread.Sleep(100)
-        Loop While autoRefreshThread.ThreadState = ThreadState.Background
+        Loop While autoRefreshThread.IsAlive
         'Wait for thread to die.
     End Sub
 
@@ -100,8 +100,9 @@ Public Class FormLogViewer
     End Sub
 
     Private Sub LoadLog()
-        ' Load log into list.
+        ' Load log into list. The cached items show the old log, so they go too.
         log.Clear()
+        myCache = Nothing
         If File.Exists(FormMain.LogFileName) Then
             Try
 

@@ -126,7 +126,7 @@ Public Class FormMain
 
       Dim labCaller As Diagnostics.Process() = Diagnostics.Process.GetProcessesByName("LabCaller")
       If labCaller.Length = 0 Then
-        Diagnostics.Process.Start("LabCaller.exe")
+        Diagnostics.Process.Start(Path.Combine(My.Application.Info.DirectoryPath, "LabCaller.exe"))
         Log(LogEntryTypes.INFO, "Staring LabCaller")
       ElseIf labCaller.Length = 1 Then
         If Not labCaller(0).Responding Then
@@ -134,7 +134,7 @@ Public Class FormMain
           labCaller(0).Kill()
           Thread.Sleep(250)
           Log(LogEntryTypes.INFO, "Re-staring LabCaller")
-          Diagnostics.Process.Start("LabCaller.exe")
+          Diagnostics.Process.Start(Path.Combine(My.Application.Info.DirectoryPath, "LabCaller.exe"))
         End If
       End If
       For i As Integer = 0 To labCaller.Length - 1
@@ -321,10 +321,11 @@ Public Class FormMain
     End If
 
     Dim clientLabels = db.GetClientsLabelsByLabelType(LabData.PredefinedFieldTypes.NameText)
+    ' A client's name label means there is a first client to take the label ids from.
     If clientLabels.Count > 0 Then
       labelNameId = clientLabels.First.labelId
+      clientsLabels = (From kv In db.Data.clients.First.clients_labels Select kv.labelId).ToList
     End If
-    clientsLabels = (From kv In db.Data.clients.First.clients_labels Select kv.labelId).ToList
 
     db.Dispose()
 
@@ -505,7 +506,11 @@ Public Class FormMain
         End If
 
         db.Data.Configuration.AutoDetectChangesEnabled = True
-        db.Data.SaveChanges()
+        Try
+          db.Data.SaveChanges()
+        Catch ex As Exception
+          Log(LogEntryTypes.ERRN, "Error saving line: '" & logEntry & "': " & ex.Message)
+        End Try
 
       Next
 
