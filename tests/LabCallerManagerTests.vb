@@ -84,7 +84,51 @@ Public Class LabCallerManagerTests
                 db.Data.SaveChanges()
             End Using
             Assert.Equal("1 0 2", shows("1 0 2"))
+            ' With every row discarded there is nothing left to call.
+            Using db As New LabData
+                db.Data.call_messages.Find(ids(1)).status = 3
+                db.Data.call_messages.Find(ids(2)).status = 3
+                db.Data.SaveChanges()
+            End Using
+            Dim pending = CType(field("_LabelPending").GetValue(f), Windows.Forms.Label)
+            Assert.True(WaitFor(Function()
+                                    Windows.Forms.Application.DoEvents()
+                                    Return pending.Text.EndsWith(": 0")
+                                End Function, 10))
+            Assert.False(CType(field("_ButtonCallNext").GetValue(f), Windows.Forms.Button).Enabled)
             poll.Abort()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AcceptingARowWhoseMessageIsGoneReturns()
+        ResetDatabase()
+        Dim opId, id As Integer
+        Using db As New LabData
+            Dim op = Seed(db, "Ana", "Jane Doe")
+            Dim ct As New clients_tests With {.client = db.Data.clients.First, .operator = op, .testDate = Now, .receiptNumber = 7}
+            ct.call_messages.Add(New call_messages With {.operator = op, .status = 3})
+            db.Data.clients_tests.Add(ct)
+            db.Data.SaveChanges()
+            opId = op.id
+            id = ct.call_messages.Single.id
+        End Using
+        Using host As New System.Windows.Forms.Form, db As New LabData
+            Dim row As New UserControlClientUI(db.Data.call_messages.Find(id), opId)
+            host.Controls.Add(row)
+            host.Show()
+            ' The message is removed elsewhere meanwhile.
+            Using other As New LabData
+                other.Data.call_messages.Remove(other.Data.call_messages.Find(id))
+                other.Data.SaveChanges()
+            End Using
+            Dim accept As New Threading.Thread(Sub() row.Accept()) With {.IsBackground = True}
+            accept.Start()
+            Dim returned = accept.Join(30000)
+            accept.Abort()
+            Assert.True(returned)
+            Assert.False(row.IsBusy)
+            row.Close()
         End Using
     End Sub
 

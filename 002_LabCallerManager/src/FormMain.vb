@@ -49,7 +49,7 @@ Public Class FormMain
 
         FormHeaderCtrl.Stop()
 
-        If monitorThread IsNot Nothing AndAlso monitorThread.ThreadState = ThreadState.Running Then
+        If monitorThread IsNot Nothing AndAlso monitorThread.IsAlive Then
             monitorThread.Abort()
 
             Application.DoEvents()
@@ -223,7 +223,7 @@ Public Class FormMain
 
             ' The upper bound is inclusive. For example, 5 messages and 2 status 3 messages give i
             ' = 0 to 6.
-            For i = 0 To Math.Min(pageSize, messages.Count + newMessages.Count - 1)
+            For i = 0 To Math.Min(pageSize - 1, messages.Count + newMessages.Count - 1)
                 message = Nothing
                 If i - extraStartIndex < messages.Count Then
                     message = messages(i - extraStartIndex)
@@ -279,7 +279,8 @@ Public Class FormMain
                         Me.ButtonCallNext.Tag = True
                     End If
 
-                    Me.ButtonCallNext.Enabled = messages.All(Function(cm) cm.status = 0 OrElse cm.status = 3)
+                    ' Nor is a next client called while one of the operator's calls is still open.
+                    Me.ButtonCallNext.Enabled = Me.ButtonCallNext.Enabled AndAlso messages.All(Function(cm) cm.status = 0 OrElse cm.status = 3)
 
                     ' startedMessages is not limited by Take, so the count can exceed pageSize,
                     ' shown as "20/35".

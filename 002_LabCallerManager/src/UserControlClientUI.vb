@@ -113,28 +113,32 @@ Public Class UserControlClientUI
         End If
         mIsBusy = True
 
-        StartFlashing()
-        ' The row is saved twice, first with status -1 and index 0, then with status 1 and the
-        ' raised call count. The two SaveChanges calls must stay in this order.
-        mCallMessage.status = -1 ' Temporaly status while we grab the call index
-        mCallMessage.index = 0
-        mDB.Data.SaveChanges()
+        ' A failed save frees the row again; its error goes on to the caller.
+        Try
+            StartFlashing()
+            ' The row is saved twice, first with status -1 and index 0, then with status 1 and the
+            ' raised call count. The two SaveChanges calls must stay in this order.
+            mCallMessage.status = -1 ' Temporaly status while we grab the call index
+            mCallMessage.index = 0
+            mDB.Data.SaveChanges()
 
-        mCallMessage.status = 1
-        mCallMessage.callCount += 1
-        mCallMessage.operatorId = mOpId
-        mDB.Data.SaveChanges()
+            mCallMessage.status = 1
+            mCallMessage.callCount += 1
+            mCallMessage.operatorId = mOpId
+            mDB.Data.SaveChanges()
 
-        IsLastCalled = True
+            IsLastCalled = True
 
-        If Not sw.IsRunning Then
-            sw.Start()
-        End If
+            If Not sw.IsRunning Then
+                sw.Start()
+            End If
 
-        UpdateStatus()
+            UpdateStatus()
 
-        RaiseEvent ClientCalled(Me, New EventArgs)
-        mIsBusy = False
+            RaiseEvent ClientCalled(Me, New EventArgs)
+        Finally
+            mIsBusy = False
+        End Try
 
     End Sub
 
@@ -206,21 +210,23 @@ Public Class UserControlClientUI
 
         ' Discarding an already discarded entry removes it through a forced Accept. That call
         ' skips the busy check, so mIsBusy is cleared below.
-        If mCallMessage.status = 3 Then
-            Accept(True)
-        Else
-            mCallMessage.status = 3
-            mCallMessage.index = mDB.Data.call_messages.Max(Function(x) x.index) + 1
+        Try
+            If mCallMessage.status = 3 Then
+                Accept(True)
+            Else
+                mCallMessage.status = 3
+                mCallMessage.index = mDB.Data.call_messages.Max(Function(x) x.index) + 1
 
-            sw.Reset()
-            mDB.Data.SaveChanges()
-            UpdateStatus()
-        End If
-
-        ButtonAccept.Enabled = True
-        ButtonDiscard.Enabled = True
-        ButtonCall.Enabled = True
-        mIsBusy = False
+                sw.Reset()
+                mDB.Data.SaveChanges()
+                UpdateStatus()
+            End If
+        Finally
+            ButtonAccept.Enabled = True
+            ButtonDiscard.Enabled = True
+            ButtonCall.Enabled = True
+            mIsBusy = False
+        End Try
     End Sub
 
     Public Sub Accept(Optional force As Boolean = False)
@@ -243,19 +249,19 @@ Public Class UserControlClientUI
             End If
         End Try
 
-        ' SaveChanges is retried every 250 ms, with messages pumped between tries, and the loop
-        ' only exits after a save succeeds.
-        While True
+        ' SaveChanges is retried every 250 ms, with messages pumped between tries, up to 20 times;
+        ' a save that still fails is given up and the next poll shows the row as it stands.
+        For attempt As Integer = 1 To 20
             Try
                 mDB.Data.SaveChanges()
             Catch ex As Exception
                 Threading.Thread.Sleep(250)
                 Application.DoEvents()
-                Continue While
+                Continue For
             End Try
 
-            Exit While
-        End While
+            Exit For
+        Next
 
         If force = False Then
             mIsBusy = False
