@@ -45,4 +45,78 @@ Public Class LabCallerTests
         End Using
     End Sub
 
+    Private Function Field(f As LabCaller.FormMain, name As String) As Object
+        Return GetType(LabCaller.FormMain).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
+    End Function
+
+    ''' <summary>
+    ''' Runs the display's Load without showing it: the poll runs on its own thread and nothing is painted.
+    ''' </summary>
+    Private Sub LoadUnshown(f As LabCaller.FormMain)
+        GetType(LabCaller.FormMain).GetMethod("FormMain_Load", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {f, EventArgs.Empty})
+    End Sub
+
+    Private Sub StopThreads(f As LabCaller.FormMain)
+        CType(Field(f, "monitorThread"), Threading.Thread).Abort()
+        CType(Field(f, "renderThread"), Threading.Thread).Abort()
+    End Sub
+
+    <Fact>
+    Public Sub TheAnnouncedRowStillFlashesAfterTheNextPoll()
+        ResetDatabase()
+        Using db As New LabData
+            Dim op = Seed(db, "Ana", "Jane Doe")
+            Dim ct As New clients_tests With {.client = db.Data.clients.First, .operator = op, .testDate = Now, .receiptNumber = 123}
+            ct.call_messages.Add(New call_messages With {.operator = op, .status = 1})
+            db.Data.clients_tests.Add(ct)
+            db.Data.SaveChanges()
+        End Using
+        Using f As New LabCaller.FormMain
+            LoadUnshown(f)
+            Try
+                Dim rows = Function() CType(Field(f, "pendingClients"), IList)
+                Dim flashes = Function(row As Object) CBool(row.GetType.GetProperty("Flash").GetValue(row))
+                Assert.True(WaitFor(Function() flashes(rows()(0)), 30))
+                ' The poll after the announcement builds its rows anew; with nothing painted the flash has not run out.
+                Dim announced = rows()
+                Assert.True(WaitFor(Function() rows() IsNot announced, 30))
+                Assert.True(flashes(rows()(0)))
+            Finally
+                StopThreads(f)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ARowLeavingAsAnotherArrivesIsReplacedInTheTable()
+        ResetDatabase()
+        Dim ids As New List(Of Integer)
+        Using db As New LabData
+            Dim op = Seed(db, "Ana", "Jane Doe")
+            For receipt = 1 To 2
+                Dim ct As New clients_tests With {.client = db.Data.clients.First, .operator = op, .testDate = Now, .receiptNumber = receipt}
+                ct.call_messages.Add(New call_messages With {.operator = op, .status = If(receipt = 1, 2, 0)})
+                db.Data.clients_tests.Add(ct)
+                db.Data.SaveChanges()
+                ids.Add(ct.call_messages.Single.id)
+            Next
+        End Using
+        Using f As New LabCaller.FormMain
+            LoadUnshown(f)
+            Try
+                Dim table = CType(Field(f, "pendingTable"), Table)
+                Assert.True(WaitFor(Function() table.Cells(0).Text = "1", 30))
+                ' In one poll the first leaves the queue and the second joins it.
+                Using db As New LabData
+                    db.Data.call_messages.Remove(db.Data.call_messages.Find(ids(0)))
+                    db.Data.call_messages.Find(ids(1)).status = 2
+                    db.Data.SaveChanges()
+                End Using
+                Assert.True(WaitFor(Function() table.Cells(0).Text = "2", 30))
+            Finally
+                StopThreads(f)
+            End Try
+        End Using
+    End Sub
+
 End Class

@@ -195,7 +195,8 @@ Public Class FormMain
                                 newStatus = -1
                             End If
 
-                            newPending.Add(New PendingClient(cm, existing.ClientName, existing.OperatorName, existing.ReceiptNumber, newStatus))
+                            ' A flash under way carries over to the rebuilt row.
+                            newPending.Add(New PendingClient(cm, existing.ClientName, existing.OperatorName, existing.ReceiptNumber, newStatus) With {.Flash = existing.Flash, .FlashCount = existing.FlashCount, .FlashOn = existing.FlashOn})
                         End If
                     Next
                     pendingClients = newPending
@@ -228,14 +229,16 @@ Public Class FormMain
                                 ' appended.
                                 If pendingClients(i).CallMessage.status = 3 Then
                                     ' A client that is being polled is at the same table
-                                    pendingClients.Insert(i, New PendingClient(cm, clientName, operatorName, receiptNumber, -1))
+                                    pendingClients.Insert(i, New PendingClient(cm, clientName, operatorName, receiptNumber, 0))
                                     IsOnList = False
                                     Exit For
                                 End If
                             Next
 
+                            ' A new row passes 0, so its status differs from LastStatus and the table is
+                            ' rebuilt with it even when the count is unchanged.
                             If IsOnList Then
-                                pendingClients.Add(New PendingClient(cm, clientName, operatorName, receiptNumber, -1))
+                                pendingClients.Add(New PendingClient(cm, clientName, operatorName, receiptNumber, 0))
                             End If
                         End If
                     Next
