@@ -136,6 +136,12 @@ Public Class LabEngineTests
             RemoveHandler f.Closing, cancel
             f.Close()
         End Using
+        ' Mono still sends the disposed list form a paint when the next window shows: it comes here
+        ' and not in a later test.
+        Using f As New Windows.Forms.Form
+            f.Show()
+            Application.DoEvents()
+        End Using
     End Sub
 
     <Fact>
