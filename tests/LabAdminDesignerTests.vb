@@ -76,6 +76,17 @@ Public Class LabAdminDesignerTests
                 Member(Of ToolStripMenuItem)(f, "_MenuItem05").PerformClick()
                 Assert.True(IO.File.Exists(copy) AndAlso designer.Project.HasChanged)
                 IO.File.Delete(copy)
+                ' Edit > Delete on one part of a two-part field: the field's node in the tree loses that part's node.
+                Dim two As New Field(designer.Project)
+                Dim part As New FieldTypes.Text(designer.Project)
+                two.Types.Add(New FieldTypes.Text(designer.Project))
+                two.Types.Add(part)
+                designer.Project.Fields.Add(two)
+                designer.SetSelectedItems(New List(Of BaseItem) From {part})
+                Pump(0.5)
+                Member(Of ToolStripMenuItem)(f, "_MenuItem13").PerformClick()
+                Pump(0.5)
+                Assert.Equal(1, Member(Of TreeView)(f, "_FileTree").Nodes.Cast(Of TreeNode).Single(Function(n) n.Tag Is two).Nodes.Count)
                 Member(Of ToolStripMenuItem)(f, "_MenuItem04").PerformClick()
                 ' File > Print after File > Print preview (closed here once it is shown) reaches the printer.
                 Dim closer As New Timer With {.Interval = 1500, .Enabled = True}
@@ -104,7 +115,19 @@ Public Class LabAdminDesignerTests
                 ' The title follows too: the old form's name is gone.
                 Assert.DoesNotContain("Old", f.Text)
                 Pump(0.5)
+                ' Closing it with changes: Yes saves the new form to the file chosen in the Save As dialog.
+                Dim saveAs = IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString & ".lab")
+                Member(Of FormDesigner)(f, "_Designer").Project.HasChanged = True
+                OnDialog(Sub(box)
+                             OnDialog(Sub(d)
+                                          d.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = saveAs
+                                          d.AcceptButton.PerformClick()
+                                      End Sub)
+                             box.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick()
+                         End Sub)
                 f.Close()
+                Assert.True(IO.File.Exists(saveAs))
+                IO.File.Delete(saveAs)
             End Using
         End Using
     End Sub

@@ -27,7 +27,7 @@ Partial Public Class FormFormDesigner
         If Designer.Project.HasChanged Then
             result = MsgBox(Actions.EncodedStrings.ReadString(13183) & Designer.Project.Name & Actions.EncodedStrings.ReadString(13272), MsgBoxStyle.Question Or If(allowCancel, MsgBoxStyle.YesNoCancel, MsgBoxStyle.YesNo))
             If result = MsgBoxResult.Yes Then
-                WriteProjectToFile(False)
+                If _form Is Nothing AndAlso ProjectFileName = "" Then SaveProjectAs() Else WriteProjectToFile(False)
             End If
         End If
         Return result
@@ -57,7 +57,7 @@ Partial Public Class FormFormDesigner
             If System.IO.File.Exists(ProjectFileName) Then
                 WriteProjectToFile(saveToFile)
             Else
-                SaveProjectAs(False)
+                SaveProjectAs(saveToFile)
             End If
         Else
             WriteProjectToFile(False)

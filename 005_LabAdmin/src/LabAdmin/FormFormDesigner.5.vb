@@ -47,7 +47,7 @@ Partial Public Class FormFormDesigner
                             selType = CType(TypeNode.Tag, FieldTypes.FieldType)
                             If Not selField.Types.Contains(selType) Then
                                 ' Field's type was deleted
-                                FileTree.Nodes.Remove(TypeNode)
+                                FieldNode.Nodes.Remove(TypeNode)
                                 restartMain = True
                                 Exit For
                             End If
