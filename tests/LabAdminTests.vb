@@ -63,4 +63,32 @@ Public Class LabAdminTests
         End Using
     End Sub
 
+    ' In-process, on the forms page: a form whose designer is open stays locked after the list is rebuilt (as Add does).
+    <Fact>
+    Public Sub AFormWithAnOpenDesignerStaysLockedWhenTheFormsListIsRebuilt()
+        ResetDatabase()
+        Using db As New LabData
+            GetType(LabAdmin.FormDBManager).Assembly.GetType("Actions.TextHelpers").GetField("CurrentLabData").SetValue(Nothing, db)
+            Dim op = Seed(db, "Ann", "Bob")
+            Dim stored As New LabEngine.form With {.name = "Blood", .guid = Guid.NewGuid.ToString, .active = True, .[operator] = op, .forms_categories = New forms_categories With {.name = "Default"}, .data = New Project(db, True).ToByteArray(True)}
+            db.Data.forms.Add(stored)
+            db.Data.SaveChanges()
+            Using f As New LabAdmin.FormDBManager
+                Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                Dim reload = GetType(LabAdmin.FormDBManager).GetMethod("ReloadForms", flags)
+                Assert.NotEqual(IntPtr.Zero, f.Controls.Find("FormsListView", True)(0).Handle)
+                reload.Invoke(f, {stored.id})
+                GetType(LabAdmin.FormDBManager).GetMethod("OpenFormDesigner", flags).Invoke(f, Nothing)
+                reload.Invoke(f, {stored.id})
+                Assert.False(f.Controls.Find("DeleteFormButton", True)(0).Enabled)
+                Dim designer = CType(GetType(LabAdmin.FormDBManager).GetField("_openDesigners", flags).GetValue(f), Dictionary(Of Windows.Forms.ListViewItem, LabAdmin.FormFormDesigner)).Values.Single
+                designer.Project.HasChanged = False
+                ' The designer's refresh, 100 ms after a change, runs before it closes.
+                Threading.Thread.Sleep(500)
+                Windows.Forms.Application.DoEvents()
+                designer.Close()
+            End Using
+        End Using
+    End Sub
+
 End Class

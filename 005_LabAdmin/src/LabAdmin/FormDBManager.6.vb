@@ -16,6 +16,12 @@ Partial Public Class FormDBManager
 
             item = FormsListView.Items.Add("")
             item.Tag = f
+            ' A designer open on this form moves to its new item, so the form stays locked.
+            Dim openItem = _openDesigners.Keys.FirstOrDefault(Function(k) k.Tag Is f)
+            If openItem IsNot Nothing Then
+                _openDesigners.Add(item, _openDesigners(openItem))
+                _openDesigners.Remove(openItem)
+            End If
 
             ' Pads every column with an empty subitem so FillFormItem can index SubItems by column
             ' header index without going out of range.
