@@ -92,7 +92,7 @@ Partial Class FormDBManager
         AddHandler EditFormTemplateMenuItem.Click, AddressOf HandleReloadClick
         AddHandler ExportFormsMenuItem.Click, AddressOf HandleExportClick
         AddHandler ImportFormsMenuItem.Click, AddressOf HandleImportClick
-        AddHandler MainTabControl.TabIndexChanged, AddressOf HandleStaticSave
+        AddHandler MainTabControl.SelectedIndexChanged, AddressOf HandleStaticSave
     End Sub
 End Class
 End Namespace
