@@ -30,6 +30,11 @@ Partial Public Class FormMain
 
         Me.LoadDocuments()
         Me.LoadSettings()
+        ' LoadSettings has shown why the settings couldn't be read: the program ends.
+        If Me._mainSettings Is Nothing Then
+            Application.Exit()
+            Return
+        End If
 
         Me.TextBoxMachineID.Text = SysInformation.GetMachineID()
 
@@ -190,18 +195,18 @@ Partial Public Class FormMain
 
         Dim xValue As XName = xNS.GetName("value")
 
+        ' A box's value is replaced only in its own fields (the ";" parts that start with its key),
+        ' so other fields with the same value, or a value that starts the same, stay as they are.
+        Dim replaceField = Function(value As String, key As String, box As TextBox) String.Join("|", value.Split("|"c).Select(Function(entry) String.Join(";", entry.Split(";"c).Select(Function(field) If(field.StartsWith(key), field.Replace(StringDecoder.GetString(4002) & box.Tag, StringDecoder.GetString(4002) & box.Text), field)))))
+
         Dim kvConfig As KeyValuePair(Of Document, XElement)
         For Each kvConfig In Me._documentElements
 
             '' Get the contents
-            kvConfig.Value.SetAttributeValue(xValue, kvConfig.Value.Attribute(xValue).Value _
-                                             .Replace(StringDecoder.GetString(4002) & Me.TbHost.Tag, StringDecoder.GetString(4002) & Me.TbHost.Text))
-            kvConfig.Value.SetAttributeValue(xValue, kvConfig.Value.Attribute(xValue).Value _
-                                             .Replace(StringDecoder.GetString(4002) & Me.TbUserName.Tag, StringDecoder.GetString(4002) & Me.TbUserName.Text))
-            kvConfig.Value.SetAttributeValue(xValue, kvConfig.Value.Attribute(xValue).Value _
-                                             .Replace(StringDecoder.GetString(4002) & Me.TbPassword.Tag, StringDecoder.GetString(4002) & Me.TbPassword.Text))
-            kvConfig.Value.SetAttributeValue(xValue, kvConfig.Value.Attribute(xValue).Value _
-                                             .Replace(StringDecoder.GetString(4002) & Me.TbDatabase.Tag, StringDecoder.GetString(4002) & Me.TbDatabase.Text))
+            kvConfig.Value.SetAttributeValue(xValue, replaceField(kvConfig.Value.Attribute(xValue).Value, StringDecoder.GetString(3855), Me.TbHost))
+            kvConfig.Value.SetAttributeValue(xValue, replaceField(kvConfig.Value.Attribute(xValue).Value, StringDecoder.GetString(3908), Me.TbUserName))
+            kvConfig.Value.SetAttributeValue(xValue, replaceField(kvConfig.Value.Attribute(xValue).Value, StringDecoder.GetString(3923), Me.TbPassword))
+            kvConfig.Value.SetAttributeValue(xValue, replaceField(kvConfig.Value.Attribute(xValue).Value, StringDecoder.GetString(3940), Me.TbDatabase))
             ' Every document is saved again, even if no value changed.
             kvConfig.Key.XDoc.Save(kvConfig.Key.FileName)
         Next
@@ -331,6 +336,8 @@ Partial Public Class FormMain
             End If
             MsgBox(StringDecoder.GetString(4273) & ex.Message)
         End Try
+        ' Without settings (an options file that can't be read) nothing below can run.
+        If Me._mainSettings Is Nothing Then Exit Sub
 
         '--------Settings-------'
         Me.ButtonTestVoice.Enabled = False

@@ -312,6 +312,7 @@ Partial Public Class FormMain
         ButtonTestVoice.Enabled = valid
         TextBoxTestVoicePrompt.Enabled = valid
         TrackBarVoiceRate.Enabled = valid
+        If Not valid Then Exit Sub
         Dim voiceName As String = ComboBoxTTSVoice.SelectedItem.ToString
         Dim tokens() As String = voiceName.Split(":")
         Dim selectedVoice As String = tokens(0)
