@@ -95,7 +95,8 @@ Partial Public Class FormFormDesigner
                     Dim lvi As LabEngine.AdvancedListView.AdvancedListViewItem = FindOrAddListItem(baEx, bi)
                 Next
             Next
-            ' The list and the delete button are usable only while at least one item is selected.
+            ' The list and the add button (ButtonExtraDelete) are usable only while at least one item
+            ' is selected.
             ItemList.Enabled = True
             ButtonExtraDelete.Enabled = True
         Else
