@@ -8,7 +8,10 @@ Public Class LabAdminTests
     Public Sub StartSeedsWhatTheDatabaseLacksAroundTheExistingOperatorAndClient()
         ResetDatabase()
         Using db As New LabData
-            Seed(db, "Ann", "Bob")
+            Dim op = Seed(db, "Ann", "Bob")
+            ' A password stored plain, as it was before passwords were hashed.
+            db.GetOperatorLabelsByType(op, LabData.PredefinedFieldTypes.Password, -1).Single.value = "secret"
+            db.Data.SaveChanges()
         End Using
         ' LabSetup's start upgrades a database that already has its tables and rows.
         LabData.FinalizeUpgrade()
@@ -32,6 +35,7 @@ Public Class LabAdminTests
                 ' The operator's mandatory labels were all there, so none was added twice.
                 Dim nameType = LabData.DefaultLabelTypes(LabData.PredefinedFieldTypes.Name, 1)
                 Assert.Equal(1, db.Data.operators_labels.Count(Function(l) l.label.label_types.guid = nameType))
+                Assert.True(LabData.VerifyPassword("secret", db.GetOperatorsLabelsByLabelType(LabData.PredefinedFieldTypes.Password).Single.value))
             End Using
         End Using
     End Sub

@@ -139,16 +139,22 @@ Public Class LabData
     ''' Whether the password hashes, with the stored salt, to the stored form HashPassword gave.
     ''' </summary>
     Public Shared Function VerifyPassword(password As String, stored As String) As Boolean
-        Dim bytes As Byte()
-        Try
-            bytes = Convert.FromBase64String(If(stored, ""))
-        Catch ex As FormatException
-            Return False
-        End Try
-        If bytes.Length <> 48 Then Return False
+        If Not IsPasswordHash(stored) Then Return False
+        Dim bytes = Convert.FromBase64String(stored)
         Using pbkdf2 As New Security.Cryptography.Rfc2898DeriveBytes(password, bytes.Take(16).ToArray, 100000, Security.Cryptography.HashAlgorithmName.SHA256)
             Return pbkdf2.GetBytes(32).SequenceEqual(bytes.Skip(16))
         End Using
+    End Function
+
+    ''' <summary>
+    ''' Whether a stored password value has the form HashPassword gives (a plain one has not).
+    ''' </summary>
+    Public Shared Function IsPasswordHash(stored As String) As Boolean
+        Try
+            Return Convert.FromBase64String(If(stored, "")).Length = 48
+        Catch ex As FormatException
+            Return False
+        End Try
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose

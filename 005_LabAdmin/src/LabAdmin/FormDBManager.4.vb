@@ -264,6 +264,12 @@ Partial Public Class FormDBManager
                     End If
                     LabEntities.operators_labels.Add(aOperatorLabel)
 
+                ElseIf aFieldType = PredefinedFieldTypes.Password Then
+                    ' A password stored before passwords were hashed is hashed now, so its operator
+                    ' still logs in with it.
+                    For Each aPassword In TextHelpers.CurrentLabData.GetOperatorLabelsByType(anOperator, aFieldType, -1).Where(Function(l) Not IsPasswordHash(l.value))
+                        aPassword.value = HashPassword(aPassword.value)
+                    Next
                 End If
             Next
 
