@@ -26,10 +26,10 @@ Partial Public Class FormMain
         ' Bounds are stored only in the Normal state, so a minimized or maximized window does not
         ' replace the restored position and size.
         If Me.WindowState = FormWindowState.Normal Then
-            SettingsHelper.Settings.FormMainLocation = Me.Location
-            SettingsHelper.Settings.FormMainSize = Me.Size
+            My.Settings.FormMainLocation = Me.Location
+            My.Settings.FormMainSize = Me.Size
         End If
-        SettingsHelper.Settings.Save()
+        My.Settings.Save()
     End Sub
     Private Sub SaveMainSettings()
         SaveWindowState()

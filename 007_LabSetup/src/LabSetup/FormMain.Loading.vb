@@ -223,8 +223,8 @@ Partial Public Class FormMain
         '' Initial form parameters
         Me.StartPosition = FormStartPosition.Manual
         ' Location is only honoured because StartPosition is Manual.
-        Me.Location = SettingsHelper.Settings.FormMainLocation
-        Me.Size = SettingsHelper.Settings.FormMainSize
+        Me.Location = My.Settings.FormMainLocation
+        Me.Size = My.Settings.FormMainSize
 
 
         'Load paramters
