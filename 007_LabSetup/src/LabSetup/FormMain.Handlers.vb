@@ -5,7 +5,6 @@ Imports LabEngine.StoresOrders
 Imports System.Drawing.Printing
 Imports System.IO
 Imports MySql.Data.MySqlClient
-Imports App.Internal
 
 Namespace LabSetup
 Partial Public Class FormMain

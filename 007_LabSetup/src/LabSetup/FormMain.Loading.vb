@@ -1,6 +1,5 @@
 Imports LabEngine
 Imports System.Speech.Synthesis
-Imports App.Internal
 
 Namespace LabSetup
 Partial Public Class FormMain

@@ -110,7 +110,7 @@ Partial Public Class FormMain
     ''' Field initializers run before the constructor body. This font and the synthesizer below
     ''' therefore already exist while InitializeComponent is running.
     ''' </summary>
-    Dim _formFont As New Font(App.Internal.StringDecoder.GetString(1053), 10, FontStyle.Regular)
+    Dim _formFont As New Font(StringDecoder.GetString(1053), 10, FontStyle.Regular)
 
     Dim _speechSynthesizer As New SpeechSynthesizer()
 

@@ -1,4 +1,4 @@
-Namespace App.Internal
+Namespace LabSetup
 
     ''' <summary>
     ''' Stand-in for the hidden-string table: its strings are not decoded here, every id gives an

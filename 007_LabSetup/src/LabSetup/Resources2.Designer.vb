@@ -3,7 +3,7 @@ Option Explicit On
 
 Imports System
 
-Namespace App.Internal
+Namespace LabSetup
     
     '''<summary>
     '''  A strongly-typed resource class, for looking up localized strings, etc.
