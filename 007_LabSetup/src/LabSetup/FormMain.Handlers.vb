@@ -258,15 +258,15 @@ Partial Public Class FormMain
         End Try
     End Sub
 
-    Private Sub OnInsertTagOneClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnClientNameClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         InsertTextAtCursor(StringDecoder.GetString(4999))
     End Sub
 
-    Private Sub OnInsertTagTwoClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnReceiptNumberClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         InsertTextAtCursor(StringDecoder.GetString(5026))
     End Sub
 
-    Private Sub OnInsertTagThreeClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnOperatorNameClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         InsertTextAtCursor(StringDecoder.GetString(5059))
     End Sub
 

@@ -57,9 +57,9 @@ Partial Public Class FormMain
             Dim iLabels As Integer = Me.ComboBoxLabelsPrinter.Items.Add(sPrinter)
         Next
 
-        AddHandler Me.ButtonClientName.Click, AddressOf Me.OnInsertTagOneClick
-        AddHandler Me.ButtonReceiptNumber.Click, AddressOf Me.OnInsertTagTwoClick
-        AddHandler Me.ButtonOperatorName.Click, AddressOf Me.OnInsertTagThreeClick
+        AddHandler Me.ButtonClientName.Click, AddressOf Me.OnClientNameClick
+        AddHandler Me.ButtonReceiptNumber.Click, AddressOf Me.OnReceiptNumberClick
+        AddHandler Me.ButtonOperatorName.Click, AddressOf Me.OnOperatorNameClick
 
     End Sub
 
