@@ -145,10 +145,10 @@ Partial Public Class FormMain
     End Sub
 
     ''' <summary>
-    ''' Runs on every Resize event, but saves only while _initialized is False.
+    ''' Runs on every Resize event, but saves only while _initializing is False.
     ''' </summary>
-    Private Sub AutoSaveOnClose(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
-        If _initialized = False Then
+    Private Sub AutoSaveOnResize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+        If _initializing = False Then
             SaveMainSettings()
         End If
     End Sub

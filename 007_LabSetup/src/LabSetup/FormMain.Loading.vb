@@ -227,7 +227,7 @@ Partial Public Class FormMain
 
 
         'Load paramters
-        Me._initialized = False
+        Me._initializing = False
 
         Try
 

@@ -114,7 +114,7 @@ Partial Public Class FormMain
 
     Dim _speechSynthesizer As New SpeechSynthesizer()
 
-    Dim _initialized As Boolean = True
+    Dim _initializing As Boolean = True
 
     ''' <summary>
     ''' Every control field is Nothing until InitializeComponent runs, so no code may touch the
