@@ -136,37 +136,37 @@ Partial Public Class FormMain
             Dim kvConfig = Me._documentElements.First
             ' Entries are separated by "|" and fields by ";". For example, "a;b|c;d" gives two
             ' entries of two fields.
-            Dim sTaxes() As String = kvConfig.Value.Attribute(xValue).Value.Split("|"c)
+            Dim sEntries() As String = kvConfig.Value.Attribute(xValue).Value.Split("|"c)
 
-            For Each sTax In sTaxes
+            For Each sEntry In sEntries
 
-                If sTax.Contains(StringDecoder.GetString(3852)) Then
+                If sEntry.Contains(StringDecoder.GetString(3852)) Then
 
-                    Dim fnFindTax = Function(setting As String, index As Integer) Me.GetSettingValue(setting, index)
+                    Dim fnGetValue = Function(setting As String, index As Integer) Me.GetSettingValue(setting, index)
 
                     ' SaveDocuments finds each value by prefix plus Tag, so each box's Tag must
                     ' still hold the value as read from the file.
                     Dim setUI = Sub(value As String, target As TextBox) Me.SetTextAndTag(value, target)
 
                     '' Split
-                    For Each sFound In sTax.Split(";"c)
+                    For Each sFound In sEntry.Split(";"c)
 
                         If sFound.StartsWith(StringDecoder.GetString(3855)) Then
-                            setUI(fnFindTax(sFound, 2), Me.TbHost)
+                            setUI(fnGetValue(sFound, 2), Me.TbHost)
                         End If
 
                         '' Get tax value
                         If sFound.StartsWith(StringDecoder.GetString(3908)) Then
-                            setUI(fnFindTax(sFound, 1), Me.TbUserName)
+                            setUI(fnGetValue(sFound, 1), Me.TbUserName)
                         End If
 
                         If sFound.StartsWith(StringDecoder.GetString(3923)) Then
-                            setUI(fnFindTax(sFound, 1), Me.TbPassword)
+                            setUI(fnGetValue(sFound, 1), Me.TbPassword)
                         End If
 
                         '' Get tax tag
                         If sFound.StartsWith(StringDecoder.GetString(3940)) Then
-                            setUI(fnFindTax(sFound, 1), Me.TbDatabase)
+                            setUI(fnGetValue(sFound, 1), Me.TbDatabase)
                         End If
 
                     Next
