@@ -5,7 +5,6 @@ Imports LabEngine.StoresOrders
 Imports System.Drawing.Printing
 Imports System.IO
 Imports MySql.Data.MySqlClient
-Imports App.Internal
 
 Namespace LabSetup
 Partial Public Class FormMain
@@ -26,10 +25,10 @@ Partial Public Class FormMain
         ' Bounds are stored only in the Normal state, so a minimized or maximized window does not
         ' replace the restored position and size.
         If Me.WindowState = FormWindowState.Normal Then
-            SettingsHelper.Settings.FormMainLocation = Me.Location
-            SettingsHelper.Settings.FormMainSize = Me.Size
+            My.Settings.FormMainLocation = Me.Location
+            My.Settings.FormMainSize = Me.Size
         End If
-        SettingsHelper.Settings.Save()
+        My.Settings.Save()
     End Sub
     Private Sub SaveMainSettings()
         SaveWindowState()
@@ -146,10 +145,10 @@ Partial Public Class FormMain
     End Sub
 
     ''' <summary>
-    ''' Runs on every Resize event, but saves only while _initialized is False.
+    ''' Runs on every Resize event, but saves only while _initializing is False.
     ''' </summary>
-    Private Sub AutoSaveOnClose(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
-        If _initialized = False Then
+    Private Sub AutoSaveOnResize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+        If _initializing = False Then
             SaveMainSettings()
         End If
     End Sub
@@ -259,15 +258,15 @@ Partial Public Class FormMain
         End Try
     End Sub
 
-    Private Sub OnInsertTagOneClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnClientNameClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         InsertTextAtCursor(StringDecoder.GetString(4999))
     End Sub
 
-    Private Sub OnInsertTagTwoClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnReceiptNumberClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         InsertTextAtCursor(StringDecoder.GetString(5026))
     End Sub
 
-    Private Sub OnInsertTagThreeClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnOperatorNameClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         InsertTextAtCursor(StringDecoder.GetString(5059))
     End Sub
 
