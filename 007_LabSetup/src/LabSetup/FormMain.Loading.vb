@@ -106,7 +106,6 @@ Partial Public Class FormMain
 
         Try
 
-            '' Taxes
             '' Locate all xml documents
             '' Load all configuration files from the application directory
             Dim directorySearch = New System.IO.DirectoryInfo(My.Application.Info.DirectoryPath).GetFiles(StringDecoder.GetString(3827))
@@ -155,7 +154,6 @@ Partial Public Class FormMain
                             setUI(fnGetValue(sFound, 2), Me.TbHost)
                         End If
 
-                        '' Get tax value
                         If sFound.StartsWith(StringDecoder.GetString(3908)) Then
                             setUI(fnGetValue(sFound, 1), Me.TbUserName)
                         End If
@@ -164,7 +162,6 @@ Partial Public Class FormMain
                             setUI(fnGetValue(sFound, 1), Me.TbPassword)
                         End If
 
-                        '' Get tax tag
                         If sFound.StartsWith(StringDecoder.GetString(3940)) Then
                             setUI(fnGetValue(sFound, 1), Me.TbDatabase)
                         End If
