@@ -31,7 +31,7 @@ Public Class LabAdminDesignerTests
     Public Sub AlignRightsSavePrintAfterPreviewAndNewMenusActOnTheDesignedForm()
         ResetDatabase()
         Using db As New LabData
-            GetType(LabAdmin.FormFormDesigner).Assembly.GetType("Actions.TextHelpers").GetField("CurrentLabData").SetValue(Nothing, db)
+            GetType(LabAdmin.FormFormDesigner).Assembly.GetType("LabAdmin.TextHelpers").GetField("CurrentLabData").SetValue(Nothing, db)
             Dim stored As New LabEngine.form With {.name = "Blood", .guid = Guid.NewGuid.ToString, .data = New Project(db, True).ToByteArray(True)}
             Using f As New LabAdmin.FormFormDesigner
                 f.Show()

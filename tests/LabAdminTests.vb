@@ -45,7 +45,7 @@ Public Class LabAdminTests
     Public Sub RemovingALabelTypeGivesItsLabelsBackTheSystemTypesTheyWereSeededWith()
         ResetDatabase()
         Using db As New LabData
-            GetType(LabAdmin.FormDBManager).Assembly.GetType("Actions.TextHelpers").GetField("CurrentLabData").SetValue(Nothing, db)
+            GetType(LabAdmin.FormDBManager).Assembly.GetType("LabAdmin.TextHelpers").GetField("CurrentLabData").SetValue(Nothing, db)
             Seed(db, "Ann", "Bob")
             Dim role As New label_types With {.name = "Role", .guid = Guid.NewGuid.ToString, .isSystemType = False}
             For Each l In db.Data.labels.Where(Function(x) x.name <> "User Name").ToList
@@ -72,7 +72,7 @@ Public Class LabAdminTests
     Public Sub APasswordTypedOnTheOperatorsPageIsStoredHashed()
         ResetDatabase()
         Using db As New LabData
-            GetType(LabAdmin.FormDBManager).Assembly.GetType("Actions.TextHelpers").GetField("CurrentLabData").SetValue(Nothing, db)
+            GetType(LabAdmin.FormDBManager).Assembly.GetType("LabAdmin.TextHelpers").GetField("CurrentLabData").SetValue(Nothing, db)
             Dim op = Seed(db, "Ann", "Bob")
             Using f As New LabAdmin.FormDBManager
                 Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
@@ -98,7 +98,7 @@ Public Class LabAdminTests
     Public Sub AFormWithAnOpenDesignerStaysLockedWhenTheFormsListIsRebuilt()
         ResetDatabase()
         Using db As New LabData
-            GetType(LabAdmin.FormDBManager).Assembly.GetType("Actions.TextHelpers").GetField("CurrentLabData").SetValue(Nothing, db)
+            GetType(LabAdmin.FormDBManager).Assembly.GetType("LabAdmin.TextHelpers").GetField("CurrentLabData").SetValue(Nothing, db)
             Dim op = Seed(db, "Ann", "Bob")
             Dim stored As New LabEngine.form With {.name = "Blood", .guid = Guid.NewGuid.ToString, .active = True, .[operator] = op, .forms_categories = New forms_categories With {.name = "Default"}, .data = New Project(db, True).ToByteArray(True)}
             db.Data.forms.Add(stored)

@@ -1,4 +1,3 @@
-Imports Actions
 Imports LabEngine
 Imports LabEngine.AdvancedListView
 

@@ -958,7 +958,7 @@ Partial Class FormDBManager
         Me.PrivilegesLabel13.Name = "PrivilegesLabel13"
         Me.PrivilegesLabel13.Size = New System.Drawing.Size(57, 15)
         Me.PrivilegesLabel13.TabIndex = 6
-        Me.PrivilegesLabel13.Text = Actions.EncodedStrings.ReadString(3961)
+        Me.PrivilegesLabel13.Text = EncodedStrings.ReadString(3961)
         '
         'PrivilegesLabel12
         '
@@ -968,7 +968,7 @@ Partial Class FormDBManager
         Me.PrivilegesLabel12.Name = "PrivilegesLabel12"
         Me.PrivilegesLabel12.Size = New System.Drawing.Size(99, 15)
         Me.PrivilegesLabel12.TabIndex = 6
-        Me.PrivilegesLabel12.Text = Actions.EncodedStrings.ReadString(3997)
+        Me.PrivilegesLabel12.Text = EncodedStrings.ReadString(3997)
         '
         'PrivilegesLabel11
         '
@@ -977,7 +977,7 @@ Partial Class FormDBManager
         Me.PrivilegesLabel11.Name = "PrivilegesLabel11"
         Me.PrivilegesLabel11.Size = New System.Drawing.Size(93, 15)
         Me.PrivilegesLabel11.TabIndex = 6
-        Me.PrivilegesLabel11.Text = Actions.EncodedStrings.ReadString(4045)
+        Me.PrivilegesLabel11.Text = EncodedStrings.ReadString(4045)
         '
         'OperatorTypesListView
         '

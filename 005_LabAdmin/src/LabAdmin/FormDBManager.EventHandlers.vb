@@ -39,7 +39,7 @@ Partial Class FormDBManager
         Else
             name = project.GUID
         End If
-        Return System.IO.Path.Combine(folder, name & suffix & Actions.EncodedStrings.ReadString(6762))
+        Return System.IO.Path.Combine(folder, name & suffix & EncodedStrings.ReadString(6762))
     End Function
 
     Private Sub HandleSaveClick2(sender As Object, e As EventArgs)
@@ -69,7 +69,7 @@ Partial Class FormDBManager
         End If
         _checkedItem.Checked = e.Item.Checked
         CType(e.Item.Tag, LabEngine.form).active = e.Item.Checked
-        Actions.TextHelpers.CurrentLabData.Data.SaveChanges()
+        TextHelpers.CurrentLabData.Data.SaveChanges()
     End Sub
 
     Private Sub HandleReloadClick2(sender As Object, e As EventArgs)
@@ -117,7 +117,7 @@ Partial Class FormDBManager
         Dim designer As FormFormDesigner = DirectCast(sender, FormFormDesigner)
         designer.Form.name = designer.Project.Name
         designer.Form.description = designer.Project.Description
-        Actions.TextHelpers.CurrentLabData.Data.SaveChanges()
+        TextHelpers.CurrentLabData.Data.SaveChanges()
         For Each pair As KeyValuePair(Of ListViewItem, FormFormDesigner) In _openDesigners
             If pair.Value.Project.GUID = designer.Project.GUID Then
                 ' Refreshed only after SaveChanges, so the list shows what was written.
@@ -125,7 +125,7 @@ Partial Class FormDBManager
                 UpdateFormButtons(pair.Key)
                 ' The preview is rebuilt from the data of the form stored in the item's Tag, not
                 ' from the designer's in-memory project.
-                FormDesignerView.Project = LabEngine.Project.FromByteArray(Actions.TextHelpers.CurrentLabData, DirectCast(pair.Key.Tag, LabEngine.form).data, True, True)
+                FormDesignerView.Project = LabEngine.Project.FromByteArray(TextHelpers.CurrentLabData, DirectCast(pair.Key.Tag, LabEngine.form).data, True, True)
                 ' The selected form's name and description boxes show what was written, so the next
                 ' edit of either box doesn't write the old values back.
                 If pair.Key Is _checkedItem Then UpdateFormSelectionState()
@@ -212,7 +212,7 @@ Partial Class FormDBManager
         If operatorLabel.value <> e.NewText Then
             ' A password is stored as its hash.
             operatorLabel.value = If(operatorLabel.label.label_types.guid = LabEngine.LabData.DefaultLabelTypes(LabEngine.LabData.PredefinedFieldTypes.Password, 1), LabEngine.LabData.HashPassword(e.NewText), e.NewText)
-            Actions.TextHelpers.CurrentLabData.Data.SaveChanges()
+            TextHelpers.CurrentLabData.Data.SaveChanges()
             ' Reloads the labels before the columns are resized, so widths fit the new contents.
             LoadLabels(0, False)
             AdjustListColumns(DirectCast(sender, LabEngine.AdvancedListView))
@@ -293,7 +293,7 @@ Partial Class FormDBManager
             ' Writes only when the type differs, avoiding a save for an unchanged selection.
             If selectedLabel.typeId <> labelType.id Then
                 selectedLabel.typeId = labelType.id
-                Actions.TextHelpers.CurrentLabData.Data.SaveChanges()
+                TextHelpers.CurrentLabData.Data.SaveChanges()
             End If
         End If
     End Sub

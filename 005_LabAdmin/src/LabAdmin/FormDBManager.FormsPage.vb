@@ -1,7 +1,6 @@
 Imports LabEngine.LabData
 Imports System.Data.Entity
 Imports LabEngine
-Imports Actions
 
 Namespace LabAdmin
 Partial Public Class FormDBManager

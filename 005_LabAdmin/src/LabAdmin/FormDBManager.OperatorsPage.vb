@@ -1,5 +1,4 @@
 Imports LabEngine
-Imports Actions
 
 Namespace LabAdmin
 Partial Class FormDBManager

@@ -1,6 +1,5 @@
 Imports System.Data.Entity
 Imports LabEngine
-Imports Actions
 
 Namespace LabAdmin
 Partial Public Class FormDBManager

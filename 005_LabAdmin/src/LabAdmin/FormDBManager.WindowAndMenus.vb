@@ -7,7 +7,6 @@ Imports System.IO
 Imports LabEngine.Tools
 Imports System.Drawing.Drawing2D
 Imports System.Threading
-Imports Actions
 
 Namespace LabAdmin
 Partial Public Class FormDBManager

@@ -2,7 +2,6 @@ Imports System.IO
 Imports System.Threading
 
 Imports LabEngine
-Imports Actions
 
 Namespace LabAdmin
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>

@@ -159,14 +159,14 @@ Partial Public Class FormFormDesigner
         Set(ByVal value As LabEngine.form)
             _form = value
             MenuItem02.Enabled = False
-            MenuItem05.Text = Actions.EncodedStrings.ReadString(13116)
-            MenuItem03.Text = Actions.EncodedStrings.ReadString(13135)
+            MenuItem05.Text = EncodedStrings.ReadString(13116)
+            MenuItem03.Text = EncodedStrings.ReadString(13135)
             Button07.Enabled = False
-            Button10.ToolTipText = Actions.EncodedStrings.ReadString(13154)
-            Button08.Text = Actions.EncodedStrings.ReadString(13167)
+            Button10.ToolTipText = EncodedStrings.ReadString(13154)
+            Button08.Text = EncodedStrings.ReadString(13167)
             ' Assigning Project wires the designer, printer, auto-save timer, menus and title to
             ' the loaded project.
-            Project = LabEngine.Project.FromByteArray(Actions.TextHelpers.CurrentLabData, _form.data, True, True)
+            Project = LabEngine.Project.FromByteArray(TextHelpers.CurrentLabData, _form.data, True, True)
         End Set
         Get
             Return _form

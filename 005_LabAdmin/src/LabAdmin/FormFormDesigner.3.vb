@@ -6,7 +6,7 @@ Partial Public Class FormFormDesigner
 
     Private Sub UpdateTitle()
         ' The second part is appended only while there are unsaved changes.
-        Me.Text = Actions.EncodedStrings.ReadString(6460) & Designer.Project.Name & If(Designer.Project.HasChanged, Actions.EncodedStrings.ReadString(13180), "")
+        Me.Text = EncodedStrings.ReadString(6460) & Designer.Project.Name & If(Designer.Project.HasChanged, EncodedStrings.ReadString(13180), "")
     End Sub
     Private Sub UpdateViewMenuChecks()
         Me.RunMenu.Checked = Designer.Project.Settings.ShowGrid
@@ -25,7 +25,7 @@ Partial Public Class FormFormDesigner
         ' No or Cancel nothing is written.
         Dim result As MsgBoxResult = Microsoft.VisualBasic.MsgBoxResult.Ok
         If Designer.Project.HasChanged Then
-            result = MsgBox(Actions.EncodedStrings.ReadString(13183) & Designer.Project.Name & Actions.EncodedStrings.ReadString(13272), MsgBoxStyle.Question Or If(allowCancel, MsgBoxStyle.YesNoCancel, MsgBoxStyle.YesNo))
+            result = MsgBox(EncodedStrings.ReadString(13183) & Designer.Project.Name & EncodedStrings.ReadString(13272), MsgBoxStyle.Question Or If(allowCancel, MsgBoxStyle.YesNoCancel, MsgBoxStyle.YesNo))
             If result = MsgBoxResult.Yes Then
                 If _form Is Nothing AndAlso ProjectFileName = "" Then SaveProjectAs() Else WriteProjectToFile(False)
             End If
@@ -76,7 +76,7 @@ Partial Public Class FormFormDesigner
                 ' Each stored form is loaded, its template fields are replaced by the current
                 ' designer fields, and it is written back. SaveChanges runs once after the loop,
                 ' so all forms are committed together.
-                For Each storedForm As LabEngine.form In Actions.TextHelpers.CurrentLabData.Data.forms.ToList
+                For Each storedForm As LabEngine.form In TextHelpers.CurrentLabData.Data.forms.ToList
 
                     Dim nproj As LabEngine.Project = LabEngine.Project.FromByteArray(Nothing, storedForm.data, True, True)
 
@@ -91,7 +91,7 @@ Partial Public Class FormFormDesigner
                     Next
                     storedForm.data = nproj.ToByteArray(True)
                 Next
-                Actions.TextHelpers.CurrentLabData.Data.SaveChanges()
+                TextHelpers.CurrentLabData.Data.SaveChanges()
             End If
         Else
             ' When a stored form is being edited, the layout is serialized into that form record
@@ -104,7 +104,7 @@ Partial Public Class FormFormDesigner
     End Sub
     Private Sub SaveProjectAs(Optional ByVal saveToFile As Boolean = False)
         Using svd As New SaveFileDialog
-            svd.Filter = Actions.EncodedStrings.ReadString(13275)
+            svd.Filter = EncodedStrings.ReadString(13275)
             ' When a stored form is being edited, its name is offered as the file name.
             svd.FileName = If(Not _form Is Nothing, _form.name, "")
             If svd.ShowDialog(Me) = DialogResult.OK Then
@@ -115,15 +115,15 @@ Partial Public Class FormFormDesigner
     End Sub
     Private Sub NewProject()
         Dim erg = ConfirmSaveChanges(False)
-        Project = New LabEngine.Project(Actions.TextHelpers.CurrentLabData, True)
+        Project = New LabEngine.Project(TextHelpers.CurrentLabData, True)
         ProjectFileName = ""
     End Sub
     Private Sub OpenProject()
         Using nfd As New OpenFileDialog
-            nfd.Filter = Actions.EncodedStrings.ReadString(13275)
+            nfd.Filter = EncodedStrings.ReadString(13275)
             If nfd.ShowDialog(Me) = DialogResult.OK Then
                 ProjectFileName = nfd.FileName
-                Project = LabEngine.Project.Load(Actions.TextHelpers.CurrentLabData, ProjectFileName)
+                Project = LabEngine.Project.Load(TextHelpers.CurrentLabData, ProjectFileName)
                 ' When editing a stored form, the loaded layout is marked changed so it gets
                 ' written back into that form.
                 If Not Me._form Is Nothing Then Designer.Project.HasChanged = True

@@ -1,7 +1,6 @@
 Imports System.Drawing.Printing
 Imports System.ComponentModel
 Imports LabEngine
-Imports Actions
 
 Namespace LabAdmin
 Partial Public Class FormFormDesigner

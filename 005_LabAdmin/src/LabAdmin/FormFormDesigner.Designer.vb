@@ -221,19 +221,19 @@ Partial Class FormFormDesigner
         '
         'MenuItem14
         '
-        Me.MenuItem14.Name = Actions.EncodedStrings.ReadString(7201)
+        Me.MenuItem14.Name = EncodedStrings.ReadString(7201)
         Me.MenuItem14.Size = New System.Drawing.Size(154, 22)
-        Me.MenuItem14.Text = Actions.EncodedStrings.ReadString(7260)
+        Me.MenuItem14.Text = EncodedStrings.ReadString(7260)
         '
         'MenuItem15
         '
-        Me.MenuItem15.Name = Actions.EncodedStrings.ReadString(7293)
+        Me.MenuItem15.Name = EncodedStrings.ReadString(7293)
         Me.MenuItem15.Size = New System.Drawing.Size(154, 22)
-        Me.MenuItem15.Text = Actions.EncodedStrings.ReadString(7346)
+        Me.MenuItem15.Text = EncodedStrings.ReadString(7346)
         '
         'Separator09
         '
-        Me.Separator09.Name = Actions.EncodedStrings.ReadString(7373)
+        Me.Separator09.Name = EncodedStrings.ReadString(7373)
         Me.Separator09.Size = New System.Drawing.Size(151, 6)
         '
         'MenuItem06
@@ -296,10 +296,10 @@ Partial Class FormFormDesigner
         '
         'MenuItem13
         '
-        Me.MenuItem13.Name = Actions.EncodedStrings.ReadString(5296)
+        Me.MenuItem13.Name = EncodedStrings.ReadString(5296)
         Me.MenuItem13.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Delete), System.Windows.Forms.Keys)
         Me.MenuItem13.Size = New System.Drawing.Size(214, 22)
-        Me.MenuItem13.Text = Actions.EncodedStrings.ReadString(1586)
+        Me.MenuItem13.Text = EncodedStrings.ReadString(1586)
         '
         'FileSeparator
         '
@@ -308,71 +308,71 @@ Partial Class FormFormDesigner
         '
         'ImportMenu
         '
-        Me.ImportMenu.Name = Actions.EncodedStrings.ReadString(7781)
+        Me.ImportMenu.Name = EncodedStrings.ReadString(7781)
         Me.ImportMenu.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.F), System.Windows.Forms.Keys)
         Me.ImportMenu.Size = New System.Drawing.Size(214, 22)
-        Me.ImportMenu.Text = Actions.EncodedStrings.ReadString(7842)
+        Me.ImportMenu.Text = EncodedStrings.ReadString(7842)
         '
         'CheckSeparator
         '
-        Me.CheckSeparator.Name = Actions.EncodedStrings.ReadString(7881)
+        Me.CheckSeparator.Name = EncodedStrings.ReadString(7881)
         Me.CheckSeparator.Size = New System.Drawing.Size(211, 6)
         '
         'ReportMenu
         '
-        Me.ReportMenu.Name = Actions.EncodedStrings.ReadString(7920)
+        Me.ReportMenu.Name = EncodedStrings.ReadString(7920)
         Me.ReportMenu.ShortcutKeys = System.Windows.Forms.Keys.F2
         Me.ReportMenu.Size = New System.Drawing.Size(214, 22)
-        Me.ReportMenu.Text = Actions.EncodedStrings.ReadString(7975)
+        Me.ReportMenu.Text = EncodedStrings.ReadString(7975)
         '
         'PrintMenu
         '
-        Me.PrintMenu.Name = Actions.EncodedStrings.ReadString(7998)
+        Me.PrintMenu.Name = EncodedStrings.ReadString(7998)
         Me.PrintMenu.Size = New System.Drawing.Size(214, 22)
-        Me.PrintMenu.Text = Actions.EncodedStrings.ReadString(8045)
+        Me.PrintMenu.Text = EncodedStrings.ReadString(8045)
         '
         'ListSeparator
         '
-        Me.ListSeparator.Name = Actions.EncodedStrings.ReadString(8058)
+        Me.ListSeparator.Name = EncodedStrings.ReadString(8058)
         Me.ListSeparator.Size = New System.Drawing.Size(211, 6)
         '
         'ProjectPropertiesMenu
         '
-        Me.ProjectPropertiesMenu.Name = Actions.EncodedStrings.ReadString(8097)
+        Me.ProjectPropertiesMenu.Name = EncodedStrings.ReadString(8097)
         Me.ProjectPropertiesMenu.Size = New System.Drawing.Size(214, 22)
-        Me.ProjectPropertiesMenu.Text = Actions.EncodedStrings.ReadString(8160)
+        Me.ProjectPropertiesMenu.Text = EncodedStrings.ReadString(8160)
         '
         'DeleteMenu
         '
         Me.DeleteMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CopyMenu, Me.SelectSeparator, Me.RunMenu, Me.StopMenu, Me.BuildMenu, Me.BuildSeparator, Me.CheckMenu, Me.PrintSeparator, Me.WindowMenu})
         Me.DeleteMenu.Name = "FormatToolStripMenuItem"
         Me.DeleteMenu.Size = New System.Drawing.Size(46, 20)
-        Me.DeleteMenu.Text = Actions.EncodedStrings.ReadString(8234)
+        Me.DeleteMenu.Text = EncodedStrings.ReadString(8234)
         '
         'CopyMenu
         '
         Me.CopyMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.PasteMenu, Me.CutMenu, Me.SelectAllMenu})
-        Me.CopyMenu.Name = Actions.EncodedStrings.ReadString(8243)
+        Me.CopyMenu.Name = EncodedStrings.ReadString(8243)
         Me.CopyMenu.Size = New System.Drawing.Size(141, 22)
-        Me.CopyMenu.Text = Actions.EncodedStrings.ReadString(8286)
+        Me.CopyMenu.Text = EncodedStrings.ReadString(8286)
         '
         'PasteMenu
         '
-        Me.PasteMenu.Name = Actions.EncodedStrings.ReadString(8295)
+        Me.PasteMenu.Name = EncodedStrings.ReadString(8295)
         Me.PasteMenu.Size = New System.Drawing.Size(128, 22)
-        Me.PasteMenu.Text = Actions.EncodedStrings.ReadString(8342)
+        Me.PasteMenu.Text = EncodedStrings.ReadString(8342)
         '
         'CutMenu
         '
-        Me.CutMenu.Name = Actions.EncodedStrings.ReadString(8357)
+        Me.CutMenu.Name = EncodedStrings.ReadString(8357)
         Me.CutMenu.Size = New System.Drawing.Size(128, 22)
-        Me.CutMenu.Text = Actions.EncodedStrings.ReadString(8406)
+        Me.CutMenu.Text = EncodedStrings.ReadString(8406)
         '
         'SelectAllMenu
         '
-        Me.SelectAllMenu.Name = Actions.EncodedStrings.ReadString(8423)
+        Me.SelectAllMenu.Name = EncodedStrings.ReadString(8423)
         Me.SelectAllMenu.Size = New System.Drawing.Size(128, 22)
-        Me.SelectAllMenu.Text = Actions.EncodedStrings.ReadString(8476)
+        Me.SelectAllMenu.Text = EncodedStrings.ReadString(8476)
         '
         'SelectSeparator
         '
@@ -381,21 +381,21 @@ Partial Class FormFormDesigner
         '
         'RunMenu
         '
-        Me.RunMenu.Name = Actions.EncodedStrings.ReadString(8526)
+        Me.RunMenu.Name = EncodedStrings.ReadString(8526)
         Me.RunMenu.Size = New System.Drawing.Size(141, 22)
-        Me.RunMenu.Text = Actions.EncodedStrings.ReadString(8569)
+        Me.RunMenu.Text = EncodedStrings.ReadString(8569)
         '
         'StopMenu
         '
-        Me.StopMenu.Name = Actions.EncodedStrings.ReadString(8578)
+        Me.StopMenu.Name = EncodedStrings.ReadString(8578)
         Me.StopMenu.Size = New System.Drawing.Size(141, 22)
-        Me.StopMenu.Text = Actions.EncodedStrings.ReadString(8623)
+        Me.StopMenu.Text = EncodedStrings.ReadString(8623)
         '
         'BuildMenu
         '
-        Me.BuildMenu.Name = Actions.EncodedStrings.ReadString(8634)
+        Me.BuildMenu.Name = EncodedStrings.ReadString(8634)
         Me.BuildMenu.Size = New System.Drawing.Size(141, 22)
-        Me.BuildMenu.Text = Actions.EncodedStrings.ReadString(8681)
+        Me.BuildMenu.Text = EncodedStrings.ReadString(8681)
         '
         'BuildSeparator
         '
@@ -404,9 +404,9 @@ Partial Class FormFormDesigner
         '
         'CheckMenu
         '
-        Me.CheckMenu.Name = Actions.EncodedStrings.ReadString(8733)
+        Me.CheckMenu.Name = EncodedStrings.ReadString(8733)
         Me.CheckMenu.Size = New System.Drawing.Size(141, 22)
-        Me.CheckMenu.Text = Actions.EncodedStrings.ReadString(8788)
+        Me.CheckMenu.Text = EncodedStrings.ReadString(8788)
         '
         'PrintSeparator
         '
@@ -415,9 +415,9 @@ Partial Class FormFormDesigner
         '
         'WindowMenu
         '
-        Me.WindowMenu.Name = Actions.EncodedStrings.ReadString(8852)
+        Me.WindowMenu.Name = EncodedStrings.ReadString(8852)
         Me.WindowMenu.Size = New System.Drawing.Size(141, 22)
-        Me.WindowMenu.Text = Actions.EncodedStrings.ReadString(8905)
+        Me.WindowMenu.Text = EncodedStrings.ReadString(8905)
         '
         'MenuItem30
         '
@@ -429,225 +429,225 @@ Partial Class FormFormDesigner
         'MenuItem32
         '
         Me.MenuItem32.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem33, Me.MenuItem34, Me.MenuItem35})
-        Me.MenuItem32.Name = Actions.EncodedStrings.ReadString(8986)
+        Me.MenuItem32.Name = EncodedStrings.ReadString(8986)
         Me.MenuItem32.Size = New System.Drawing.Size(145, 22)
-        Me.MenuItem32.Text = Actions.EncodedStrings.ReadString(9033)
+        Me.MenuItem32.Text = EncodedStrings.ReadString(9033)
         '
         'MenuItem33
         '
-        Me.MenuItem33.Name = Actions.EncodedStrings.ReadString(9046)
+        Me.MenuItem33.Name = EncodedStrings.ReadString(9046)
         Me.MenuItem33.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.A), System.Windows.Forms.Keys)
         Me.MenuItem33.Size = New System.Drawing.Size(129, 22)
-        Me.MenuItem33.Text = Actions.EncodedStrings.ReadString(9099)
+        Me.MenuItem33.Text = EncodedStrings.ReadString(9099)
         '
         'MenuItem34
         '
-        Me.MenuItem34.Name = Actions.EncodedStrings.ReadString(9106)
+        Me.MenuItem34.Name = EncodedStrings.ReadString(9106)
         Me.MenuItem34.Size = New System.Drawing.Size(129, 22)
-        Me.MenuItem34.Text = Actions.EncodedStrings.ReadString(9165)
+        Me.MenuItem34.Text = EncodedStrings.ReadString(9165)
         '
         'MenuItem35
         '
-        Me.MenuItem35.Name = Actions.EncodedStrings.ReadString(9178)
+        Me.MenuItem35.Name = EncodedStrings.ReadString(9178)
         Me.MenuItem35.Size = New System.Drawing.Size(129, 22)
-        Me.MenuItem35.Text = Actions.EncodedStrings.ReadString(9233)
+        Me.MenuItem35.Text = EncodedStrings.ReadString(9233)
         '
         'FileMenu
         '
         Me.FileMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NewProjectMenu, Me.OpenProjectMenu, Me.SaveProjectMenu})
-        Me.FileMenu.Name = Actions.EncodedStrings.ReadString(9242)
+        Me.FileMenu.Name = EncodedStrings.ReadString(9242)
         Me.FileMenu.Size = New System.Drawing.Size(145, 22)
-        Me.FileMenu.Text = Actions.EncodedStrings.ReadString(9297)
+        Me.FileMenu.Text = EncodedStrings.ReadString(9297)
         '
         'NewProjectMenu
         '
-        Me.NewProjectMenu.Name = Actions.EncodedStrings.ReadString(9320)
+        Me.NewProjectMenu.Name = EncodedStrings.ReadString(9320)
         Me.NewProjectMenu.Size = New System.Drawing.Size(105, 22)
-        Me.NewProjectMenu.Text = Actions.EncodedStrings.ReadString(9099)
+        Me.NewProjectMenu.Text = EncodedStrings.ReadString(9099)
         '
         'OpenProjectMenu
         '
-        Me.OpenProjectMenu.Name = Actions.EncodedStrings.ReadString(9383)
+        Me.OpenProjectMenu.Name = EncodedStrings.ReadString(9383)
         Me.OpenProjectMenu.Size = New System.Drawing.Size(105, 22)
-        Me.OpenProjectMenu.Text = Actions.EncodedStrings.ReadString(9165)
+        Me.OpenProjectMenu.Text = EncodedStrings.ReadString(9165)
         '
         'SaveProjectMenu
         '
-        Me.SaveProjectMenu.Name = Actions.EncodedStrings.ReadString(9452)
+        Me.SaveProjectMenu.Name = EncodedStrings.ReadString(9452)
         Me.SaveProjectMenu.Size = New System.Drawing.Size(105, 22)
-        Me.SaveProjectMenu.Text = Actions.EncodedStrings.ReadString(9233)
+        Me.SaveProjectMenu.Text = EncodedStrings.ReadString(9233)
         '
         'MenuItem31
         '
-        Me.MenuItem31.Name = Actions.EncodedStrings.ReadString(9517)
+        Me.MenuItem31.Name = EncodedStrings.ReadString(9517)
         Me.MenuItem31.Size = New System.Drawing.Size(145, 22)
-        Me.MenuItem31.Text = Actions.EncodedStrings.ReadString(9574)
+        Me.MenuItem31.Text = EncodedStrings.ReadString(9574)
         '
         'MenuItem16
         '
         Me.MenuItem16.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem17, Me.MenuItem24, Me.ToolsSeparator, Me.ItemsMenu, Me.ExtrasMenu, Me.EditSeparator, Me.MenuItem29})
-        Me.MenuItem16.Name = Actions.EncodedStrings.ReadString(9601)
+        Me.MenuItem16.Name = EncodedStrings.ReadString(9601)
         Me.MenuItem16.Size = New System.Drawing.Size(56, 20)
-        Me.MenuItem16.Text = Actions.EncodedStrings.ReadString(9648)
+        Me.MenuItem16.Text = EncodedStrings.ReadString(9648)
         '
         'MenuItem17
         '
         Me.MenuItem17.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem18, Me.MenuItem19, Me.MenuItem20, Me.MenuItem21, Me.MenuItem22, Me.MenuItem23})
-        Me.MenuItem17.Name = Actions.EncodedStrings.ReadString(9661)
+        Me.MenuItem17.Name = EncodedStrings.ReadString(9661)
         Me.MenuItem17.Size = New System.Drawing.Size(180, 22)
-        Me.MenuItem17.Text = Actions.EncodedStrings.ReadString(9706)
+        Me.MenuItem17.Text = EncodedStrings.ReadString(9706)
         '
         'MenuItem18
         '
-        Me.MenuItem18.Name = Actions.EncodedStrings.ReadString(9717)
+        Me.MenuItem18.Name = EncodedStrings.ReadString(9717)
         Me.MenuItem18.Size = New System.Drawing.Size(118, 22)
-        Me.MenuItem18.Text = Actions.EncodedStrings.ReadString(9762)
+        Me.MenuItem18.Text = EncodedStrings.ReadString(9762)
         '
         'MenuItem19
         '
-        Me.MenuItem19.Name = Actions.EncodedStrings.ReadString(9773)
+        Me.MenuItem19.Name = EncodedStrings.ReadString(9773)
         Me.MenuItem19.Size = New System.Drawing.Size(118, 22)
-        Me.MenuItem19.Text = Actions.EncodedStrings.ReadString(9822)
+        Me.MenuItem19.Text = EncodedStrings.ReadString(9822)
         '
         'MenuItem20
         '
-        Me.MenuItem20.Name = Actions.EncodedStrings.ReadString(9837)
+        Me.MenuItem20.Name = EncodedStrings.ReadString(9837)
         Me.MenuItem20.Size = New System.Drawing.Size(118, 22)
-        Me.MenuItem20.Text = Actions.EncodedStrings.ReadString(9884)
+        Me.MenuItem20.Text = EncodedStrings.ReadString(9884)
         '
         'MenuItem21
         '
-        Me.MenuItem21.Name = Actions.EncodedStrings.ReadString(9897)
+        Me.MenuItem21.Name = EncodedStrings.ReadString(9897)
         Me.MenuItem21.Size = New System.Drawing.Size(118, 22)
-        Me.MenuItem21.Text = Actions.EncodedStrings.ReadString(9940)
+        Me.MenuItem21.Text = EncodedStrings.ReadString(9940)
         '
         'MenuItem22
         '
-        Me.MenuItem22.Name = Actions.EncodedStrings.ReadString(9949)
+        Me.MenuItem22.Name = EncodedStrings.ReadString(9949)
         Me.MenuItem22.Size = New System.Drawing.Size(118, 22)
-        Me.MenuItem22.Text = Actions.EncodedStrings.ReadString(9998)
+        Me.MenuItem22.Text = EncodedStrings.ReadString(9998)
         '
         'MenuItem23
         '
-        Me.MenuItem23.Name = Actions.EncodedStrings.ReadString(10013)
+        Me.MenuItem23.Name = EncodedStrings.ReadString(10013)
         Me.MenuItem23.Size = New System.Drawing.Size(118, 22)
-        Me.MenuItem23.Text = Actions.EncodedStrings.ReadString(10062)
+        Me.MenuItem23.Text = EncodedStrings.ReadString(10062)
         '
         'MenuItem24
         '
         Me.MenuItem24.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem25, Me.MenuItem26, Me.MenuItem27})
-        Me.MenuItem24.Name = Actions.EncodedStrings.ReadString(10077)
+        Me.MenuItem24.Name = EncodedStrings.ReadString(10077)
         Me.MenuItem24.Size = New System.Drawing.Size(180, 22)
-        Me.MenuItem24.Text = Actions.EncodedStrings.ReadString(10136)
+        Me.MenuItem24.Text = EncodedStrings.ReadString(10136)
         '
         'MenuItem25
         '
-        Me.MenuItem25.Name = Actions.EncodedStrings.ReadString(10165)
+        Me.MenuItem25.Name = EncodedStrings.ReadString(10165)
         Me.MenuItem25.Size = New System.Drawing.Size(110, 22)
-        Me.MenuItem25.Text = Actions.EncodedStrings.ReadString(10210)
+        Me.MenuItem25.Text = EncodedStrings.ReadString(10210)
         '
         'MenuItem26
         '
-        Me.MenuItem26.Name = Actions.EncodedStrings.ReadString(10221)
+        Me.MenuItem26.Name = EncodedStrings.ReadString(10221)
         Me.MenuItem26.Size = New System.Drawing.Size(110, 22)
-        Me.MenuItem26.Text = Actions.EncodedStrings.ReadString(10268)
+        Me.MenuItem26.Text = EncodedStrings.ReadString(10268)
         '
         'MenuItem27
         '
-        Me.MenuItem27.Name = Actions.EncodedStrings.ReadString(10281)
+        Me.MenuItem27.Name = EncodedStrings.ReadString(10281)
         Me.MenuItem27.Size = New System.Drawing.Size(110, 22)
-        Me.MenuItem27.Text = Actions.EncodedStrings.ReadString(10324)
+        Me.MenuItem27.Text = EncodedStrings.ReadString(10324)
         '
         'ToolsSeparator
         '
-        Me.ToolsSeparator.Name = Actions.EncodedStrings.ReadString(10333)
+        Me.ToolsSeparator.Name = EncodedStrings.ReadString(10333)
         Me.ToolsSeparator.Size = New System.Drawing.Size(177, 6)
         '
         'ItemsMenu
         '
         Me.ItemsMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ViewMenu, Me.HelpMenu, Me.AboutMenu, Me.SettingsMenu})
-        Me.ItemsMenu.Name = Actions.EncodedStrings.ReadString(10372)
+        Me.ItemsMenu.Name = EncodedStrings.ReadString(10372)
         Me.ItemsMenu.Size = New System.Drawing.Size(180, 22)
-        Me.ItemsMenu.Text = Actions.EncodedStrings.ReadString(10441)
+        Me.ItemsMenu.Text = EncodedStrings.ReadString(10441)
         '
         'ViewMenu
         '
-        Me.ViewMenu.Name = Actions.EncodedStrings.ReadString(10478)
+        Me.ViewMenu.Name = EncodedStrings.ReadString(10478)
         Me.ViewMenu.Size = New System.Drawing.Size(136, 22)
-        Me.ViewMenu.Text = Actions.EncodedStrings.ReadString(10565)
+        Me.ViewMenu.Text = EncodedStrings.ReadString(10565)
         '
         'HelpMenu
         '
-        Me.HelpMenu.Name = Actions.EncodedStrings.ReadString(10586)
+        Me.HelpMenu.Name = EncodedStrings.ReadString(10586)
         Me.HelpMenu.Size = New System.Drawing.Size(136, 22)
-        Me.HelpMenu.Text = Actions.EncodedStrings.ReadString(10671)
+        Me.HelpMenu.Text = EncodedStrings.ReadString(10671)
         '
         'AboutMenu
         '
-        Me.AboutMenu.Name = Actions.EncodedStrings.ReadString(10688)
+        Me.AboutMenu.Name = EncodedStrings.ReadString(10688)
         Me.AboutMenu.Size = New System.Drawing.Size(136, 22)
-        Me.AboutMenu.Text = Actions.EncodedStrings.ReadString(10773)
+        Me.AboutMenu.Text = EncodedStrings.ReadString(10773)
         '
         'SettingsMenu
         '
-        Me.SettingsMenu.Name = Actions.EncodedStrings.ReadString(10790)
+        Me.SettingsMenu.Name = EncodedStrings.ReadString(10790)
         Me.SettingsMenu.Size = New System.Drawing.Size(136, 22)
-        Me.SettingsMenu.Text = Actions.EncodedStrings.ReadString(10871)
+        Me.SettingsMenu.Text = EncodedStrings.ReadString(10871)
         '
         'ExtrasMenu
         '
         Me.ExtrasMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolsMenu, Me.ExitMenu, Me.UndoMenu, Me.RedoMenu})
-        Me.ExtrasMenu.Name = Actions.EncodedStrings.ReadString(10884)
+        Me.ExtrasMenu.Name = EncodedStrings.ReadString(10884)
         Me.ExtrasMenu.Size = New System.Drawing.Size(180, 22)
-        Me.ExtrasMenu.Text = Actions.EncodedStrings.ReadString(10949)
+        Me.ExtrasMenu.Text = EncodedStrings.ReadString(10949)
         '
         'ToolsMenu
         '
-        Me.ToolsMenu.Name = Actions.EncodedStrings.ReadString(10982)
+        Me.ToolsMenu.Name = EncodedStrings.ReadString(10982)
         Me.ToolsMenu.Size = New System.Drawing.Size(136, 22)
-        Me.ToolsMenu.Text = Actions.EncodedStrings.ReadString(10565)
+        Me.ToolsMenu.Text = EncodedStrings.ReadString(10565)
         '
         'ExitMenu
         '
-        Me.ExitMenu.Name = Actions.EncodedStrings.ReadString(11065)
+        Me.ExitMenu.Name = EncodedStrings.ReadString(11065)
         Me.ExitMenu.Size = New System.Drawing.Size(136, 22)
-        Me.ExitMenu.Text = Actions.EncodedStrings.ReadString(10671)
+        Me.ExitMenu.Text = EncodedStrings.ReadString(10671)
         '
         'UndoMenu
         '
-        Me.UndoMenu.Name = Actions.EncodedStrings.ReadString(11146)
+        Me.UndoMenu.Name = EncodedStrings.ReadString(11146)
         Me.UndoMenu.Size = New System.Drawing.Size(136, 22)
-        Me.UndoMenu.Text = Actions.EncodedStrings.ReadString(10773)
+        Me.UndoMenu.Text = EncodedStrings.ReadString(10773)
         '
         'RedoMenu
         '
-        Me.RedoMenu.Name = Actions.EncodedStrings.ReadString(11227)
+        Me.RedoMenu.Name = EncodedStrings.ReadString(11227)
         Me.RedoMenu.Size = New System.Drawing.Size(136, 22)
-        Me.RedoMenu.Text = Actions.EncodedStrings.ReadString(10871)
+        Me.RedoMenu.Text = EncodedStrings.ReadString(10871)
         '
         'EditSeparator
         '
-        Me.EditSeparator.Name = Actions.EncodedStrings.ReadString(11304)
+        Me.EditSeparator.Name = EncodedStrings.ReadString(11304)
         Me.EditSeparator.Size = New System.Drawing.Size(177, 6)
         '
         'MenuItem29
         '
-        Me.MenuItem29.Name = Actions.EncodedStrings.ReadString(11341)
+        Me.MenuItem29.Name = EncodedStrings.ReadString(11341)
         Me.MenuItem29.Size = New System.Drawing.Size(180, 22)
-        Me.MenuItem29.Text = Actions.EncodedStrings.ReadString(11408)
+        Me.MenuItem29.Text = EncodedStrings.ReadString(11408)
         '
         'EditMenu
         '
         Me.EditMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ExportMenu})
-        Me.EditMenu.Name = Actions.EncodedStrings.ReadString(4969)
+        Me.EditMenu.Name = EncodedStrings.ReadString(4969)
         Me.EditMenu.Size = New System.Drawing.Size(45, 20)
-        Me.EditMenu.Text = Actions.EncodedStrings.ReadString(5012)
+        Me.EditMenu.Text = EncodedStrings.ReadString(5012)
         '
         'ExportMenu
         '
-        Me.ExportMenu.Name = Actions.EncodedStrings.ReadString(5021)
+        Me.ExportMenu.Name = EncodedStrings.ReadString(5021)
         Me.ExportMenu.Size = New System.Drawing.Size(106, 22)
-        Me.ExportMenu.Text = Actions.EncodedStrings.ReadString(5066)
+        Me.ExportMenu.Text = EncodedStrings.ReadString(5066)
         '
         'ToolStrip01
         '
@@ -663,7 +663,7 @@ Partial Class FormFormDesigner
         'Button01
         '
         Me.Button01.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.Button01.Image = Actions.Resources2.align_left_on_16x16
+        Me.Button01.Image = Resources2.align_left_on_16x16
         Me.Button01.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.Button01.Name = "m_alignLeft"
         Me.Button01.Size = New System.Drawing.Size(23, 22)
@@ -672,7 +672,7 @@ Partial Class FormFormDesigner
         'Button02
         '
         Me.Button02.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.Button02.Image = Actions.Resources2.CenterInFormHorizontally_8502
+        Me.Button02.Image = Resources2.CenterInFormHorizontally_8502
         Me.Button02.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.Button02.Name = "m_centerHorizontally"
         Me.Button02.Size = New System.Drawing.Size(23, 22)
@@ -681,7 +681,7 @@ Partial Class FormFormDesigner
         'Button03
         '
         Me.Button03.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.Button03.Image = Actions.Resources2.align_right_on_16x16
+        Me.Button03.Image = Resources2.align_right_on_16x16
         Me.Button03.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.Button03.Name = "m_alignRight"
         Me.Button03.Size = New System.Drawing.Size(23, 22)
@@ -690,7 +690,7 @@ Partial Class FormFormDesigner
         'Button04
         '
         Me.Button04.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.Button04.Image = Actions.Resources2.align_top_on_16x16
+        Me.Button04.Image = Resources2.align_top_on_16x16
         Me.Button04.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.Button04.Name = "m_alignTop"
         Me.Button04.Size = New System.Drawing.Size(23, 22)
@@ -699,7 +699,7 @@ Partial Class FormFormDesigner
         'Button05
         '
         Me.Button05.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.Button05.Image = Actions.Resources2.CenterInFormVertically_8503
+        Me.Button05.Image = Resources2.CenterInFormVertically_8503
         Me.Button05.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.Button05.Name = "m_centerVertically"
         Me.Button05.Size = New System.Drawing.Size(23, 22)
@@ -708,7 +708,7 @@ Partial Class FormFormDesigner
         'Button06
         '
         Me.Button06.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.Button06.Image = Actions.Resources2.align_bottom_on_16x16
+        Me.Button06.Image = Resources2.align_bottom_on_16x16
         Me.Button06.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.Button06.Name = "m_alignBottom"
         Me.Button06.Size = New System.Drawing.Size(23, 22)
@@ -826,7 +826,7 @@ Partial Class FormFormDesigner
         Me.AddButton.Name = "m_btnUnregister"
         Me.AddButton.Size = New System.Drawing.Size(75, 23)
         Me.AddButton.TabIndex = 4
-        Me.AddButton.Text = Actions.EncodedStrings.ReadString(1586)
+        Me.AddButton.Text = EncodedStrings.ReadString(1586)
         Me.AddButton.UseVisualStyleBackColor = True
         '
         'ButtonExtraDelete
@@ -875,7 +875,7 @@ Partial Class FormFormDesigner
         'Button07
         '
         Me.Button07.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.Button07.Image = Actions.Resources2.NewFile_6276
+        Me.Button07.Image = Resources2.NewFile_6276
         Me.Button07.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.Button07.Name = "NewTool"
         Me.Button07.Size = New System.Drawing.Size(23, 22)
@@ -889,7 +889,7 @@ Partial Class FormFormDesigner
         'Button08
         '
         Me.Button08.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.Button08.Image = Actions.Resources2.OpenFileDialog_692
+        Me.Button08.Image = Resources2.OpenFileDialog_692
         Me.Button08.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.Button08.Name = "OpenTool"
         Me.Button08.Size = New System.Drawing.Size(23, 22)
@@ -903,7 +903,7 @@ Partial Class FormFormDesigner
         'Button09
         '
         Me.Button09.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.Button09.Image = Actions.Resources2.Save_6530
+        Me.Button09.Image = Resources2.Save_6530
         Me.Button09.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.Button09.Name = "btnSave"
         Me.Button09.Size = New System.Drawing.Size(23, 22)
@@ -912,7 +912,7 @@ Partial Class FormFormDesigner
         'Button10
         '
         Me.Button10.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.Button10.Image = Actions.Resources2.SaveFileDialogControl_703
+        Me.Button10.Image = Resources2.SaveFileDialogControl_703
         Me.Button10.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.Button10.Name = "SaveAsTool"
         Me.Button10.Size = New System.Drawing.Size(23, 22)
@@ -921,11 +921,11 @@ Partial Class FormFormDesigner
         'SaveButton
         '
         Me.SaveButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.SaveButton.Image = Actions.Resources2.Macro_618
+        Me.SaveButton.Image = Resources2.Macro_618
         Me.SaveButton.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.SaveButton.Name = "btnMacro"
         Me.SaveButton.Size = New System.Drawing.Size(23, 22)
-        Me.SaveButton.Text = Actions.EncodedStrings.ReadString(12583)
+        Me.SaveButton.Text = EncodedStrings.ReadString(12583)
         Me.SaveButton.ToolTipText = "Macro"
         '
         'ToolStrip03
@@ -940,7 +940,7 @@ Partial Class FormFormDesigner
         'Button14
         '
         Me.Button14.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.Button14.Image = Actions.Resources2.Undo_16x
+        Me.Button14.Image = Resources2.Undo_16x
         Me.Button14.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.Button14.Name = "UndoTool"
         Me.Button14.Size = New System.Drawing.Size(23, 22)
@@ -950,7 +950,7 @@ Partial Class FormFormDesigner
         'Button15
         '
         Me.Button15.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.Button15.Image = Actions.Resources2.Redo_16x
+        Me.Button15.Image = Resources2.Redo_16x
         Me.Button15.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.Button15.Name = "RedoTool"
         Me.Button15.Size = New System.Drawing.Size(23, 22)
@@ -965,17 +965,17 @@ Partial Class FormFormDesigner
         'Button11
         '
         Me.Button11.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.Button11.Image = Actions.Resources2.Cut_6523
+        Me.Button11.Image = Resources2.Cut_6523
         Me.Button11.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.Button11.Name = "CutTool"
         Me.Button11.Size = New System.Drawing.Size(23, 22)
-        Me.Button11.Text = Actions.EncodedStrings.ReadString(12583)
+        Me.Button11.Text = EncodedStrings.ReadString(12583)
         Me.Button11.ToolTipText = "Cut"
         '
         'Button12
         '
         Me.Button12.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.Button12.Image = Actions.Resources2.Copy_6524
+        Me.Button12.Image = Resources2.Copy_6524
         Me.Button12.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.Button12.Name = "CopyTool"
         Me.Button12.Size = New System.Drawing.Size(23, 22)
@@ -985,7 +985,7 @@ Partial Class FormFormDesigner
         'Button13
         '
         Me.Button13.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.Button13.Image = Actions.Resources2.Paste_6520
+        Me.Button13.Image = Resources2.Paste_6520
         Me.Button13.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.Button13.Name = "PasteTool"
         Me.Button13.Size = New System.Drawing.Size(23, 22)

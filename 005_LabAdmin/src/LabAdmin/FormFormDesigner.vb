@@ -161,7 +161,7 @@ Partial Public Class FormFormDesigner
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        Me.Designer.Project = New LabEngine.Project(Actions.TextHelpers.CurrentLabData, True)
+        Me.Designer.Project = New LabEngine.Project(TextHelpers.CurrentLabData, True)
         ' Zero margins make the whole sheet the layout area. The project size below is taken from
         ' the full paper size, not from a printable area inside margins.
         _printerSettings.DefaultPageSettings.Margins = New System.Drawing.Printing.Margins(0, 0, 0, 0)
@@ -193,13 +193,13 @@ Partial Public Class FormFormDesigner
         ' An empty 16x16 bitmap is added first, so it sits at index 0, ahead of every field-type
         ' icon.
         Dim bmp As New Bitmap(16, 16)
-        Me.IconList.Images.Add(Actions.EncodedStrings.ReadString(13343), bmp)
+        Me.IconList.Images.Add(EncodedStrings.ReadString(13343), bmp)
         ' Each icon's key is the field type's name. Tree nodes can then pick their icon by type
         ' name instead of by position.
         For Each ftyp As LabEngine.IFieldType In LabEngine.Project.GetAvailableFieldTypes(Nothing, True)
             ' The resource name is "FieldType_" followed by the type name. A field type with no
             ' matching resource gets no real picture.
-            Me.IconList.Images.Add(ftyp.Type.ToString, Actions.Resources2.ResourceManager.GetObject("FieldType_" + ftyp.Type.ToString))
+            Me.IconList.Images.Add(ftyp.Type.ToString, Resources2.ResourceManager.GetObject("FieldType_" + ftyp.Type.ToString))
         Next
         ' The image list is attached only after it is filled, so the tree never binds to a partial
         ' icon set.

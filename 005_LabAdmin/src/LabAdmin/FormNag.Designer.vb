@@ -33,7 +33,7 @@ Partial Class FormNag
         '
         'PictureBoxLogo
         '
-        Me.PictureBoxLogo.Image = Global.Actions.Resources2.LabAdminLogo
+        Me.PictureBoxLogo.Image = Global.LabAdmin.Resources2.LabAdminLogo
         Me.PictureBoxLogo.Location = New System.Drawing.Point(12, 12)
         Me.PictureBoxLogo.Name = "PictureBoxLogo"
         Me.PictureBoxLogo.Size = New System.Drawing.Size(300, 300)

@@ -103,7 +103,7 @@ Public Class SearchReplace
 
                         ' Replacement ignores case, so the lowered search text still finds
                         ' mixed-case occurrences. The replacement keeps its own casing.
-                        If doReplace Then ft.Caption = Actions.TextHelpers.ReplaceAll(ft.Caption, searchText, replaceText, StringComparison.InvariantCultureIgnoreCase)
+                        If doReplace Then ft.Caption = TextHelpers.ReplaceAll(ft.Caption, searchText, replaceText, StringComparison.InvariantCultureIgnoreCase)
                     End If
                 End If
 
@@ -111,7 +111,7 @@ Public Class SearchReplace
                     If ft.Description.ToLower.Contains(searchText) Then
                         searchList.Add(ft)
 
-                        If doReplace Then ft.Description = Actions.TextHelpers.ReplaceAll(ft.Description, searchText, replaceText, StringComparison.InvariantCultureIgnoreCase)
+                        If doReplace Then ft.Description = TextHelpers.ReplaceAll(ft.Description, searchText, replaceText, StringComparison.InvariantCultureIgnoreCase)
                     End If
                 End If
 
@@ -122,7 +122,7 @@ Public Class SearchReplace
                         If vft.Value.ToLower.Contains(searchText) Then
                             searchList.Add(ft)
 
-                            If doReplace Then vft.Value = Actions.TextHelpers.ReplaceAll(vft.Value, searchText, replaceText, StringComparison.InvariantCultureIgnoreCase)
+                            If doReplace Then vft.Value = TextHelpers.ReplaceAll(vft.Value, searchText, replaceText, StringComparison.InvariantCultureIgnoreCase)
                         End If
                     End If
                 End If

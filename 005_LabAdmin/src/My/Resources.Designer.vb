@@ -14,7 +14,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Form__varForm() As String
             Get
-                Return Global.Actions.Resources2.ResourceManager.GetString("Form__varForm")
+                Return Global.LabAdmin.Resources2.ResourceManager.GetString("Form__varForm")
             End Get
         End Property
 
@@ -23,7 +23,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Form__varFormDesigner() As String
             Get
-                Return Global.Actions.Resources2.ResourceManager.GetString("Form__varFormDesigner")
+                Return Global.LabAdmin.Resources2.ResourceManager.GetString("Form__varFormDesigner")
             End Get
         End Property
     End Module

@@ -1,4 +1,4 @@
-Namespace Actions
+Namespace LabAdmin
 
     ''' <summary>
     ''' Stand-in for the hidden-string table: its strings are not decoded here, every id gives an

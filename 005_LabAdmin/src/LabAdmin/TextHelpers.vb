@@ -1,4 +1,4 @@
-Namespace Actions
+Namespace LabAdmin
 Friend Module TextHelpers
     Public CurrentLabData As LabEngine.LabData
 

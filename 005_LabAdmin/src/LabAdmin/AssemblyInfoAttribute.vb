@@ -1,4 +1,4 @@
-Namespace Actions
+Namespace LabAdmin
 
     ''' <summary>
     ''' Without AttributeUsage, it applies to any target, once per target.

@@ -1,4 +1,4 @@
-Namespace Actions
+Namespace LabAdmin
     
     '''<summary>
     '''  A strongly-typed resource class, for looking up localized strings, etc.
