@@ -2,7 +2,6 @@ Namespace LabAdmin
 Friend Module TextHelpers
     Public CurrentLabData As LabEngine.LabData
 
-    '' 1 '' STRING REPLACE
     Public Function ReplaceAll(ByVal text As String, ByVal oldValue As String, ByVal newValue As String, ByVal comparisonType As StringComparison) As String
 
         Dim builder As New System.Text.StringBuilder()
