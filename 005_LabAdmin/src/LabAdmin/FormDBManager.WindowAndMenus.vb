@@ -1,10 +1,8 @@
 Imports LabEngine
-Imports LabEngine.App
 Imports LabEngine.LabData
 Imports System.ComponentModel
 Imports System.Data.Entity
 Imports System.IO
-Imports LabEngine.Tools
 Imports System.Drawing.Drawing2D
 Imports System.Threading
 
