@@ -18,7 +18,7 @@ Partial Class FormDBManager
         ' Invoke runs RestoreWindowState on the thread that owns the form's handle and waits for
         ' it to finish; touching controls from another thread would throw. Mono raises Load while
         ' it still creates the handle, and until then runs Invoke on the calling thread: wait.
-        If Not Me.InvokeRequired Then _refreshTimer.Change(100, -1) : Exit Sub
+        If Not Me.InvokeRequired Then _refreshTimer.Change(100, Threading.Timeout.Infinite) : Exit Sub
         Me.Invoke(New MethodInvoker(AddressOf RestoreWindowState))
     End Sub
 

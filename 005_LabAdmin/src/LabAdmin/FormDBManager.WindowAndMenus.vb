@@ -17,8 +17,8 @@ Partial Public Class FormDBManager
 	Private Sub RestoreWindowState()
 		If My.Application.SplashScreen IsNot Nothing Then
 			' While the splash screen is still up, the timer is rearmed as a one-shot 100 ms later
-			' (-1 means no repeat), and restoring and login wait until it is gone.
-			_refreshTimer.Change(100, -1)
+			' (no repeat), and restoring and login wait until it is gone.
+			_refreshTimer.Change(100, Timeout.Infinite)
 			Exit Sub
 		End If
 
