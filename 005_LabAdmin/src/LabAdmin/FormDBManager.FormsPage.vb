@@ -28,10 +28,7 @@ Partial Public Class FormDBManager
                 item.SubItems.Add("")
             Next it
 
-            Select Case True
-                Case Else
-                    FillFormItem(item, f, False)
-            End Select
+            FillFormItem(item, f, False)
 
             ' Selects the item whose form id matches formId. With the default 0, nothing is
             ' selected.
@@ -150,8 +147,7 @@ Partial Public Class FormDBManager
 
     Private Function LoadFormProject() As LabEngine.Project
         Dim selectedForm = CType(_checkedItem.Tag, LabEngine.form)
-        Dim p As LabEngine.Project = LabEngine.Project.FromByteArray(TextHelpers.CurrentLabData, selectedForm.data, True, True)
-        Return p
+        Return LabEngine.Project.FromByteArray(TextHelpers.CurrentLabData, selectedForm.data, True, True)
     End Function
 
     Private Sub AddForm(sender As System.Object, e As System.EventArgs) Handles TwelfthActionButton.Click
