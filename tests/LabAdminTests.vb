@@ -59,7 +59,7 @@ Public Class LabAdminTests
                 ' A refusal's message box is closed, so a type that stays fails the test instead of waiting.
                 Using closer As New Windows.Forms.Timer With {.Interval = 3000, .Enabled = True}
                     AddHandler closer.Tick, Sub() Windows.Forms.Application.OpenForms.OfType(Of Windows.Forms.Form).Last.Close()
-                    GetType(LabAdmin.FormDBManager).GetMethod("OnPlaceholderEvent", flags).Invoke(f, {Nothing, EventArgs.Empty})
+                    GetType(LabAdmin.FormDBManager).GetMethod("DeleteLabelType", flags).Invoke(f, {Nothing, EventArgs.Empty})
                 End Using
             End Using
             Assert.False(db.Data.label_types.Any(Function(t) t.name = "Role"))

@@ -2,12 +2,12 @@ Namespace LabAdmin
 Partial Class FormDBManager
     Inherits System.Windows.Forms.Form
 
-    Private Sub HandleResetStatusClick(sender As Object, e As EventArgs)
-        ResetStatusFlags()
+    Private Sub HandleProjectChanged(sender As Object, e As EventArgs)
+        RestartWatermark()
     End Sub
 
-    Private Sub ResetStatusFlags()
-        _nameMaxLength = 128
+    Private Sub RestartWatermark()
+        _watermarkAlpha = 128
     End Sub
 
     Private Sub HandleRefreshInvoked(sender As Object)

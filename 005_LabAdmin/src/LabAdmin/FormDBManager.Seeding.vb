@@ -282,7 +282,7 @@ Partial Public Class FormDBManager
         TextHelpers.CurrentLabData.RefreshCacheData()
 
         AddHandler MainTabControl.SelectedIndexChanged, AddressOf HandleRebuildClick
-        AddHandler FormDesignerView.ProjectChanged, AddressOf HandleResetStatusClick
+        AddHandler FormDesignerView.ProjectChanged, AddressOf HandleProjectChanged
 
         _workerThread = New Thread(AddressOf Me.RunWatermarkFade)
         ' A background thread does not keep the process alive after the form closes.

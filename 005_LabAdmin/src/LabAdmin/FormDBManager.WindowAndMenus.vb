@@ -28,7 +28,7 @@ Partial Public Class FormDBManager
 		Me.WindowState = [Enum].Parse(GetType(FormWindowState), My.Settings.FormDBManagerWindowState)
 
 		' Cleared only after placement is applied, so any Resize raised by the assignments above
-		' is skipped by OnFormClosed instead of overwriting the stored values.
+		' is skipped by HandleResize instead of overwriting the stored values.
 		_isLoadingPrivileges = False
 
 		ShowLogin()
@@ -54,14 +54,14 @@ Partial Public Class FormDBManager
 	End Sub
 
 	''' <summary>
-	''' _nameMaxLength doubles as the watermark alpha and drops by one every 33 ms, so starting at
+	''' The watermark alpha drops by one every 33 ms, so starting at
 	''' 255 it fades out in about 8.4 s. The loop never exits, and at zero it only sleeps.
 	''' </summary>
 	Private Sub RunWatermarkFade()
 		While True
 			Thread.Sleep(33)
-			If _nameMaxLength > 0 Then
-				_nameMaxLength -= 1
+			If _watermarkAlpha > 0 Then
+				_watermarkAlpha -= 1
 				If FormDesignerView.IsHandleCreated Then FormDesignerView.BeginInvoke(New MethodInvoker(AddressOf FormDesignerView.Invalidate))
 			End If
 		End While
@@ -136,14 +136,14 @@ Partial Public Class FormDBManager
 	Private Sub DrawWatermark(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles FormDesignerView.PostRender
 		' An alpha of zero means the watermark has faded out, and skipping here keeps FromArgb
 		' inside 0 to 255.
-		If _nameMaxLength <= 0 Then Exit Sub
+		If _watermarkAlpha <= 0 Then Exit Sub
 
 		Dim g As Graphics = e.Graphics
 		Dim r As Rectangle = FormDesignerView.DisplayRectangle
 		r.Width -= 1
 		r.Height -= 1
 		Using font As Font = New Font(EncodedStrings.ReadString(5510), 48, FontStyle.Bold)
-			Using br As Brush = New SolidBrush(Color.FromArgb(_nameMaxLength, Color.LightGray))
+			Using br As Brush = New SolidBrush(Color.FromArgb(_watermarkAlpha, Color.LightGray))
 				Dim sz As Size = TextRenderer.MeasureText(EncodedStrings.ReadString(5523), font)
 				Dim pt As Point = New Point(CInt(r.Width / 2 - (sz.Width / 2)), CInt(r.Height / 2 - (sz.Height / 2)))
 				Using mx As Matrix = New Matrix()
@@ -159,10 +159,10 @@ Partial Public Class FormDBManager
 	End Sub
 
 	''' <summary>
-	''' Despite the name, this handles Resize, so window state is saved on every resize once
+	''' Window state is saved on every resize once
 	''' _isLoadingPrivileges is False.
 	''' </summary>
-	Private Sub OnFormClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+	Private Sub HandleResize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
 		If Not _isLoadingPrivileges Then
 			SaveWindowState()
 		End If
@@ -318,7 +318,7 @@ Partial Public Class FormDBManager
 		End If
 	End Sub
 
-	Private Sub OnPlaceholderEvent(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeleteMenuItem.Click
+	Private Sub DeleteLabelType(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeleteMenuItem.Click
 		Dim actualItem As label_types = SelectedLabelType()
 
 		If actualItem Is Nothing Then Exit Sub

@@ -128,7 +128,7 @@ Partial Public Class FormDBManager
     Dim _currentOperator As [operator]
     Private _isLoading As Boolean
     Private _isClosing As Boolean
-    Private _nameMaxLength As Integer = 128
+    Private _watermarkAlpha As Integer = 128
     Private _workerThread As Thread
     Private Const PreviewKeyword As String = "Preview"
     Private _isLoadingPrivileges As Boolean = True
