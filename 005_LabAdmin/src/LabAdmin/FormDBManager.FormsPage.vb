@@ -231,7 +231,7 @@ Partial Public Class FormDBManager
     End Sub
 
     Private Sub UpdateCategorySelectionState()
-        _deleteCategoryItem = Nothing
+        _selectedCategoryItem = Nothing
 
         If CategoriesListView.SelectedItems.Count = 0 Then
             CategoryGroup.Enabled = False
@@ -245,7 +245,7 @@ Partial Public Class FormDBManager
             Me.CategoryNameBox.Text = c.name
             UpdateDeleteCategoryButton(c.id)
 
-            _deleteCategoryItem = CategoriesListView.SelectedItems(0)
+            _selectedCategoryItem = CategoriesListView.SelectedItems(0)
         End If
     End Sub
 
@@ -266,10 +266,10 @@ Partial Public Class FormDBManager
     End Sub
 
     Private Sub SaveCategoryName()
-        If _deleteCategoryItem IsNot Nothing Then
-            Dim c = CType(_deleteCategoryItem.Tag, LabEngine.forms_categories)
+        If _selectedCategoryItem IsNot Nothing Then
+            Dim c = CType(_selectedCategoryItem.Tag, LabEngine.forms_categories)
             c.name = CategoryNameBox.Text
-            _deleteCategoryItem.Text = c.name
+            _selectedCategoryItem.Text = c.name
             TextHelpers.CurrentLabData.Data.SaveChanges()
         End If
     End Sub

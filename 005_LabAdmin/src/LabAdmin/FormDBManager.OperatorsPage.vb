@@ -344,7 +344,7 @@ Partial Class FormDBManager
     End Sub
 
     Private Sub UpdateTypeButtons()
-        _listItemCache4 = Nothing
+        _selectedOperatorTypeItem = Nothing
         If OperatorTypesListView2.SelectedItems.Count = 0 Then
             QuaternaryGroupBox.Enabled = False
             DeleteTypeButton.Enabled = False
@@ -354,16 +354,16 @@ Partial Class FormDBManager
             ' The last type and a type that operators have stay.
             DeleteTypeButton.Enabled = OperatorTypesListView2.Items.Count > 1 AndAlso Not operatorType.operators.Any
             EditorTextBox3.Text = operatorType.title
-            _listItemCache4 = OperatorTypesListView2.SelectedItems(0)
+            _selectedOperatorTypeItem = OperatorTypesListView2.SelectedItems(0)
         End If
     End Sub
 
     Private Sub SaveTypeTitle()
-        If _listItemCache4 Is Nothing Then Exit Sub
-        Dim operatorType As operators_types = _listItemCache4.Tag
+        If _selectedOperatorTypeItem Is Nothing Then Exit Sub
+        Dim operatorType As operators_types = _selectedOperatorTypeItem.Tag
         operatorType.title = EditorTextBox3.Text
         TextHelpers.CurrentLabData.Data.SaveChanges()
-        SetTypeItemText(_listItemCache4, operatorType, True)
+        SetTypeItemText(_selectedOperatorTypeItem, operatorType, True)
     End Sub
 
     ''' <summary>
@@ -383,7 +383,7 @@ Partial Class FormDBManager
     End Sub
 
     Private Sub HandleDeleteTypeClick(sender As Object, e As EventArgs)
-        Dim operatorType As operators_types = _listItemCache4.Tag
+        Dim operatorType As operators_types = _selectedOperatorTypeItem.Tag
         For Each privilegeValue In TextHelpers.CurrentLabData.Data.op_privileges_frm_categories.Where(Function(p) p.operatorTypeId = operatorType.id).ToList
             TextHelpers.CurrentLabData.Data.op_privileges_frm_categories.Remove(privilegeValue)
         Next

@@ -8,7 +8,7 @@ Partial Public Class FormDBManager
     Private Sub OnDeleteCategoryClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteCategoryButton.Click
 
         ' The Tag must hold a forms_categories entity; Nothing here throws.
-        Dim category As LabEngine.forms_categories = _deleteCategoryItem.Tag
+        Dim category As LabEngine.forms_categories = _selectedCategoryItem.Tag
 
         ' ToList materialises the matching rows first, so removing them does not change the
         ' sequence being enumerated.
@@ -129,13 +129,13 @@ Partial Public Class FormDBManager
             PrivilegesListView.Enabled = False
 
             'update the current selected operator type
-            _listItemCache5 = Nothing
+            _privilegesOperatorTypeItem = Nothing
 
             'update the current selected form
-            _listItemCache6 = Nothing
+            _privilegesCategoryItem = Nothing
 
             'update the current selected privilege
-            _listItemCache7 = Nothing
+            _selectedPrivilegeItem = Nothing
 
             PrivilegesAddButton.Enabled = False
 
@@ -144,18 +144,18 @@ Partial Public Class FormDBManager
             FormCategoriesListView.Enabled = True
 
             'update the current selected operator type
-            _listItemCache5 = OperatorTypesListView.SelectedItems.Item(0)
+            _privilegesOperatorTypeItem = OperatorTypesListView.SelectedItems.Item(0)
 
             'update the current selected form
             If FormCategoriesListView.SelectedItems.Count > 0 Then
-                _listItemCache6 = FormCategoriesListView.SelectedItems.Item(0)
+                _privilegesCategoryItem = FormCategoriesListView.SelectedItems.Item(0)
             Else
-                _listItemCache6 = Nothing
+                _privilegesCategoryItem = Nothing
             End If
 
             ' Privileges and Add are enabled only when a category is selected as well as an
             ' operator type.
-            PrivilegesListView.Enabled = Not _listItemCache6 Is Nothing
+            PrivilegesListView.Enabled = Not _privilegesCategoryItem Is Nothing
             PrivilegesAddButton.Enabled = PrivilegesListView.Enabled
 
             ' Check states depend on the selected type and category, so the list is rebuilt on
@@ -187,16 +187,16 @@ Partial Public Class FormDBManager
         'there is one selected
         'select the current seleced privilegeformcat
         If PrivilegesListView.SelectedItems.Count > 0 Then
-            _listItemCache7 = PrivilegesListView.SelectedItems.Item(0)
+            _selectedPrivilegeItem = PrivilegesListView.SelectedItems.Item(0)
 
             'update the text of the current selected privilege form
-            PrivilegeNameTextBox.Text = _listItemCache7.Text
+            PrivilegeNameTextBox.Text = _selectedPrivilegeItem.Text
         Else
-            _listItemCache7 = Nothing
+            _selectedPrivilegeItem = Nothing
         End If
 
         'enable controls
-        PrivilegeEditGroupBox.Enabled = Not _listItemCache7 Is Nothing
+        PrivilegeEditGroupBox.Enabled = Not _selectedPrivilegeItem Is Nothing
 
         DeletePrivilegeButton.Enabled = True
 
@@ -222,7 +222,7 @@ Partial Public Class FormDBManager
 
         ' Nothing is saved without a selected privilege and category, or while the list is being
         ' rebuilt.
-        If _listItemCache7 Is Nothing OrElse _listItemCache6 Is Nothing OrElse _isLoadingPrivileges Then
+        If _selectedPrivilegeItem Is Nothing OrElse _privilegesCategoryItem Is Nothing OrElse _isLoadingPrivileges Then
             PrivilegesAddButton.Enabled = False
             DeletePrivilegeButton.Enabled = False
             Exit Sub
@@ -231,23 +231,23 @@ Partial Public Class FormDBManager
         End If
 
         'update the listview item's text
-        _listItemCache7.Text = Me.PrivilegeNameTextBox.Text
+        _selectedPrivilegeItem.Text = Me.PrivilegeNameTextBox.Text
 
         'update the the text of the selected form component
         Dim currentPrivilegeFormCat As LabEngine.operators_privileges
-        currentPrivilegeFormCat = Me._listItemCache7.Tag
-        currentPrivilegeFormCat.name = _listItemCache7.Text
+        currentPrivilegeFormCat = Me._selectedPrivilegeItem.Tag
+        currentPrivilegeFormCat.name = _selectedPrivilegeItem.Text
 
 
         'update the db
-        Dim categoryId As Integer = CType(Me._listItemCache6.Tag, LabEngine.forms_categories).id
-        Dim operatorTypeId As Integer = CType(Me._listItemCache5.Tag, LabEngine.operators_types).id
+        Dim categoryId As Integer = CType(Me._privilegesCategoryItem.Tag, LabEngine.forms_categories).id
+        Dim operatorTypeId As Integer = CType(Me._privilegesOperatorTypeItem.Tag, LabEngine.operators_types).id
 
         Dim op_privileges_frm_categoriesquery = TextHelpers.CurrentLabData.Data.op_privileges_frm_categories.Where(Function(p) p.categoryId = categoryId AndAlso p.privilegeId = currentPrivilegeFormCat.id AndAlso p.operatorTypeId = operatorTypeId)
 
         If op_privileges_frm_categoriesquery.Any Then
             Dim op As op_privileges_frm_categories = op_privileges_frm_categoriesquery.First
-            op.value = Me._listItemCache7.Checked
+            op.value = Me._selectedPrivilegeItem.Checked
         Else
             System.Diagnostics.Debugger.Break()
         End If
@@ -265,10 +265,10 @@ Partial Public Class FormDBManager
 
         ' Without a selected category and operator type, the item shows only its name and its
         ' check state is left unchanged.
-        If _listItemCache6 Is Nothing OrElse Me._listItemCache5 Is Nothing Then Exit Sub
+        If _privilegesCategoryItem Is Nothing OrElse Me._privilegesOperatorTypeItem Is Nothing Then Exit Sub
 
-        Dim categoryId As Integer = CType(Me._listItemCache6.Tag, LabEngine.forms_categories).id
-        Dim operatorTypeId As Integer = CType(Me._listItemCache5.Tag, LabEngine.operators_types).id
+        Dim categoryId As Integer = CType(Me._privilegesCategoryItem.Tag, LabEngine.forms_categories).id
+        Dim operatorTypeId As Integer = CType(Me._privilegesOperatorTypeItem.Tag, LabEngine.operators_types).id
 
         ' Single requires exactly one link row for this privilege, category and operator type;
         ' none or several throws here.

@@ -73,12 +73,12 @@ Partial Public Class FormDBManager
 		_selectedLabelItem2 = Nothing
 		_selectedOperatorItem = Nothing
 		_selectedLabelItem = Nothing
-		_listItemCache4 = Nothing
-		_listItemCache5 = Nothing
-		_listItemCache6 = Nothing
-		_listItemCache7 = Nothing
+		_selectedOperatorTypeItem = Nothing
+		_privilegesOperatorTypeItem = Nothing
+		_privilegesCategoryItem = Nothing
+		_selectedPrivilegeItem = Nothing
 		_checkedItem = Nothing
-		_deleteCategoryItem = Nothing
+		_selectedCategoryItem = Nothing
 
 		' Without a database the tabs stay disabled. Otherwise only the selected tab's lists are
 		' reloaded.

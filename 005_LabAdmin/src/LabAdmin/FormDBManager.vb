@@ -119,12 +119,12 @@ Partial Public Class FormDBManager
     Private _selectedLabelItem2 As ListViewItem
     Private _selectedOperatorItem As ListViewItem
     Private _selectedLabelItem As ListViewItem
-    Private _listItemCache4 As ListViewItem
-    Private _listItemCache5 As ListViewItem
-    Private _listItemCache6 As ListViewItem
-    Private _listItemCache7 As ListViewItem
+    Private _selectedOperatorTypeItem As ListViewItem
+    Private _privilegesOperatorTypeItem As ListViewItem
+    Private _privilegesCategoryItem As ListViewItem
+    Private _selectedPrivilegeItem As ListViewItem
     Private _checkedItem As ListViewItem
-    Private _deleteCategoryItem As ListViewItem
+    Private _selectedCategoryItem As ListViewItem
     Dim _currentOperator As [operator]
     Private _isLoading As Boolean
     Private _isClosing As Boolean
