@@ -142,35 +142,35 @@ Partial Class FormDBManager
         UpdateCategorySelectionState()
     End Sub
 
-    Private Sub HandleMoveUpClick(sender As Object, e As EventArgs)
-        MoveUpCommand()
+    Private Sub HandleCategoryNameChanged(sender As Object, e As EventArgs)
+        CategoryNameChanged()
     End Sub
 
-    Private Sub MoveUpCommand()
+    Private Sub CategoryNameChanged()
         SaveCategoryName()
     End Sub
 
-    Private Sub HandleMoveDownClick(sender As Object, e As EventArgs)
-        MoveDownCommand()
+    Private Sub HandlePrivilegesTypeSelected(sender As Object, e As EventArgs)
+        PrivilegesTypeSelected()
     End Sub
 
-    Private Sub MoveDownCommand()
+    Private Sub PrivilegesTypeSelected()
         UpdateOperatorTypeSelection()
     End Sub
 
-    Private Sub HandleDeleteClick(sender As Object, e As EventArgs)
-        DeleteCommand()
+    Private Sub HandlePrivilegesCategorySelected(sender As Object, e As EventArgs)
+        PrivilegesCategorySelected()
     End Sub
 
-    Private Sub DeleteCommand()
+    Private Sub PrivilegesCategorySelected()
         UpdateOperatorTypeSelection()
     End Sub
 
-    Private Sub HandleSelectAllClick(sender As Object, e As EventArgs)
-        SelectAllCommand()
+    Private Sub HandlePrivilegeSelected(sender As Object, e As EventArgs)
+        PrivilegeSelected()
     End Sub
 
-    Private Sub SelectAllCommand()
+    Private Sub PrivilegeSelected()
         UpdatePrivilegeSelection()
     End Sub
 
@@ -197,11 +197,11 @@ Partial Class FormDBManager
         Return categories
     End Function
 
-    Private Sub HandleOpenDesignerClick(sender As Object, e As EventArgs)
-        OpenDesigner()
+    Private Sub HandleOperatorSelected(sender As Object, e As EventArgs)
+        OperatorSelected()
     End Sub
 
-    Private Sub OpenDesigner()
+    Private Sub OperatorSelected()
         UpdateOperatorButtons()
     End Sub
 
@@ -317,12 +317,12 @@ Partial Class FormDBManager
         Return operatorLabel.labelId
     End Function
 
-    Private Sub HandleRefreshLabelsClick(sender As Object, e As EventArgs)
-        RefreshLabelsCommand()
+    Private Sub HandleAddOperatorClick(sender As Object, e As EventArgs)
+        AddOperatorCommand()
     End Sub
 
-    Private Sub RefreshLabelsCommand()
-        CreateLabel(Nothing)
+    Private Sub AddOperatorCommand()
+        AddOperator(Nothing)
     End Sub
 End Class
 End Namespace

@@ -192,7 +192,7 @@ Partial Public Class FormDBManager
         DeleteCategoryButton.Enabled = False
         AddHandler CategoriesListView.SelectedIndexChanged, AddressOf HandleRefreshItemsClick
         AddHandler CategoriesListView.ItemChecked, AddressOf OnCategoryItemChecked
-        AddHandler CategoryNameBox.TextChanged, AddressOf HandleMoveUpClick
+        AddHandler CategoryNameBox.TextChanged, AddressOf HandleCategoryNameChanged
     End Sub
 
 #End Region

@@ -132,10 +132,10 @@ Partial Class FormDBManager
     Private Sub InitializeOperatorsPage()
         DeleteOperatorButton.Enabled = False
         OperatorDetailsGroup.Enabled = False
-        AddHandler OperatorsListView.SelectedIndexChanged, AddressOf HandleOpenDesignerClick
+        AddHandler OperatorsListView.SelectedIndexChanged, AddressOf HandleOperatorSelected
         AddHandler OperatorsListView.SubItemChanged, AddressOf HandleSubItemChanged
         AddHandler OperatorsListView.ItemChecked, AddressOf HandleOperatorChecked
-        AddHandler EditOperatorButton.Click, AddressOf HandleRefreshLabelsClick
+        AddHandler EditOperatorButton.Click, AddressOf HandleAddOperatorClick
         AddHandler DeleteOperatorButton.Click, AddressOf HandleDeleteOperatorClick
         OperatorsListView.EnableSubItemEdit(True, AdvancedListView.SubItemEditMode.Text) = True
     End Sub
@@ -221,7 +221,7 @@ Partial Class FormDBManager
     ''' Adds an operator with the labels of the given operator (the first one when Nothing), each
     ''' valued with its label name (a password with the hash of it), and the current operator's type.
     ''' </summary>
-    Private Sub CreateLabel(ByVal template As [operator])
+    Private Sub AddOperator(ByVal template As [operator])
         If template Is Nothing Then template = TextHelpers.CurrentLabData.Data.operators.First
         Dim newOperator As New [operator]
         newOperator.guid = Guid.NewGuid().ToString

@@ -38,9 +38,9 @@ Partial Public Class FormDBManager
         PrivilegesAddButton.Enabled = False
         DeletePrivilegeButton.Enabled = False
 
-        AddHandler OperatorTypesListView.SelectedIndexChanged, AddressOf HandleMoveDownClick
-        AddHandler FormCategoriesListView.SelectedIndexChanged, AddressOf HandleDeleteClick
-        AddHandler PrivilegesListView.SelectedIndexChanged, AddressOf HandleSelectAllClick
+        AddHandler OperatorTypesListView.SelectedIndexChanged, AddressOf HandlePrivilegesTypeSelected
+        AddHandler FormCategoriesListView.SelectedIndexChanged, AddressOf HandlePrivilegesCategorySelected
+        AddHandler PrivilegesListView.SelectedIndexChanged, AddressOf HandlePrivilegeSelected
         AddHandler PrivilegesListView.ItemChecked, AddressOf HandleItemSelectionChanged
         AddHandler PrivilegeNameTextBox.TextChanged, AddressOf HandleSelectionRefresh
 
