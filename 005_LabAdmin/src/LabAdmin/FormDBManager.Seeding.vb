@@ -1,4 +1,3 @@
-Imports Actions
 Imports LabEngine
 Imports LabEngine.LabData
 Imports System.Threading
@@ -283,7 +282,7 @@ Partial Public Class FormDBManager
         TextHelpers.CurrentLabData.RefreshCacheData()
 
         AddHandler MainTabControl.SelectedIndexChanged, AddressOf HandleRebuildClick
-        AddHandler FormDesignerView.ProjectChanged, AddressOf HandleResetStatusClick
+        AddHandler FormDesignerView.ProjectChanged, AddressOf HandleProjectChanged
 
         _workerThread = New Thread(AddressOf Me.RunWatermarkFade)
         ' A background thread does not keep the process alive after the form closes.

@@ -1,7 +1,6 @@
 Imports LabEngine.LabData
 Imports System.Data.Entity
 Imports LabEngine
-Imports Actions
 
 Namespace LabAdmin
 Partial Public Class FormDBManager
@@ -29,10 +28,7 @@ Partial Public Class FormDBManager
                 item.SubItems.Add("")
             Next it
 
-            Select Case True
-                Case Else
-                    FillFormItem(item, f, False)
-            End Select
+            FillFormItem(item, f, False)
 
             ' Selects the item whose form id matches formId. With the default 0, nothing is
             ' selected.
@@ -151,8 +147,7 @@ Partial Public Class FormDBManager
 
     Private Function LoadFormProject() As LabEngine.Project
         Dim selectedForm = CType(_checkedItem.Tag, LabEngine.form)
-        Dim p As LabEngine.Project = LabEngine.Project.FromByteArray(TextHelpers.CurrentLabData, selectedForm.data, True, True)
-        Return p
+        Return LabEngine.Project.FromByteArray(TextHelpers.CurrentLabData, selectedForm.data, True, True)
     End Function
 
     Private Sub AddForm(sender As System.Object, e As System.EventArgs) Handles TwelfthActionButton.Click
@@ -197,7 +192,7 @@ Partial Public Class FormDBManager
         DeleteCategoryButton.Enabled = False
         AddHandler CategoriesListView.SelectedIndexChanged, AddressOf HandleRefreshItemsClick
         AddHandler CategoriesListView.ItemChecked, AddressOf OnCategoryItemChecked
-        AddHandler CategoryNameBox.TextChanged, AddressOf HandleMoveUpClick
+        AddHandler CategoryNameBox.TextChanged, AddressOf HandleCategoryNameChanged
     End Sub
 
 #End Region
@@ -236,7 +231,7 @@ Partial Public Class FormDBManager
     End Sub
 
     Private Sub UpdateCategorySelectionState()
-        _deleteCategoryItem = Nothing
+        _selectedCategoryItem = Nothing
 
         If CategoriesListView.SelectedItems.Count = 0 Then
             CategoryGroup.Enabled = False
@@ -250,7 +245,7 @@ Partial Public Class FormDBManager
             Me.CategoryNameBox.Text = c.name
             UpdateDeleteCategoryButton(c.id)
 
-            _deleteCategoryItem = CategoriesListView.SelectedItems(0)
+            _selectedCategoryItem = CategoriesListView.SelectedItems(0)
         End If
     End Sub
 
@@ -271,10 +266,10 @@ Partial Public Class FormDBManager
     End Sub
 
     Private Sub SaveCategoryName()
-        If _deleteCategoryItem IsNot Nothing Then
-            Dim c = CType(_deleteCategoryItem.Tag, LabEngine.forms_categories)
+        If _selectedCategoryItem IsNot Nothing Then
+            Dim c = CType(_selectedCategoryItem.Tag, LabEngine.forms_categories)
             c.name = CategoryNameBox.Text
-            _deleteCategoryItem.Text = c.name
+            _selectedCategoryItem.Text = c.name
             TextHelpers.CurrentLabData.Data.SaveChanges()
         End If
     End Sub

@@ -1,5 +1,4 @@
 Imports LabEngine
-Imports Actions
 
 Namespace LabAdmin
 Partial Class FormDBManager
@@ -133,10 +132,10 @@ Partial Class FormDBManager
     Private Sub InitializeOperatorsPage()
         DeleteOperatorButton.Enabled = False
         OperatorDetailsGroup.Enabled = False
-        AddHandler OperatorsListView.SelectedIndexChanged, AddressOf HandleOpenDesignerClick
+        AddHandler OperatorsListView.SelectedIndexChanged, AddressOf HandleOperatorSelected
         AddHandler OperatorsListView.SubItemChanged, AddressOf HandleSubItemChanged
         AddHandler OperatorsListView.ItemChecked, AddressOf HandleOperatorChecked
-        AddHandler EditOperatorButton.Click, AddressOf HandleRefreshLabelsClick
+        AddHandler EditOperatorButton.Click, AddressOf HandleAddOperatorClick
         AddHandler DeleteOperatorButton.Click, AddressOf HandleDeleteOperatorClick
         OperatorsListView.EnableSubItemEdit(True, AdvancedListView.SubItemEditMode.Text) = True
     End Sub
@@ -222,7 +221,7 @@ Partial Class FormDBManager
     ''' Adds an operator with the labels of the given operator (the first one when Nothing), each
     ''' valued with its label name (a password with the hash of it), and the current operator's type.
     ''' </summary>
-    Private Sub CreateLabel(ByVal template As [operator])
+    Private Sub AddOperator(ByVal template As [operator])
         If template Is Nothing Then template = TextHelpers.CurrentLabData.Data.operators.First
         Dim newOperator As New [operator]
         newOperator.guid = Guid.NewGuid().ToString
@@ -345,7 +344,7 @@ Partial Class FormDBManager
     End Sub
 
     Private Sub UpdateTypeButtons()
-        _listItemCache4 = Nothing
+        _selectedOperatorTypeItem = Nothing
         If OperatorTypesListView2.SelectedItems.Count = 0 Then
             QuaternaryGroupBox.Enabled = False
             DeleteTypeButton.Enabled = False
@@ -355,16 +354,16 @@ Partial Class FormDBManager
             ' The last type and a type that operators have stay.
             DeleteTypeButton.Enabled = OperatorTypesListView2.Items.Count > 1 AndAlso Not operatorType.operators.Any
             EditorTextBox3.Text = operatorType.title
-            _listItemCache4 = OperatorTypesListView2.SelectedItems(0)
+            _selectedOperatorTypeItem = OperatorTypesListView2.SelectedItems(0)
         End If
     End Sub
 
     Private Sub SaveTypeTitle()
-        If _listItemCache4 Is Nothing Then Exit Sub
-        Dim operatorType As operators_types = _listItemCache4.Tag
+        If _selectedOperatorTypeItem Is Nothing Then Exit Sub
+        Dim operatorType As operators_types = _selectedOperatorTypeItem.Tag
         operatorType.title = EditorTextBox3.Text
         TextHelpers.CurrentLabData.Data.SaveChanges()
-        SetTypeItemText(_listItemCache4, operatorType, True)
+        SetTypeItemText(_selectedOperatorTypeItem, operatorType, True)
     End Sub
 
     ''' <summary>
@@ -384,7 +383,7 @@ Partial Class FormDBManager
     End Sub
 
     Private Sub HandleDeleteTypeClick(sender As Object, e As EventArgs)
-        Dim operatorType As operators_types = _listItemCache4.Tag
+        Dim operatorType As operators_types = _selectedOperatorTypeItem.Tag
         For Each privilegeValue In TextHelpers.CurrentLabData.Data.op_privileges_frm_categories.Where(Function(p) p.operatorTypeId = operatorType.id).ToList
             TextHelpers.CurrentLabData.Data.op_privileges_frm_categories.Remove(privilegeValue)
         Next

@@ -2,12 +2,12 @@ Namespace LabAdmin
 Partial Class FormDBManager
     Inherits System.Windows.Forms.Form
 
-    Private Sub HandleResetStatusClick(sender As Object, e As EventArgs)
-        ResetStatusFlags()
+    Private Sub HandleProjectChanged(sender As Object, e As EventArgs)
+        RestartWatermark()
     End Sub
 
-    Private Sub ResetStatusFlags()
-        _nameMaxLength = 128
+    Private Sub RestartWatermark()
+        _watermarkAlpha = 128
     End Sub
 
     Private Sub HandleRefreshInvoked(sender As Object)
@@ -18,7 +18,7 @@ Partial Class FormDBManager
         ' Invoke runs RestoreWindowState on the thread that owns the form's handle and waits for
         ' it to finish; touching controls from another thread would throw. Mono raises Load while
         ' it still creates the handle, and until then runs Invoke on the calling thread: wait.
-        If Not Me.InvokeRequired Then _refreshTimer.Change(100, -1) : Exit Sub
+        If Not Me.InvokeRequired Then _refreshTimer.Change(100, Threading.Timeout.Infinite) : Exit Sub
         Me.Invoke(New MethodInvoker(AddressOf RestoreWindowState))
     End Sub
 
@@ -39,7 +39,7 @@ Partial Class FormDBManager
         Else
             name = project.GUID
         End If
-        Return System.IO.Path.Combine(folder, name & suffix & Actions.EncodedStrings.ReadString(6762))
+        Return System.IO.Path.Combine(folder, name & suffix & EncodedStrings.ReadString(6762))
     End Function
 
     Private Sub HandleSaveClick2(sender As Object, e As EventArgs)
@@ -69,7 +69,7 @@ Partial Class FormDBManager
         End If
         _checkedItem.Checked = e.Item.Checked
         CType(e.Item.Tag, LabEngine.form).active = e.Item.Checked
-        Actions.TextHelpers.CurrentLabData.Data.SaveChanges()
+        TextHelpers.CurrentLabData.Data.SaveChanges()
     End Sub
 
     Private Sub HandleReloadClick2(sender As Object, e As EventArgs)
@@ -117,7 +117,7 @@ Partial Class FormDBManager
         Dim designer As FormFormDesigner = DirectCast(sender, FormFormDesigner)
         designer.Form.name = designer.Project.Name
         designer.Form.description = designer.Project.Description
-        Actions.TextHelpers.CurrentLabData.Data.SaveChanges()
+        TextHelpers.CurrentLabData.Data.SaveChanges()
         For Each pair As KeyValuePair(Of ListViewItem, FormFormDesigner) In _openDesigners
             If pair.Value.Project.GUID = designer.Project.GUID Then
                 ' Refreshed only after SaveChanges, so the list shows what was written.
@@ -125,7 +125,7 @@ Partial Class FormDBManager
                 UpdateFormButtons(pair.Key)
                 ' The preview is rebuilt from the data of the form stored in the item's Tag, not
                 ' from the designer's in-memory project.
-                FormDesignerView.Project = LabEngine.Project.FromByteArray(Actions.TextHelpers.CurrentLabData, DirectCast(pair.Key.Tag, LabEngine.form).data, True, True)
+                FormDesignerView.Project = LabEngine.Project.FromByteArray(TextHelpers.CurrentLabData, DirectCast(pair.Key.Tag, LabEngine.form).data, True, True)
                 ' The selected form's name and description boxes show what was written, so the next
                 ' edit of either box doesn't write the old values back.
                 If pair.Key Is _checkedItem Then UpdateFormSelectionState()
@@ -142,35 +142,35 @@ Partial Class FormDBManager
         UpdateCategorySelectionState()
     End Sub
 
-    Private Sub HandleMoveUpClick(sender As Object, e As EventArgs)
-        MoveUpCommand()
+    Private Sub HandleCategoryNameChanged(sender As Object, e As EventArgs)
+        CategoryNameChanged()
     End Sub
 
-    Private Sub MoveUpCommand()
+    Private Sub CategoryNameChanged()
         SaveCategoryName()
     End Sub
 
-    Private Sub HandleMoveDownClick(sender As Object, e As EventArgs)
-        MoveDownCommand()
+    Private Sub HandlePrivilegesTypeSelected(sender As Object, e As EventArgs)
+        PrivilegesTypeSelected()
     End Sub
 
-    Private Sub MoveDownCommand()
+    Private Sub PrivilegesTypeSelected()
         UpdateOperatorTypeSelection()
     End Sub
 
-    Private Sub HandleDeleteClick(sender As Object, e As EventArgs)
-        DeleteCommand()
+    Private Sub HandlePrivilegesCategorySelected(sender As Object, e As EventArgs)
+        PrivilegesCategorySelected()
     End Sub
 
-    Private Sub DeleteCommand()
+    Private Sub PrivilegesCategorySelected()
         UpdateOperatorTypeSelection()
     End Sub
 
-    Private Sub HandleSelectAllClick(sender As Object, e As EventArgs)
-        SelectAllCommand()
+    Private Sub HandlePrivilegeSelected(sender As Object, e As EventArgs)
+        PrivilegeSelected()
     End Sub
 
-    Private Sub SelectAllCommand()
+    Private Sub PrivilegeSelected()
         UpdatePrivilegeSelection()
     End Sub
 
@@ -197,11 +197,11 @@ Partial Class FormDBManager
         Return categories
     End Function
 
-    Private Sub HandleOpenDesignerClick(sender As Object, e As EventArgs)
-        OpenDesigner()
+    Private Sub HandleOperatorSelected(sender As Object, e As EventArgs)
+        OperatorSelected()
     End Sub
 
-    Private Sub OpenDesigner()
+    Private Sub OperatorSelected()
         UpdateOperatorButtons()
     End Sub
 
@@ -212,7 +212,7 @@ Partial Class FormDBManager
         If operatorLabel.value <> e.NewText Then
             ' A password is stored as its hash.
             operatorLabel.value = If(operatorLabel.label.label_types.guid = LabEngine.LabData.DefaultLabelTypes(LabEngine.LabData.PredefinedFieldTypes.Password, 1), LabEngine.LabData.HashPassword(e.NewText), e.NewText)
-            Actions.TextHelpers.CurrentLabData.Data.SaveChanges()
+            TextHelpers.CurrentLabData.Data.SaveChanges()
             ' Reloads the labels before the columns are resized, so widths fit the new contents.
             LoadLabels(0, False)
             AdjustListColumns(DirectCast(sender, LabEngine.AdvancedListView))
@@ -293,7 +293,7 @@ Partial Class FormDBManager
             ' Writes only when the type differs, avoiding a save for an unchanged selection.
             If selectedLabel.typeId <> labelType.id Then
                 selectedLabel.typeId = labelType.id
-                Actions.TextHelpers.CurrentLabData.Data.SaveChanges()
+                TextHelpers.CurrentLabData.Data.SaveChanges()
             End If
         End If
     End Sub
@@ -317,12 +317,12 @@ Partial Class FormDBManager
         Return operatorLabel.labelId
     End Function
 
-    Private Sub HandleRefreshLabelsClick(sender As Object, e As EventArgs)
-        RefreshLabelsCommand()
+    Private Sub HandleAddOperatorClick(sender As Object, e As EventArgs)
+        AddOperatorCommand()
     End Sub
 
-    Private Sub RefreshLabelsCommand()
-        CreateLabel(Nothing)
+    Private Sub AddOperatorCommand()
+        AddOperator(Nothing)
     End Sub
 End Class
 End Namespace
