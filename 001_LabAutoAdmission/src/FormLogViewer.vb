@@ -198,18 +198,18 @@ Public Class FormLogViewer
     ''' Types other than INFO, WARN and ERRN get Color.Empty, which leaves the default text color.
     ''' </summary>
     Private Function GetColor(index As Integer) As Color
-        Dim table As Color
+        Dim typeColor As Color
         Select Case log(index).Type
             Case "INFO"
-                table = Color.DarkBlue
+                typeColor = Color.DarkBlue
             Case "WARN"
-                table = Color.DarkGreen
+                typeColor = Color.DarkGreen
             Case "ERRN"
-                table = Color.DarkRed
+                typeColor = Color.DarkRed
             Case Else
-                table = Color.Empty
+                typeColor = Color.Empty
         End Select
-        Return table
+        Return typeColor
     End Function
 
     Private Sub FormLogViewer_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
