@@ -37,8 +37,8 @@ Public Class FormMain
             End If
         End Sub
 
-        Sub UpdateOperatorName(operaorName As String)
-            Me.OperatorName = operaorName
+        Sub UpdateOperatorName(operatorName As String)
+            Me.OperatorName = operatorName
         End Sub
 
         Public Overrides Function Equals(obj As Object) As Boolean
@@ -202,13 +202,13 @@ Public Class FormMain
                     pendingClients = newPending
 
                     ' Remove no longer in Database
-                    Dim zmChg As New List(Of PendingClient)
+                    Dim removedClients As New List(Of PendingClient)
                     For Each pc In pendingClients
                         If (From cm As call_messages In sqlMessages Where cm.id = pc.CallMessage.id).Any = False Then
-                            zmChg.Add(pc)
+                            removedClients.Add(pc)
                         End If
                     Next
-                    For Each pc In zmChg
+                    For Each pc In removedClients
                         pendingClients.Remove(pc)
                     Next
 
@@ -221,7 +221,7 @@ Public Class FormMain
                             Dim operatorName As String = (From olab As operators_labels In lab.GetOperatorLabelsByType(cm.[operator], LabData.PredefinedFieldTypes.Name, -1)).First.value
                             Dim receiptNumber As String = cm.clients_tests.receiptNumber.Value.ToString()
 
-                            Dim IsOnList As Boolean = True
+                            Dim appendAtEnd As Boolean = True
 
                             For i As Integer = 0 To pendingClients.Count - 1
                                 ' A new client goes in front of the first status-3 row so that
@@ -230,14 +230,14 @@ Public Class FormMain
                                 If pendingClients(i).CallMessage.status = 3 Then
                                     ' A client that is being polled is at the same table
                                     pendingClients.Insert(i, New PendingClient(cm, clientName, operatorName, receiptNumber, 0))
-                                    IsOnList = False
+                                    appendAtEnd = False
                                     Exit For
                                 End If
                             Next
 
                             ' A new row passes 0, so its status differs from LastStatus and the table is
                             ' rebuilt with it even when the count is unchanged.
-                            If IsOnList Then
+                            If appendAtEnd Then
                                 pendingClients.Add(New PendingClient(cm, clientName, operatorName, receiptNumber, 0))
                             End If
                         End If
@@ -345,11 +345,11 @@ Public Class FormMain
     End Sub
 
 
-    Dim font1 As System.Drawing.Font = New System.Drawing.Font("Segoe UI Light", 40, FontStyle.Regular)
-    Dim font2 As System.Drawing.Font = New System.Drawing.Font("Segoe UI", 34, FontStyle.Regular)
-    Dim font3 As System.Drawing.Font = New System.Drawing.Font("Segoe UI", 28, FontStyle.Regular)
-    Dim font4 As System.Drawing.Font = New System.Drawing.Font("Segoe UI", 48, FontStyle.Regular)
-    Dim font5 As System.Drawing.Font = New System.Drawing.Font("Segoe UI", 30, FontStyle.Regular)
+    Dim companyFont As System.Drawing.Font = New System.Drawing.Font("Segoe UI Light", 40, FontStyle.Regular)
+    Dim headlineFont As System.Drawing.Font = New System.Drawing.Font("Segoe UI", 34, FontStyle.Regular)
+    Dim columnHeaderFont As System.Drawing.Font = New System.Drawing.Font("Segoe UI", 28, FontStyle.Regular)
+    Dim nameFont As System.Drawing.Font = New System.Drawing.Font("Segoe UI", 48, FontStyle.Regular)
+    Dim cellFont As System.Drawing.Font = New System.Drawing.Font("Segoe UI", 30, FontStyle.Regular)
     Dim sfLeft As New System.Drawing.StringFormat(StringFormat.GenericDefault)
     Dim sfCenter As New System.Drawing.StringFormat(StringFormat.GenericDefault)
     Dim sfRight As New System.Drawing.StringFormat(StringFormat.GenericDefault)
@@ -359,7 +359,7 @@ Public Class FormMain
     Dim pendingTable As New Table
 
     Private Sub FormatCells()
-        pendingTable.SetColumnsFont(font3, True)
+        pendingTable.SetColumnsFont(columnHeaderFont, True)
         pendingTable.SetColumnsColor(Color.WhiteSmoke, Color.DimGray, True)
 
         pendingTable.SetCellsColor(Color.WhiteSmoke, Color.Transparent, True)
@@ -369,7 +369,7 @@ Public Class FormMain
         For i As Integer = 0 To pendingTable.Cells.Count - 1 Step pendingTable.Columns.Count
             pendingTable.Cells(i).ForeColor = Color.Gainsboro
             pendingTable.Cells(i).Alignment = HorizontalAlignment.Right
-            pendingTable.Cells(i).Font = font5
+            pendingTable.Cells(i).Font = cellFont
 
             If pendingTable.Cells(i + 1).ShowBullet Then
                 pendingTable.Cells(i + 1).ShowBullet = False
@@ -377,7 +377,7 @@ Public Class FormMain
             Else
                 pendingTable.Cells(i + 1).ForeColor = Color.GreenYellow
             End If
-            pendingTable.Cells(i + 1).Font = font4
+            pendingTable.Cells(i + 1).Font = nameFont
 
             ' Fix Borders
             pendingTable.Cells(i).Border = Table.Cell.BorderSide.Bottom
@@ -388,7 +388,7 @@ Public Class FormMain
             pendingTable.Cells(i + 1).BorderSize = 1
 
             If settings.CallerShowOpName Then
-                pendingTable.Cells(i + 2).Font = font5
+                pendingTable.Cells(i + 2).Font = cellFont
 
                 ' Fix Borders
                 pendingTable.Cells(i + 2).Border = Table.Cell.BorderSide.Bottom
@@ -445,23 +445,23 @@ Public Class FormMain
 
     Private Sub RenderUI(g As Graphics, r As Rectangle)
         ' ------------------------------------------------
-        g.DrawString(settings.CompanyName, font1, Brushes.White, r, sfCenter)
-        g.DrawLine(Pens.Gray, r.X, r.Y + font1.Height + 8, AnalogClock1.Left - 8, r.Y + font1.Height + 8)
+        g.DrawString(settings.CompanyName, companyFont, Brushes.White, r, sfCenter)
+        g.DrawLine(Pens.Gray, r.X, r.Y + companyFont.Height + 8, AnalogClock1.Left - 8, r.Y + companyFont.Height + 8)
 
         ' Message
         r.X += 20
 
         ' Measure the text
-        Dim textWidth As Single = g.MeasureString("Pacientes solicitados para toma de muestras", font2).Width
+        Dim textWidth As Single = g.MeasureString("Pacientes solicitados para toma de muestras", headlineFont).Width
         ' The headline wraps onto two lines when it would reach the clock.
         If (r.X + textWidth) >= (AnalogClock1.Left - 20) Then
             AnalogClock1.Size = New Size(205, 195)
-            r.Y += font1.Height + 20
-            g.DrawString("Pacientes solicitados" + vbCrLf + "para toma de muestras", font2, Brushes.DarkOrange, r, sfLeft)
+            r.Y += companyFont.Height + 20
+            g.DrawString("Pacientes solicitados" + vbCrLf + "para toma de muestras", headlineFont, Brushes.DarkOrange, r, sfLeft)
         Else
             AnalogClock1.Size = New Size(205, 195)
-            r.Y = AnalogClock1.Top + AnalogClock1.Height - AnalogClock1.Height / 4 - font1.Height / 2
-            g.DrawString("Pacientes solicitados para toma de muestras", font2, Brushes.DarkOrange, r, sfLeft)
+            r.Y = AnalogClock1.Top + AnalogClock1.Height - AnalogClock1.Height / 4 - companyFont.Height / 2
+            g.DrawString("Pacientes solicitados para toma de muestras", headlineFont, Brushes.DarkOrange, r, sfLeft)
         End If
 
         ' Locate AnalogClock1
