@@ -90,7 +90,7 @@ Partial Class FormSignOperator
         '
         'LogoImage
         '
-        Me.LogoImage.Image = Global.App.Core.LabResources.Login_6031
+        Me.LogoImage.Image = Global.LabResults.LabResources.Login_6031
         resources.ApplyResources(Me.LogoImage, "PictureBox1")
         Me.LogoImage.Name = "PictureBox1"
         Me.LogoImage.TabStop = False

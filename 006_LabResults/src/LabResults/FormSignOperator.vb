@@ -1,6 +1,5 @@
 Imports System.IO
 Imports LabEngine
-Imports App.Core
 
 Namespace LabResults
 Public Class FormSignOperator

@@ -4,7 +4,7 @@ Imports System.Globalization
 Imports System.Resources
 
 
-Namespace App.Core
+Namespace LabResults
 
 ''' <summary>
 ''' A strongly-typed resource class, for looking up localized strings, etc.
@@ -221,7 +221,7 @@ Partial Friend NotInheritable Class MySettings
         ' Values changed during the session reach disk only when SaveMySettingsOnExit is set;
         ' otherwise they are lost at shutdown unless saved elsewhere.
         If My.Application.SaveMySettingsOnExit Then
-            Global.App.Core.SettingsAccessor.Settings.Save()
+            Global.LabResults.SettingsAccessor.Settings.Save()
         End If
     End Sub
 #End If
@@ -256,12 +256,12 @@ Partial Friend NotInheritable Class MySettings
             ' The key must equal the declared property name, or the indexer throws
             ' SettingsPropertyNotFoundException. Until a value is saved, the default "0, 0" gives
             ' Point(0, 0).
-            Return CType(Me(Global.App.Core.StringResources.GetString(3419)), Global.System.Drawing.Point)
+            Return CType(Me(Global.LabResults.StringResources.GetString(3419)), Global.System.Drawing.Point)
         End Get
         Set(ByVal value As Global.System.Drawing.Point)
             ' Changes only the in-memory value; it is written to the user's settings file by Save,
             ' for example in the shutdown handler.
-            Me(Global.App.Core.StringResources.GetString(3419)) = value
+            Me(Global.LabResults.StringResources.GetString(3419)) = value
         End Set
     End Property
 
@@ -271,10 +271,10 @@ Partial Friend NotInheritable Class MySettings
     Public Property FormMainSize() As Global.System.Drawing.Size
         Get
             ' With no saved value this is the default Size(1024, 768).
-            Return CType(Me(Global.App.Core.StringResources.GetString(3452)), Global.System.Drawing.Size)
+            Return CType(Me(Global.LabResults.StringResources.GetString(3452)), Global.System.Drawing.Size)
         End Get
         Set(ByVal value As Global.System.Drawing.Size)
-            Me(Global.App.Core.StringResources.GetString(3452)) = value
+            Me(Global.LabResults.StringResources.GetString(3452)) = value
         End Set
     End Property
 
@@ -285,16 +285,16 @@ Partial Friend NotInheritable Class MySettings
         Get
             ' Stored as a plain Integer, 0 until a value is saved; the cast throws if the stored
             ' value is not numeric.
-            Return CType(Me(Global.App.Core.StringResources.GetString(3477)), Integer)
+            Return CType(Me(Global.LabResults.StringResources.GetString(3477)), Integer)
         End Get
         Set(ByVal value As Integer)
-            Me(Global.App.Core.StringResources.GetString(3477)) = value
+            Me(Global.LabResults.StringResources.GetString(3477)) = value
         End Set
     End Property
 End Class
 End Namespace
 
-Namespace App.Core
+Namespace LabResults
 <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
  Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
 Friend Module SettingsAccessor

@@ -1,4 +1,4 @@
-Namespace App.Core
+Namespace LabResults
 
     ''' <summary>
     ''' Stand-in for the hidden-string table: its strings are not decoded here, every id gives an
