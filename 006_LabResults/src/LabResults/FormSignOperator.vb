@@ -50,7 +50,7 @@ Public Class FormSignOperator
         Close()
     End Sub
 
-    Private Sub Test()
+    Private Sub CheckCredentials()
         Dim operatorIndex = allOperators.IndexOf(UserNameTextBox.Text)
         LabelError.Text = LabResources.StdStrInvalidPassword
         If operatorIndex <> -1 Then
@@ -89,7 +89,7 @@ Public Class FormSignOperator
 
         AddHandler OkButton.Click,
             Sub()
-                Test()
+                CheckCredentials()
             End Sub
         AddHandler UserNameTextBox.KeyUp, Sub(sender As Object, e As KeyEventArgs)
             If e.KeyCode = Keys.Enter Then
@@ -98,7 +98,7 @@ Public Class FormSignOperator
         End Sub
         AddHandler PasswordTextBox.KeyUp, Sub(sender As Object, e As KeyEventArgs)
             If e.KeyCode = Keys.Enter Then
-                Test()
+                CheckCredentials()
             End If
         End Sub
 
