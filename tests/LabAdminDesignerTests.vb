@@ -92,7 +92,7 @@ Public Class LabAdminDesignerTests
                 Dim closer As New Timer With {.Interval = 1500, .Enabled = True}
                 AddHandler closer.Tick, Sub()
                                             closer.Stop()
-                                            Application.OpenForms.OfType(Of LabAdmin.CoolPrintPreviewDialog).Single.Close()
+                                            Application.OpenForms.OfType(Of LabAdmin.DesignerPrintPreviewDialog).Single.Close()
                                         End Sub
                 Member(Of ToolStripMenuItem)(f, "_MenuItem14").PerformClick()
                 Member(Of LabEngine.ProjectPrinter)(f, "_projectPrinter").PrinterSettings.PrinterName = "PDF"

@@ -99,7 +99,7 @@ Partial Class FormFormDesigner
         Me.Button06 = New System.Windows.Forms.ToolStripButton()
         Me.ToolContainer = New System.Windows.Forms.ToolStripContainer()
         Me.SplitContainer01 = New System.Windows.Forms.SplitContainer()
-        Me.FileTree = New LabAdmin.FFTreeView()
+        Me.FileTree = New System.Windows.Forms.TreeView()
         Me.FieldTypesBar = New LabAdmin.FieldTypesToolbox()
         Me.SplitContainer02 = New System.Windows.Forms.SplitContainer()
         Me.Designer = New LabEngine.FormDesigner()

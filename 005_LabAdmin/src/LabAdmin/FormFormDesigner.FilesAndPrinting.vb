@@ -281,7 +281,7 @@ Partial Public Class FormFormDesigner
     End Sub
     Private Sub OnPrintPreviewClicked(sender As System.Object, e As System.EventArgs) Handles MenuItem14.Click
         Try
-            Using dlg As New CoolPrintPreviewDialog()
+            Using dlg As New DesignerPrintPreviewDialog()
                 dlg.ShowInTaskbar = False
                 dlg.Document = _projectPrinter
                 dlg.WindowState = FormWindowState.Maximized

@@ -2,7 +2,7 @@ Namespace LabAdmin
 ''' <summary>
 ''' The print preview of the form designer window: the standard preview dialog.
 ''' </summary>
-Public Class CoolPrintPreviewDialog
+Public Class DesignerPrintPreviewDialog
     Inherits PrintPreviewDialog
 
     ''' <summary>
