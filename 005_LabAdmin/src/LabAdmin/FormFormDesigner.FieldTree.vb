@@ -75,7 +75,7 @@ Partial Public Class FormFormDesigner
                     FieldTreeNode = FileTree.Nodes.Add("")
                     FieldTreeNode.Tag = f
                 End If
-                setText(FieldTreeNode, Messages.lcSet & If(f.Caption <> "", "ValueName: " & f.Caption, ""))
+                setText(FieldTreeNode, Messages.FieldNodeText & If(f.Caption <> "", "ValueName: " & f.Caption, ""))
                 If f Is selectedItem Then
                     FileTree.SelectedNode = FieldTreeNode
                 End If
