@@ -96,7 +96,7 @@ Partial Public Class FormFormDesigner
 
     Private Sub UpdateRemoveButtonState()
         ' Enabled only while at least one row is selected.
-        AddButton.Enabled = ItemList.SelectedItems.Count > 0
+        ButtonExtraRemove.Enabled = ItemList.SelectedItems.Count > 0
     End Sub
 
     ''' <summary>
@@ -115,11 +115,11 @@ Partial Public Class FormFormDesigner
         Designer.Project.HasChanged = True
     End Sub
 
-    Private Sub HandleStateRefresh(sender As Object, e As EventArgs)
+    Private Sub HandleExtraAddClick(sender As Object, e As EventArgs)
         AddExtrasToSelection()
     End Sub
 
-    Private Sub HandleDeleteClick(sender As Object, e As EventArgs)
+    Private Sub HandleExtraRemoveClick(sender As Object, e As EventArgs)
         RemoveSelectedExtras()
     End Sub
 

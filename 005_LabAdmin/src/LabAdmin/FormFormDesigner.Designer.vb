@@ -103,8 +103,8 @@ Partial Class FormFormDesigner
         Me.FieldTypesBar = New LabAdmin.FieldTypesToolbox()
         Me.SplitContainer02 = New System.Windows.Forms.SplitContainer()
         Me.Designer = New LabEngine.FormDesigner()
-        Me.AddButton = New System.Windows.Forms.Button()
-        Me.ButtonExtraDelete = New System.Windows.Forms.Button()
+        Me.ButtonExtraRemove = New System.Windows.Forms.Button()
+        Me.ButtonExtraAdd = New System.Windows.Forms.Button()
         Me.ItemList = New LabEngine.AdvancedListView()
         Me.NameColumn = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ValueColumn = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
@@ -793,8 +793,8 @@ Partial Class FormFormDesigner
         '
         'SplitContainer02.Panel2
         '
-        Me.SplitContainer02.Panel2.Controls.Add(Me.AddButton)
-        Me.SplitContainer02.Panel2.Controls.Add(Me.ButtonExtraDelete)
+        Me.SplitContainer02.Panel2.Controls.Add(Me.ButtonExtraRemove)
+        Me.SplitContainer02.Panel2.Controls.Add(Me.ButtonExtraAdd)
         Me.SplitContainer02.Panel2.Controls.Add(Me.ItemList)
         Me.SplitContainer02.Panel2.Controls.Add(Me.Inspector)
         Me.SplitContainer02.Size = New System.Drawing.Size(857, 506)
@@ -818,27 +818,27 @@ Partial Class FormFormDesigner
         Me.Designer.TabIndex = 3
         Me.Designer.Zoom = 1.0R
         '
-        'AddButton
+        'ButtonExtraRemove
         '
-        Me.AddButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.AddButton.Location = New System.Drawing.Point(222, 483)
-        Me.AddButton.Margin = New System.Windows.Forms.Padding(0)
-        Me.AddButton.Name = "m_btnUnregister"
-        Me.AddButton.Size = New System.Drawing.Size(75, 23)
-        Me.AddButton.TabIndex = 4
-        Me.AddButton.Text = Actions.EncodedStrings.ReadString(1586)
-        Me.AddButton.UseVisualStyleBackColor = True
+        Me.ButtonExtraRemove.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.ButtonExtraRemove.Location = New System.Drawing.Point(222, 483)
+        Me.ButtonExtraRemove.Margin = New System.Windows.Forms.Padding(0)
+        Me.ButtonExtraRemove.Name = "m_btnUnregister"
+        Me.ButtonExtraRemove.Size = New System.Drawing.Size(75, 23)
+        Me.ButtonExtraRemove.TabIndex = 4
+        Me.ButtonExtraRemove.Text = Actions.EncodedStrings.ReadString(1586)
+        Me.ButtonExtraRemove.UseVisualStyleBackColor = True
         '
-        'ButtonExtraDelete
+        'ButtonExtraAdd
         '
-        Me.ButtonExtraDelete.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.ButtonExtraDelete.Location = New System.Drawing.Point(147, 483)
-        Me.ButtonExtraDelete.Margin = New System.Windows.Forms.Padding(0)
-        Me.ButtonExtraDelete.Name = "m_btnRegister"
-        Me.ButtonExtraDelete.Size = New System.Drawing.Size(75, 23)
-        Me.ButtonExtraDelete.TabIndex = 4
-        Me.ButtonExtraDelete.Text = "Add"
-        Me.ButtonExtraDelete.UseVisualStyleBackColor = True
+        Me.ButtonExtraAdd.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.ButtonExtraAdd.Location = New System.Drawing.Point(147, 483)
+        Me.ButtonExtraAdd.Margin = New System.Windows.Forms.Padding(0)
+        Me.ButtonExtraAdd.Name = "m_btnRegister"
+        Me.ButtonExtraAdd.Size = New System.Drawing.Size(75, 23)
+        Me.ButtonExtraAdd.TabIndex = 4
+        Me.ButtonExtraAdd.Text = "Add"
+        Me.ButtonExtraAdd.UseVisualStyleBackColor = True
         '
         'ItemList
         '

@@ -95,13 +95,13 @@ Partial Public Class FormFormDesigner
                     Dim lvi As LabEngine.AdvancedListView.AdvancedListViewItem = FindOrAddListItem(baEx, bi)
                 Next
             Next
-            ' The list and the add button (ButtonExtraDelete) are usable only while at least one item
+            ' The list and the add button (ButtonExtraAdd) are usable only while at least one item
             ' is selected.
             ItemList.Enabled = True
-            ButtonExtraDelete.Enabled = True
+            ButtonExtraAdd.Enabled = True
         Else
             ItemList.Enabled = False
-            ButtonExtraDelete.Enabled = False
+            ButtonExtraAdd.Enabled = False
         End If
         ItemList.AutoResizeColumns(ColumnHeaderAutoResizeStyle.ColumnContent)
     End Sub

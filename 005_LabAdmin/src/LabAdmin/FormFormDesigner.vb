@@ -132,8 +132,8 @@ Partial Public Class FormFormDesigner
     Friend WithEvents ItemList As LabEngine.AdvancedListView
     Friend WithEvents ColumnHeaderKey As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeaderValue As System.Windows.Forms.ColumnHeader
-    Friend WithEvents ButtonExtraDelete As System.Windows.Forms.Button
-    Friend WithEvents AddButton As System.Windows.Forms.Button
+    Friend WithEvents ButtonExtraAdd As System.Windows.Forms.Button
+    Friend WithEvents ButtonExtraRemove As System.Windows.Forms.Button
     Friend WithEvents ToolStripMenuItem15 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents InsertTemplateToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 
@@ -183,11 +183,11 @@ Partial Public Class FormFormDesigner
         AddHandler Me.ItemList.KeyUp, AddressOf HandleKeyDown
         AddHandler Me.ItemList.SelectedIndexChanged, AddressOf HandleListSelectionChanged
         AddHandler Me.ItemList.SubItemChanged, AddressOf SyncSubItemValues
-        AddHandler Me.ButtonExtraDelete.Click, AddressOf HandleStateRefresh
+        AddHandler Me.ButtonExtraAdd.Click, AddressOf HandleExtraAddClick
         ' Both list buttons start disabled, so neither can act before a row exists to act on.
-        Me.ButtonExtraDelete.Enabled = False
-        AddHandler Me.AddButton.Click, AddressOf HandleDeleteClick
-        Me.AddButton.Enabled = False
+        Me.ButtonExtraAdd.Enabled = False
+        AddHandler Me.ButtonExtraRemove.Click, AddressOf HandleExtraRemoveClick
+        Me.ButtonExtraRemove.Enabled = False
         Me.FileTree.ForeColor = Color.White
         Me.FileTree.BackColor = Color.DimGray
         ' An empty 16x16 bitmap is added first, so it sits at index 0, ahead of every field-type
