@@ -80,11 +80,11 @@ Partial Public Class FormFormDesigner
 
     End Sub
 
-    Private Sub HandleDesignerRefresh(sender As Object)
+    Private Sub HandleFieldTreeTimer(sender As Object)
         RefreshOnUiThread()
     End Sub
 
-    Private Sub HandleKeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub HandleItemListKeyUp(sender As Object, e As KeyEventArgs)
         If e.KeyCode = Keys.Delete Then
             RemoveSelectedExtras()
         End If
@@ -131,7 +131,7 @@ Partial Public Class FormFormDesigner
         UpdateTitle()
     End Sub
 
-    Private Sub HandlePropertyChangedUpdate(sender As Object, e As PropertyChangedEventArgs)
+    Private Sub HandleSettingsPropertyChanged(sender As Object, e As PropertyChangedEventArgs)
         UpdateViewMenuChecks()
     End Sub
 
@@ -139,16 +139,16 @@ Partial Public Class FormFormDesigner
         Return field.IsTemplate
     End Function
 
-    Private Sub HandleWorkerCompleted(sender As Object)
-        InvokeRefresh()
+    Private Sub HandleLayoutTimer(sender As Object)
+        InvokeRestoreWindowLayout()
     End Sub
 
-    Private Sub InvokeRefresh()
+    Private Sub InvokeRestoreWindowLayout()
         ' Invoke blocks the calling thread until RestoreWindowLayout has run on the UI thread.
         Me.Invoke(New MethodInvoker(AddressOf RestoreWindowLayout))
     End Sub
 
-    Private Sub HandleInspectorMouseUp(sender As Object, e As MouseEventArgs)
+    Private Sub HandleDesignerMouseUp(sender As Object, e As MouseEventArgs)
         RefreshInspector()
     End Sub
 
@@ -156,7 +156,7 @@ Partial Public Class FormFormDesigner
         Inspector.Refresh()
     End Sub
 
-    Private Sub HandlePreviewClick(sender As Object, e As EventArgs)
+    Private Sub HandleDesignerModeChanged(sender As Object, e As EventArgs)
         PreviewProject()
     End Sub
 
@@ -201,35 +201,35 @@ Partial Public Class FormFormDesigner
         Close()
     End Sub
 
-    Private Sub HandleSaveClick(sender As Object, e As EventArgs)
-        SaveProjectNow()
+    Private Sub HandleFileNewClick(sender As Object, e As EventArgs)
+        FileNew()
     End Sub
 
-    Private Sub SaveProjectNow()
+    Private Sub FileNew()
         NewProject()
     End Sub
 
-    Private Sub HandleExportClick(sender As Object, e As EventArgs)
-        ExportProject()
+    Private Sub HandleFileOpenClick(sender As Object, e As EventArgs)
+        FileOpen()
     End Sub
 
-    Private Sub ExportProject()
+    Private Sub FileOpen()
         OpenProject()
     End Sub
 
-    Private Sub HandleLayoutModeOffClick(sender As Object, e As EventArgs)
-        ClearLayoutMode()
+    Private Sub HandleFileSaveClick(sender As Object, e As EventArgs)
+        FileSave()
     End Sub
 
-    Private Sub ClearLayoutMode()
+    Private Sub FileSave()
         SaveProject(False)
     End Sub
 
-    Private Sub HandleLayoutModeOnClick(sender As Object, e As EventArgs)
-        EnableLayoutMode()
+    Private Sub HandleFileSaveAsClick(sender As Object, e As EventArgs)
+        FileSaveAs()
     End Sub
 
-    Private Sub EnableLayoutMode()
+    Private Sub FileSaveAs()
         SaveProjectAs(True)
     End Sub
 
@@ -367,8 +367,8 @@ Partial Public Class FormFormDesigner
         Designer.Project.Settings.ShowLinks = Not Designer.Project.Settings.ShowLinks
     End Sub
 
-    Private Sub HandleExtraClick(sender As Object, e As EventArgs)
-        SelectFieldsReplace()
+    Private Sub HandleSelectAllFieldsClick(sender As Object, e As EventArgs)
+        SelectAllFields()
     End Sub
 
 End Class

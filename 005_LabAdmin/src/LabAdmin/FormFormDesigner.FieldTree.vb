@@ -17,10 +17,10 @@ Partial Public Class FormFormDesigner
 
     Private Sub UpdateFields()
         ' A period of -1 stops the timer; nothing here restarts it.
-        _timerCallback.Change(-1, -1)
+        _fieldTreeTimer.Change(-1, -1)
 
         ' Stays True for the whole rebuild and is reset only after every node is updated.
-        Me._isPrintPreview = True
+        Me._isUpdatingFieldTree = True
         FileTree.SuspendLayout()
         ' Assigns Text only when it differs, so unchanged nodes are not relabelled.
         Dim setText As New Action(Of TreeNode, String)(Sub(t, s) If t.Text <> s Then t.Text = s)
@@ -106,7 +106,7 @@ Partial Public Class FormFormDesigner
 
             Next
         End If
-        Me._isPrintPreview = False
+        Me._isUpdatingFieldTree = False
 
         FileTree.ResumeLayout()
     End Sub

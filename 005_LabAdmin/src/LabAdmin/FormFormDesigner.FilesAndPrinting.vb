@@ -15,10 +15,10 @@ Partial Public Class FormFormDesigner
         Me.CheckMenu.Checked = Designer.Project.Settings.SnapToGrid
         Me.WindowMenu.Checked = Designer.Project.Settings.ShowLinks
     End Sub
-    Private Sub RestartAutoSaveTimer()
+    Private Sub RestartFieldTreeTimer()
         ' One-shot timer: it fires 100 ms after the last call and never repeats. Each call pushes
         ' the deadline back, so a burst of changes gives a single callback.
-        _timerCallback.Change(100, Threading.Timeout.Infinite)
+        _fieldTreeTimer.Change(100, Threading.Timeout.Infinite)
     End Sub
     Private Function ConfirmSaveChanges(ByVal allowCancel As Boolean) As System.Windows.Forms.DialogResult
         ' With no unsaved changes this stays Ok, so callers can treat it like a confirmed save. On
@@ -47,7 +47,7 @@ Partial Public Class FormFormDesigner
         Me.MenuItem09.Enabled = Designer.CanRedo
         Me.Button14.Enabled = Designer.CanUndo
         Me.Button15.Enabled = Designer.CanRedo
-        RestartAutoSaveTimer()
+        RestartFieldTreeTimer()
     End Sub
     Private Sub SaveProject(Optional ByVal saveToFile As Boolean = False)
         ' Without a stored form, or when a file save is forced, the target is a file. A file name
@@ -144,7 +144,7 @@ Partial Public Class FormFormDesigner
         Application.DoEvents()
         Me.SplitContainer01.SplitterDistance = My.Settings.FormDesignerWindowMainSplit
         Me.SplitContainer02.SplitterDistance = My.Settings.FormDesignerWindowDesignerSplit
-        Me._isInitialized = False
+        Me._isLayoutPending = False
 
     End Sub
     Private Sub SaveWindowLayout()
@@ -165,15 +165,15 @@ Partial Public Class FormFormDesigner
     End Sub
     Private Sub OnDesignerLoad(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         ' One-shot callback 100 ms after load. It runs on a thread-pool thread, not the UI thread.
-        Me._formTimer = New Threading.Timer(AddressOf HandleWorkerCompleted, Nothing, 100, Threading.Timeout.Infinite)
-        AddHandler Designer.MouseUp, AddressOf HandleInspectorMouseUp
-        AddHandler Designer.ModeChanged, AddressOf HandlePreviewClick
+        Me._formTimer = New Threading.Timer(AddressOf HandleLayoutTimer, Nothing, 100, Threading.Timeout.Infinite)
+        AddHandler Designer.MouseUp, AddressOf HandleDesignerMouseUp
+        AddHandler Designer.ModeChanged, AddressOf HandleDesignerModeChanged
 
         AddHandler MenuItem06.Click, AddressOf HandleCloseClick
-        AddHandler MenuItem02.Click, AddressOf HandleSaveClick
-        AddHandler MenuItem03.Click, AddressOf HandleExportClick
-        AddHandler MenuItem04.Click, AddressOf HandleLayoutModeOffClick
-        AddHandler MenuItem05.Click, AddressOf HandleLayoutModeOnClick
+        AddHandler MenuItem02.Click, AddressOf HandleFileNewClick
+        AddHandler MenuItem03.Click, AddressOf HandleFileOpenClick
+        AddHandler MenuItem04.Click, AddressOf HandleFileSaveClick
+        AddHandler MenuItem05.Click, AddressOf HandleFileSaveAsClick
         AddHandler MenuItem08.Click, AddressOf HandleEditOperation0Click
         AddHandler MenuItem09.Click, AddressOf HandleEditOperation1Click
         AddHandler MenuItem10.Click, AddressOf HandleEditOperation2Click
@@ -198,17 +198,17 @@ Partial Public Class FormFormDesigner
         AddHandler StopMenu.Click, AddressOf HandleToggleRulerClick
         AddHandler CheckMenu.Click, AddressOf HandleToggleSnapClick
         AddHandler WindowMenu.Click, AddressOf HandleToggleLinksClick
-        AddHandler MenuItem33.Click, AddressOf HandleExtraClick
-        AddHandler MenuItem34.Click, AddressOf SelectFieldsRemoveClicked
-        AddHandler MenuItem35.Click, AddressOf SelectFieldsAppendClicked
-        AddHandler NewProjectMenu.Click, AddressOf SelectFieldTypesReplaceClicked
-        AddHandler OpenProjectMenu.Click, AddressOf SelectFieldTypesRemoveClicked
-        AddHandler SaveProjectMenu.Click, AddressOf SelectFieldTypesAppendClicked
+        AddHandler MenuItem33.Click, AddressOf HandleSelectAllFieldsClick
+        AddHandler MenuItem34.Click, AddressOf SelectNoFieldsClicked
+        AddHandler MenuItem35.Click, AddressOf InvertFieldSelectionClicked
+        AddHandler NewProjectMenu.Click, AddressOf SelectAllFieldTypesClicked
+        AddHandler OpenProjectMenu.Click, AddressOf SelectNoFieldTypesClicked
+        AddHandler SaveProjectMenu.Click, AddressOf InvertFieldTypeSelectionClicked
         For Each fieldType As IFieldType In LabEngine.Project.GetAvailableFieldTypes(Nothing, True)
             Dim tsi = Me.MenuItem31.DropDownItems.Add(fieldType.Type.ToString)
             ' The click handler reads the field type back from the item's Tag.
             tsi.Tag = fieldType
-            AddHandler tsi.Click, Sub(sender2, e2) AddFieldTypeClicked(sender2, e2)
+            AddHandler tsi.Click, Sub(sender2, e2) SelectByFieldTypeClicked(sender2, e2)
         Next
 
         AddHandler MenuItem18.Click, AddressOf AlignSelectedMode0Clicked
@@ -231,11 +231,11 @@ Partial Public Class FormFormDesigner
         AddHandler MenuItem29.Click, AddressOf AlignSelectedMode17Clicked
         AddHandler ExportMenu.Click, AddressOf ShowNagClicked
 
-        AddHandler Button07.Click, AddressOf HandleSaveClick
-        AddHandler Button08.Click, AddressOf HandleExportClick
-        AddHandler Button09.Click, AddressOf HandleLayoutModeOffClick
-        AddHandler Button10.Click, AddressOf HandleLayoutModeOnClick
-        AddHandler SaveButton.Click, AddressOf SetModeOneClicked
+        AddHandler Button07.Click, AddressOf HandleFileNewClick
+        AddHandler Button08.Click, AddressOf HandleFileOpenClick
+        AddHandler Button09.Click, AddressOf HandleFileSaveClick
+        AddHandler Button10.Click, AddressOf HandleFileSaveAsClick
+        AddHandler SaveButton.Click, AddressOf SetRunModeClicked
         AddHandler Button14.Click, AddressOf HandleEditOperation0Click
         AddHandler Button15.Click, AddressOf HandleEditOperation1Click
         AddHandler Button11.Click, AddressOf HandleEditOperation2Click
@@ -266,16 +266,16 @@ Partial Public Class FormFormDesigner
 
     End Sub
     Private Sub OnWindowResizeEnd(sender As System.Object, e As System.EventArgs) Handles Me.ResizeEnd
-        If Not Me._isInitialized Then SaveWindowLayout()
+        If Not Me._isLayoutPending Then SaveWindowLayout()
     End Sub
     Private Sub RefreshOnUiThread()
         ' Invoke runs the refresh on the form's UI thread and blocks the caller until it finishes.
-        Me.Invoke(New MethodInvoker(AddressOf RefreshDesignerState))
+        Me.Invoke(New MethodInvoker(AddressOf RefreshFieldTree))
     End Sub
     Private Sub OnTreeNodeSelected(sender As System.Object, e As System.Windows.Forms.TreeViewEventArgs) Handles FileTree.AfterSelect
-        If Not _isPrintPreview Then
+        If Not _isUpdatingFieldTree Then
             ' The node's Tag must hold a BaseItem, or CType throws. Selection from the tree is
-            ' ignored during print preview.
+            ' ignored while the tree is being updated.
             Designer.SelectItem(CType(e.Node.Tag, BaseItem))
         End If
     End Sub

@@ -183,10 +183,10 @@ Partial Public Class FormFormDesigner
             ' Change handlers are attached to the newly assigned project, so it must not be
             ' Nothing.
             AddHandler value.ProjectChanged, AddressOf HandleProjectPropertyChanged
-            AddHandler value.Settings.PropertyChanged, AddressOf HandlePropertyChangedUpdate
+            AddHandler value.Settings.PropertyChanged, AddressOf HandleSettingsPropertyChanged
             ' The printer works on the same project instance as the designer.
             _projectPrinter.Project = Designer.Project
-            RestartAutoSaveTimer()
+            RestartFieldTreeTimer()
             Designer.Focus()
             RefreshPropertyGridAndCommands()
             UpdateViewMenuChecks()

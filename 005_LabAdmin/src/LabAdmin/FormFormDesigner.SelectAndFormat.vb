@@ -5,7 +5,7 @@ Partial Public Class FormFormDesigner
     Inherits System.Windows.Forms.Form
 
     ' The handlers OnDesignerLoad wires to the menus and tool strips, each named by its item.
-    Private Sub RefreshDesignerState()
+    Private Sub RefreshFieldTree()
         UpdateFields()
     End Sub
 
@@ -17,31 +17,31 @@ Partial Public Class FormFormDesigner
         _searchReplace = Nothing
     End Sub
 
-    Private Sub SelectFieldsReplace()
+    Private Sub SelectAllFields()
         Designer.SelectItems(FormDesigner.ItemsSelectionMode.All, GetType(Field))
     End Sub
 
-    Private Sub SelectFieldsRemoveClicked(sender As Object, e As EventArgs)
+    Private Sub SelectNoFieldsClicked(sender As Object, e As EventArgs)
         Designer.SelectItems(FormDesigner.ItemsSelectionMode.None, GetType(Field))
     End Sub
 
-    Private Sub SelectFieldsAppendClicked(sender As Object, e As EventArgs)
+    Private Sub InvertFieldSelectionClicked(sender As Object, e As EventArgs)
         Designer.SelectItems(FormDesigner.ItemsSelectionMode.Invert, GetType(Field))
     End Sub
 
-    Private Sub SelectFieldTypesReplaceClicked(sender As Object, e As EventArgs)
+    Private Sub SelectAllFieldTypesClicked(sender As Object, e As EventArgs)
         Designer.SelectItems(FormDesigner.ItemsSelectionMode.All, GetType(FieldTypes.FieldType))
     End Sub
 
-    Private Sub SelectFieldTypesRemoveClicked(sender As Object, e As EventArgs)
+    Private Sub SelectNoFieldTypesClicked(sender As Object, e As EventArgs)
         Designer.SelectItems(FormDesigner.ItemsSelectionMode.None, GetType(FieldTypes.FieldType))
     End Sub
 
-    Private Sub SelectFieldTypesAppendClicked(sender As Object, e As EventArgs)
+    Private Sub InvertFieldTypeSelectionClicked(sender As Object, e As EventArgs)
         Designer.SelectItems(FormDesigner.ItemsSelectionMode.Invert, GetType(FieldTypes.FieldType))
     End Sub
 
-    Private Sub AddFieldTypeClicked(sender As Object, e As EventArgs)
+    Private Sub SelectByFieldTypeClicked(sender As Object, e As EventArgs)
         Designer.SelectItems(FormDesigner.ItemsSelectionMode.ByFieldType, CType(sender, ToolStripItem).Tag.GetType)
     End Sub
 
@@ -121,7 +121,7 @@ Partial Public Class FormFormDesigner
         Call New FormNag With {.CloseOnClick = True}.ShowDialog(Me)
     End Sub
 
-    Private Sub SetModeOneClicked(sender As Object, e As EventArgs)
+    Private Sub SetRunModeClicked(sender As Object, e As EventArgs)
         Designer.Mode = FormDesigner.Modes.Run
     End Sub
 

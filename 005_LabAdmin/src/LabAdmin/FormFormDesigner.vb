@@ -140,18 +140,18 @@ Partial Public Class FormFormDesigner
     Private _form As LabEngine.form
     Private _isModified As Boolean
     Private _paperSize As System.Drawing.Size
-    Private _isPrintPreview As Boolean
+    Private _isUpdatingFieldTree As Boolean
     Private _projectPrinter As New LabEngine.ProjectPrinter
     Private _printerSettings As New System.Drawing.Printing.PrinterSettings
-    Private _isInitialized As Boolean = True
+    Private _isLayoutPending As Boolean = True
     Private _formTimer As System.Threading.Timer
     Private _searchReplace As SearchReplace
     ''' <summary>
     ''' A due time and period of -1 (Timeout.Infinite) create the timer stopped, so nothing fires
     ''' until Change is called on it. The callback runs on a thread-pool thread, so
-    ''' HandleDesignerRefresh must use Invoke before touching any control.
+    ''' HandleFieldTreeTimer must use Invoke before touching any control.
     ''' </summary>
-    Private _timerCallback As New System.Threading.Timer(New System.Threading.TimerCallback(AddressOf HandleDesignerRefresh), Nothing, -1, -1)
+    Private _fieldTreeTimer As New System.Threading.Timer(New System.Threading.TimerCallback(AddressOf HandleFieldTreeTimer), Nothing, -1, -1)
     Public Event FormSaved As FormSavedEventHandler
     Private _isDirty As Boolean
 
@@ -180,7 +180,7 @@ Partial Public Class FormFormDesigner
         ' Only one key/value row can be selected, so the selection handlers deal with a single
         ' item.
         Me.ItemList.MultiSelect = False
-        AddHandler Me.ItemList.KeyUp, AddressOf HandleKeyDown
+        AddHandler Me.ItemList.KeyUp, AddressOf HandleItemListKeyUp
         AddHandler Me.ItemList.SelectedIndexChanged, AddressOf HandleListSelectionChanged
         AddHandler Me.ItemList.SubItemChanged, AddressOf SyncSubItemValues
         AddHandler Me.ButtonExtraAdd.Click, AddressOf HandleExtraAddClick
