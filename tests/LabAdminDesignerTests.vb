@@ -98,7 +98,7 @@ Public Class LabAdminDesignerTests
                 Member(Of LabEngine.ProjectPrinter)(f, "_projectPrinter").PrinterSettings.PrinterName = "PDF"
                 Dim pdfDir = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
                 Dim before = If(IO.Directory.Exists(pdfDir), IO.Directory.GetFiles(pdfDir).Length, 0)
-                Member(Of ToolStripMenuItem)(f, "_CloseProjectMenu").PerformClick()
+                Member(Of ToolStripMenuItem)(f, "_PrintToolStripMenuItem").PerformClick()
                 Assert.True(WaitFor(Function() IO.Directory.Exists(pdfDir) AndAlso IO.Directory.GetFiles(pdfDir).Length > before, 30))
                 Pump(0.5)
                 f.Close()

@@ -49,7 +49,7 @@ Partial Public Class FormFormDesigner
 
     End Sub
 
-    Private Sub ShowSearchReplace(sender As Object, e As EventArgs) Handles ImportMenu.Click
+    Private Sub ShowSearchReplace(sender As Object, e As EventArgs) Handles SearchReplaceToolStripMenuItem.Click
 
         ' The window is created once and reused, so its handlers are attached only here and are
         ' not added again on later opens.
@@ -69,7 +69,7 @@ Partial Public Class FormFormDesigner
 
     End Sub
 
-    Private Sub ImportTemplateFields(sender As Object, e As EventArgs) Handles ProjectPropertiesMenu.Click
+    Private Sub ImportTemplateFields(sender As Object, e As EventArgs) Handles InsertTemplateToolStripMenuItem.Click
 
         ' The template project is rebuilt from the current lab data on each click.
         Dim sysProject As Project = Project.GetTemplateProject(TextHelpers.CurrentLabData)

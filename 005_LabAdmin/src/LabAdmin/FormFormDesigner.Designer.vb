@@ -19,7 +19,7 @@ Partial Class FormFormDesigner
         Me.MenuItem04 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem05 = New System.Windows.Forms.ToolStripMenuItem()
         Me.Separator03 = New System.Windows.Forms.ToolStripSeparator()
-        Me.CloseProjectMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.PrintToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem14 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem15 = New System.Windows.Forms.ToolStripMenuItem()
         Me.Separator09 = New System.Windows.Forms.ToolStripSeparator()
@@ -34,34 +34,34 @@ Partial Class FormFormDesigner
         Me.Separator08 = New System.Windows.Forms.ToolStripSeparator()
         Me.MenuItem13 = New System.Windows.Forms.ToolStripMenuItem()
         Me.FileSeparator = New System.Windows.Forms.ToolStripSeparator()
-        Me.ImportMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.SearchReplaceToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.CheckSeparator = New System.Windows.Forms.ToolStripSeparator()
-        Me.ReportMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.PrintMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.CreateLinkToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.UnlinkToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ListSeparator = New System.Windows.Forms.ToolStripSeparator()
-        Me.ProjectPropertiesMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.InsertTemplateToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.DeleteMenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.CopyMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.PasteMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.CutMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.SelectAllMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ZoomInToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ZoomOutToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ResetZoomToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.SelectSeparator = New System.Windows.Forms.ToolStripSeparator()
-        Me.RunMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.StopMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.BuildMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.GridToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.RulerToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.GuidesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.BuildSeparator = New System.Windows.Forms.ToolStripSeparator()
-        Me.CheckMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.SnapToGridToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.PrintSeparator = New System.Windows.Forms.ToolStripSeparator()
-        Me.WindowMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ShowLinksToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem30 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem32 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem33 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem34 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem35 = New System.Windows.Forms.ToolStripMenuItem()
         Me.FileMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.NewProjectMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.OpenProjectMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.SaveProjectMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.FieldsTypesAllToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.FieldsTypesNoneToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.FieldsTypesInvertToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem31 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem16 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem17 = New System.Windows.Forms.ToolStripMenuItem()
@@ -115,7 +115,7 @@ Partial Class FormFormDesigner
         Me.Separator05 = New System.Windows.Forms.ToolStripSeparator()
         Me.Button09 = New System.Windows.Forms.ToolStripButton()
         Me.Button10 = New System.Windows.Forms.ToolStripButton()
-        Me.SaveButton = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripButtonFileRun = New System.Windows.Forms.ToolStripButton()
         Me.ToolStrip03 = New System.Windows.Forms.ToolStrip()
         Me.Button14 = New System.Windows.Forms.ToolStripButton()
         Me.Button15 = New System.Windows.Forms.ToolStripButton()
@@ -165,7 +165,7 @@ Partial Class FormFormDesigner
         '
         'MenuItem01
         '
-        Me.MenuItem01.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem02, Me.Separator01, Me.MenuItem03, Me.Separator02, Me.MenuItem04, Me.MenuItem05, Me.Separator03, Me.CloseProjectMenu, Me.MenuItem14, Me.MenuItem15, Me.Separator09, Me.MenuItem06})
+        Me.MenuItem01.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem02, Me.Separator01, Me.MenuItem03, Me.Separator02, Me.MenuItem04, Me.MenuItem05, Me.Separator03, Me.PrintToolStripMenuItem, Me.MenuItem14, Me.MenuItem15, Me.Separator09, Me.MenuItem06})
         Me.MenuItem01.Name = "FileToolStripMenuItem"
         Me.MenuItem01.Size = New System.Drawing.Size(39, 20)
         Me.MenuItem01.Text = "File"
@@ -212,12 +212,12 @@ Partial Class FormFormDesigner
         Me.Separator03.Name = "ToolStripSeparator7"
         Me.Separator03.Size = New System.Drawing.Size(151, 6)
         '
-        'CloseProjectMenu
+        'PrintToolStripMenuItem
         '
-        Me.CloseProjectMenu.Name = "PrintToolStripMenuItem"
-        Me.CloseProjectMenu.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.P), System.Windows.Forms.Keys)
-        Me.CloseProjectMenu.Size = New System.Drawing.Size(154, 22)
-        Me.CloseProjectMenu.Text = "Print.."
+        Me.PrintToolStripMenuItem.Name = "PrintToolStripMenuItem"
+        Me.PrintToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.P), System.Windows.Forms.Keys)
+        Me.PrintToolStripMenuItem.Size = New System.Drawing.Size(154, 22)
+        Me.PrintToolStripMenuItem.Text = "Print.."
         '
         'MenuItem14
         '
@@ -244,7 +244,7 @@ Partial Class FormFormDesigner
         '
         'MenuItem07
         '
-        Me.MenuItem07.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem08, Me.MenuItem09, Me.Separator06, Me.MenuItem10, Me.MenuItem11, Me.MenuItem12, Me.Separator08, Me.MenuItem13, Me.FileSeparator, Me.ImportMenu, Me.CheckSeparator, Me.ReportMenu, Me.PrintMenu, Me.ListSeparator, Me.ProjectPropertiesMenu})
+        Me.MenuItem07.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem08, Me.MenuItem09, Me.Separator06, Me.MenuItem10, Me.MenuItem11, Me.MenuItem12, Me.Separator08, Me.MenuItem13, Me.FileSeparator, Me.SearchReplaceToolStripMenuItem, Me.CheckSeparator, Me.CreateLinkToolStripMenuItem, Me.UnlinkToolStripMenuItem, Me.ListSeparator, Me.InsertTemplateToolStripMenuItem})
         Me.MenuItem07.Name = "EditToolStripMenuItem"
         Me.MenuItem07.Size = New System.Drawing.Size(39, 20)
         Me.MenuItem07.Text = "Edit"
@@ -306,118 +306,118 @@ Partial Class FormFormDesigner
         Me.FileSeparator.Name = "ToolStripSeparator10"
         Me.FileSeparator.Size = New System.Drawing.Size(211, 6)
         '
-        'ImportMenu
+        'SearchReplaceToolStripMenuItem
         '
-        Me.ImportMenu.Name = Actions.EncodedStrings.ReadString(7781)
-        Me.ImportMenu.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.F), System.Windows.Forms.Keys)
-        Me.ImportMenu.Size = New System.Drawing.Size(214, 22)
-        Me.ImportMenu.Text = Actions.EncodedStrings.ReadString(7842)
+        Me.SearchReplaceToolStripMenuItem.Name = Actions.EncodedStrings.ReadString(7781)
+        Me.SearchReplaceToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.F), System.Windows.Forms.Keys)
+        Me.SearchReplaceToolStripMenuItem.Size = New System.Drawing.Size(214, 22)
+        Me.SearchReplaceToolStripMenuItem.Text = Actions.EncodedStrings.ReadString(7842)
         '
         'CheckSeparator
         '
         Me.CheckSeparator.Name = Actions.EncodedStrings.ReadString(7881)
         Me.CheckSeparator.Size = New System.Drawing.Size(211, 6)
         '
-        'ReportMenu
+        'CreateLinkToolStripMenuItem
         '
-        Me.ReportMenu.Name = Actions.EncodedStrings.ReadString(7920)
-        Me.ReportMenu.ShortcutKeys = System.Windows.Forms.Keys.F2
-        Me.ReportMenu.Size = New System.Drawing.Size(214, 22)
-        Me.ReportMenu.Text = Actions.EncodedStrings.ReadString(7975)
+        Me.CreateLinkToolStripMenuItem.Name = Actions.EncodedStrings.ReadString(7920)
+        Me.CreateLinkToolStripMenuItem.ShortcutKeys = System.Windows.Forms.Keys.F2
+        Me.CreateLinkToolStripMenuItem.Size = New System.Drawing.Size(214, 22)
+        Me.CreateLinkToolStripMenuItem.Text = Actions.EncodedStrings.ReadString(7975)
         '
-        'PrintMenu
+        'UnlinkToolStripMenuItem
         '
-        Me.PrintMenu.Name = Actions.EncodedStrings.ReadString(7998)
-        Me.PrintMenu.Size = New System.Drawing.Size(214, 22)
-        Me.PrintMenu.Text = Actions.EncodedStrings.ReadString(8045)
+        Me.UnlinkToolStripMenuItem.Name = Actions.EncodedStrings.ReadString(7998)
+        Me.UnlinkToolStripMenuItem.Size = New System.Drawing.Size(214, 22)
+        Me.UnlinkToolStripMenuItem.Text = Actions.EncodedStrings.ReadString(8045)
         '
         'ListSeparator
         '
         Me.ListSeparator.Name = Actions.EncodedStrings.ReadString(8058)
         Me.ListSeparator.Size = New System.Drawing.Size(211, 6)
         '
-        'ProjectPropertiesMenu
+        'InsertTemplateToolStripMenuItem
         '
-        Me.ProjectPropertiesMenu.Name = Actions.EncodedStrings.ReadString(8097)
-        Me.ProjectPropertiesMenu.Size = New System.Drawing.Size(214, 22)
-        Me.ProjectPropertiesMenu.Text = Actions.EncodedStrings.ReadString(8160)
+        Me.InsertTemplateToolStripMenuItem.Name = Actions.EncodedStrings.ReadString(8097)
+        Me.InsertTemplateToolStripMenuItem.Size = New System.Drawing.Size(214, 22)
+        Me.InsertTemplateToolStripMenuItem.Text = Actions.EncodedStrings.ReadString(8160)
         '
         'DeleteMenu
         '
-        Me.DeleteMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CopyMenu, Me.SelectSeparator, Me.RunMenu, Me.StopMenu, Me.BuildMenu, Me.BuildSeparator, Me.CheckMenu, Me.PrintSeparator, Me.WindowMenu})
+        Me.DeleteMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CopyMenu, Me.SelectSeparator, Me.GridToolStripMenuItem, Me.RulerToolStripMenuItem, Me.GuidesToolStripMenuItem, Me.BuildSeparator, Me.SnapToGridToolStripMenuItem, Me.PrintSeparator, Me.ShowLinksToolStripMenuItem})
         Me.DeleteMenu.Name = "FormatToolStripMenuItem"
         Me.DeleteMenu.Size = New System.Drawing.Size(46, 20)
         Me.DeleteMenu.Text = Actions.EncodedStrings.ReadString(8234)
         '
         'CopyMenu
         '
-        Me.CopyMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.PasteMenu, Me.CutMenu, Me.SelectAllMenu})
+        Me.CopyMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ZoomInToolStripMenuItem, Me.ZoomOutToolStripMenuItem, Me.ResetZoomToolStripMenuItem})
         Me.CopyMenu.Name = Actions.EncodedStrings.ReadString(8243)
         Me.CopyMenu.Size = New System.Drawing.Size(141, 22)
         Me.CopyMenu.Text = Actions.EncodedStrings.ReadString(8286)
         '
-        'PasteMenu
+        'ZoomInToolStripMenuItem
         '
-        Me.PasteMenu.Name = Actions.EncodedStrings.ReadString(8295)
-        Me.PasteMenu.Size = New System.Drawing.Size(128, 22)
-        Me.PasteMenu.Text = Actions.EncodedStrings.ReadString(8342)
+        Me.ZoomInToolStripMenuItem.Name = Actions.EncodedStrings.ReadString(8295)
+        Me.ZoomInToolStripMenuItem.Size = New System.Drawing.Size(128, 22)
+        Me.ZoomInToolStripMenuItem.Text = Actions.EncodedStrings.ReadString(8342)
         '
-        'CutMenu
+        'ZoomOutToolStripMenuItem
         '
-        Me.CutMenu.Name = Actions.EncodedStrings.ReadString(8357)
-        Me.CutMenu.Size = New System.Drawing.Size(128, 22)
-        Me.CutMenu.Text = Actions.EncodedStrings.ReadString(8406)
+        Me.ZoomOutToolStripMenuItem.Name = Actions.EncodedStrings.ReadString(8357)
+        Me.ZoomOutToolStripMenuItem.Size = New System.Drawing.Size(128, 22)
+        Me.ZoomOutToolStripMenuItem.Text = Actions.EncodedStrings.ReadString(8406)
         '
-        'SelectAllMenu
+        'ResetZoomToolStripMenuItem
         '
-        Me.SelectAllMenu.Name = Actions.EncodedStrings.ReadString(8423)
-        Me.SelectAllMenu.Size = New System.Drawing.Size(128, 22)
-        Me.SelectAllMenu.Text = Actions.EncodedStrings.ReadString(8476)
+        Me.ResetZoomToolStripMenuItem.Name = Actions.EncodedStrings.ReadString(8423)
+        Me.ResetZoomToolStripMenuItem.Size = New System.Drawing.Size(128, 22)
+        Me.ResetZoomToolStripMenuItem.Text = Actions.EncodedStrings.ReadString(8476)
         '
         'SelectSeparator
         '
         Me.SelectSeparator.Name = "ToolStripSeparator11"
         Me.SelectSeparator.Size = New System.Drawing.Size(138, 6)
         '
-        'RunMenu
+        'GridToolStripMenuItem
         '
-        Me.RunMenu.Name = Actions.EncodedStrings.ReadString(8526)
-        Me.RunMenu.Size = New System.Drawing.Size(141, 22)
-        Me.RunMenu.Text = Actions.EncodedStrings.ReadString(8569)
+        Me.GridToolStripMenuItem.Name = Actions.EncodedStrings.ReadString(8526)
+        Me.GridToolStripMenuItem.Size = New System.Drawing.Size(141, 22)
+        Me.GridToolStripMenuItem.Text = Actions.EncodedStrings.ReadString(8569)
         '
-        'StopMenu
+        'RulerToolStripMenuItem
         '
-        Me.StopMenu.Name = Actions.EncodedStrings.ReadString(8578)
-        Me.StopMenu.Size = New System.Drawing.Size(141, 22)
-        Me.StopMenu.Text = Actions.EncodedStrings.ReadString(8623)
+        Me.RulerToolStripMenuItem.Name = Actions.EncodedStrings.ReadString(8578)
+        Me.RulerToolStripMenuItem.Size = New System.Drawing.Size(141, 22)
+        Me.RulerToolStripMenuItem.Text = Actions.EncodedStrings.ReadString(8623)
         '
-        'BuildMenu
+        'GuidesToolStripMenuItem
         '
-        Me.BuildMenu.Name = Actions.EncodedStrings.ReadString(8634)
-        Me.BuildMenu.Size = New System.Drawing.Size(141, 22)
-        Me.BuildMenu.Text = Actions.EncodedStrings.ReadString(8681)
+        Me.GuidesToolStripMenuItem.Name = Actions.EncodedStrings.ReadString(8634)
+        Me.GuidesToolStripMenuItem.Size = New System.Drawing.Size(141, 22)
+        Me.GuidesToolStripMenuItem.Text = Actions.EncodedStrings.ReadString(8681)
         '
         'BuildSeparator
         '
         Me.BuildSeparator.Name = "ToolStripSeparator12"
         Me.BuildSeparator.Size = New System.Drawing.Size(138, 6)
         '
-        'CheckMenu
+        'SnapToGridToolStripMenuItem
         '
-        Me.CheckMenu.Name = Actions.EncodedStrings.ReadString(8733)
-        Me.CheckMenu.Size = New System.Drawing.Size(141, 22)
-        Me.CheckMenu.Text = Actions.EncodedStrings.ReadString(8788)
+        Me.SnapToGridToolStripMenuItem.Name = Actions.EncodedStrings.ReadString(8733)
+        Me.SnapToGridToolStripMenuItem.Size = New System.Drawing.Size(141, 22)
+        Me.SnapToGridToolStripMenuItem.Text = Actions.EncodedStrings.ReadString(8788)
         '
         'PrintSeparator
         '
         Me.PrintSeparator.Name = "ToolStripSeparator13"
         Me.PrintSeparator.Size = New System.Drawing.Size(138, 6)
         '
-        'WindowMenu
+        'ShowLinksToolStripMenuItem
         '
-        Me.WindowMenu.Name = Actions.EncodedStrings.ReadString(8852)
-        Me.WindowMenu.Size = New System.Drawing.Size(141, 22)
-        Me.WindowMenu.Text = Actions.EncodedStrings.ReadString(8905)
+        Me.ShowLinksToolStripMenuItem.Name = Actions.EncodedStrings.ReadString(8852)
+        Me.ShowLinksToolStripMenuItem.Size = New System.Drawing.Size(141, 22)
+        Me.ShowLinksToolStripMenuItem.Text = Actions.EncodedStrings.ReadString(8905)
         '
         'MenuItem30
         '
@@ -454,28 +454,28 @@ Partial Class FormFormDesigner
         '
         'FileMenu
         '
-        Me.FileMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NewProjectMenu, Me.OpenProjectMenu, Me.SaveProjectMenu})
+        Me.FileMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FieldsTypesAllToolStripMenuItem, Me.FieldsTypesNoneToolStripMenuItem, Me.FieldsTypesInvertToolStripMenuItem})
         Me.FileMenu.Name = Actions.EncodedStrings.ReadString(9242)
         Me.FileMenu.Size = New System.Drawing.Size(145, 22)
         Me.FileMenu.Text = Actions.EncodedStrings.ReadString(9297)
         '
-        'NewProjectMenu
+        'FieldsTypesAllToolStripMenuItem
         '
-        Me.NewProjectMenu.Name = Actions.EncodedStrings.ReadString(9320)
-        Me.NewProjectMenu.Size = New System.Drawing.Size(105, 22)
-        Me.NewProjectMenu.Text = Actions.EncodedStrings.ReadString(9099)
+        Me.FieldsTypesAllToolStripMenuItem.Name = Actions.EncodedStrings.ReadString(9320)
+        Me.FieldsTypesAllToolStripMenuItem.Size = New System.Drawing.Size(105, 22)
+        Me.FieldsTypesAllToolStripMenuItem.Text = Actions.EncodedStrings.ReadString(9099)
         '
-        'OpenProjectMenu
+        'FieldsTypesNoneToolStripMenuItem
         '
-        Me.OpenProjectMenu.Name = Actions.EncodedStrings.ReadString(9383)
-        Me.OpenProjectMenu.Size = New System.Drawing.Size(105, 22)
-        Me.OpenProjectMenu.Text = Actions.EncodedStrings.ReadString(9165)
+        Me.FieldsTypesNoneToolStripMenuItem.Name = Actions.EncodedStrings.ReadString(9383)
+        Me.FieldsTypesNoneToolStripMenuItem.Size = New System.Drawing.Size(105, 22)
+        Me.FieldsTypesNoneToolStripMenuItem.Text = Actions.EncodedStrings.ReadString(9165)
         '
-        'SaveProjectMenu
+        'FieldsTypesInvertToolStripMenuItem
         '
-        Me.SaveProjectMenu.Name = Actions.EncodedStrings.ReadString(9452)
-        Me.SaveProjectMenu.Size = New System.Drawing.Size(105, 22)
-        Me.SaveProjectMenu.Text = Actions.EncodedStrings.ReadString(9233)
+        Me.FieldsTypesInvertToolStripMenuItem.Name = Actions.EncodedStrings.ReadString(9452)
+        Me.FieldsTypesInvertToolStripMenuItem.Size = New System.Drawing.Size(105, 22)
+        Me.FieldsTypesInvertToolStripMenuItem.Text = Actions.EncodedStrings.ReadString(9233)
         '
         'MenuItem31
         '
@@ -866,7 +866,7 @@ Partial Class FormFormDesigner
         'ToolStrip02
         '
         Me.ToolStrip02.Dock = System.Windows.Forms.DockStyle.None
-        Me.ToolStrip02.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Button07, Me.Separator04, Me.Button08, Me.Separator05, Me.Button09, Me.Button10, Me.SaveButton})
+        Me.ToolStrip02.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Button07, Me.Separator04, Me.Button08, Me.Separator05, Me.Button09, Me.Button10, Me.ToolStripButtonFileRun})
         Me.ToolStrip02.Location = New System.Drawing.Point(3, 24)
         Me.ToolStrip02.Name = "m_mainToolStrip"
         Me.ToolStrip02.Size = New System.Drawing.Size(139, 25)
@@ -918,15 +918,15 @@ Partial Class FormFormDesigner
         Me.Button10.Size = New System.Drawing.Size(23, 22)
         Me.Button10.Text = "Save As"
         '
-        'SaveButton
+        'ToolStripButtonFileRun
         '
-        Me.SaveButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.SaveButton.Image = Actions.Resources2.Macro_618
-        Me.SaveButton.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.SaveButton.Name = "btnMacro"
-        Me.SaveButton.Size = New System.Drawing.Size(23, 22)
-        Me.SaveButton.Text = Actions.EncodedStrings.ReadString(12583)
-        Me.SaveButton.ToolTipText = "Macro"
+        Me.ToolStripButtonFileRun.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.ToolStripButtonFileRun.Image = Actions.Resources2.Macro_618
+        Me.ToolStripButtonFileRun.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.ToolStripButtonFileRun.Name = "btnMacro"
+        Me.ToolStripButtonFileRun.Size = New System.Drawing.Size(23, 22)
+        Me.ToolStripButtonFileRun.Text = Actions.EncodedStrings.ReadString(12583)
+        Me.ToolStripButtonFileRun.ToolTipText = "Macro"
         '
         'ToolStrip03
         '

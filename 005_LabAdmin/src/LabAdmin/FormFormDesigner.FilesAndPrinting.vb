@@ -9,11 +9,11 @@ Partial Public Class FormFormDesigner
         Me.Text = Actions.EncodedStrings.ReadString(6460) & Designer.Project.Name & If(Designer.Project.HasChanged, Actions.EncodedStrings.ReadString(13180), "")
     End Sub
     Private Sub UpdateViewMenuChecks()
-        Me.RunMenu.Checked = Designer.Project.Settings.ShowGrid
-        Me.StopMenu.Checked = Designer.Project.Settings.ShowRuler
-        Me.BuildMenu.Checked = Designer.Project.Settings.ShowGuides
-        Me.CheckMenu.Checked = Designer.Project.Settings.SnapToGrid
-        Me.WindowMenu.Checked = Designer.Project.Settings.ShowLinks
+        Me.GridToolStripMenuItem.Checked = Designer.Project.Settings.ShowGrid
+        Me.RulerToolStripMenuItem.Checked = Designer.Project.Settings.ShowRuler
+        Me.GuidesToolStripMenuItem.Checked = Designer.Project.Settings.ShowGuides
+        Me.SnapToGridToolStripMenuItem.Checked = Designer.Project.Settings.SnapToGrid
+        Me.ShowLinksToolStripMenuItem.Checked = Designer.Project.Settings.ShowLinks
     End Sub
     Private Sub RestartFieldTreeTimer()
         ' One-shot timer: it fires 100 ms after the last call and never repeats. Each call pushes
@@ -180,30 +180,30 @@ Partial Public Class FormFormDesigner
         AddHandler MenuItem11.Click, AddressOf HandleEditOperation3Click
         AddHandler MenuItem12.Click, AddressOf HandleEditOperation4Click
         AddHandler MenuItem13.Click, AddressOf HandleEditOperation5Click
-        AddHandler ReportMenu.Click, AddressOf HandleLinkClick
-        AddHandler PrintMenu.Click, AddressOf HandleUnlinkClick
+        AddHandler CreateLinkToolStripMenuItem.Click, AddressOf HandleLinkClick
+        AddHandler UnlinkToolStripMenuItem.Click, AddressOf HandleUnlinkClick
 
         ' Ctrl with the keypad plus, minus and 0 keys drives zoom in, zoom out and zoom reset
         ' through these items.
-        PasteMenu.ShortcutKeys = Keys.Control Or Keys.Add
-        CutMenu.ShortcutKeys = Keys.Control Or Keys.Subtract
-        SelectAllMenu.ShortcutKeys = Keys.Control Or Keys.NumPad0
+        ZoomInToolStripMenuItem.ShortcutKeys = Keys.Control Or Keys.Add
+        ZoomOutToolStripMenuItem.ShortcutKeys = Keys.Control Or Keys.Subtract
+        ResetZoomToolStripMenuItem.ShortcutKeys = Keys.Control Or Keys.NumPad0
 
-        AddHandler PasteMenu.Click, AddressOf HandleZoomInClick
-        AddHandler CutMenu.Click, AddressOf HandleZoomOutClick
-        AddHandler SelectAllMenu.Click, AddressOf HandleResetZoomClick
-        AddHandler BuildMenu.Click, AddressOf HandleToggleGuidesClick
+        AddHandler ZoomInToolStripMenuItem.Click, AddressOf HandleZoomInClick
+        AddHandler ZoomOutToolStripMenuItem.Click, AddressOf HandleZoomOutClick
+        AddHandler ResetZoomToolStripMenuItem.Click, AddressOf HandleResetZoomClick
+        AddHandler GuidesToolStripMenuItem.Click, AddressOf HandleToggleGuidesClick
 
-        AddHandler RunMenu.Click, AddressOf HandleToggleGridClick
-        AddHandler StopMenu.Click, AddressOf HandleToggleRulerClick
-        AddHandler CheckMenu.Click, AddressOf HandleToggleSnapClick
-        AddHandler WindowMenu.Click, AddressOf HandleToggleLinksClick
+        AddHandler GridToolStripMenuItem.Click, AddressOf HandleToggleGridClick
+        AddHandler RulerToolStripMenuItem.Click, AddressOf HandleToggleRulerClick
+        AddHandler SnapToGridToolStripMenuItem.Click, AddressOf HandleToggleSnapClick
+        AddHandler ShowLinksToolStripMenuItem.Click, AddressOf HandleToggleLinksClick
         AddHandler MenuItem33.Click, AddressOf HandleSelectAllFieldsClick
         AddHandler MenuItem34.Click, AddressOf SelectNoFieldsClicked
         AddHandler MenuItem35.Click, AddressOf InvertFieldSelectionClicked
-        AddHandler NewProjectMenu.Click, AddressOf SelectAllFieldTypesClicked
-        AddHandler OpenProjectMenu.Click, AddressOf SelectNoFieldTypesClicked
-        AddHandler SaveProjectMenu.Click, AddressOf InvertFieldTypeSelectionClicked
+        AddHandler FieldsTypesAllToolStripMenuItem.Click, AddressOf SelectAllFieldTypesClicked
+        AddHandler FieldsTypesNoneToolStripMenuItem.Click, AddressOf SelectNoFieldTypesClicked
+        AddHandler FieldsTypesInvertToolStripMenuItem.Click, AddressOf InvertFieldTypeSelectionClicked
         For Each fieldType As IFieldType In LabEngine.Project.GetAvailableFieldTypes(Nothing, True)
             Dim tsi = Me.MenuItem31.DropDownItems.Add(fieldType.Type.ToString)
             ' The click handler reads the field type back from the item's Tag.
@@ -235,7 +235,7 @@ Partial Public Class FormFormDesigner
         AddHandler Button08.Click, AddressOf HandleFileOpenClick
         AddHandler Button09.Click, AddressOf HandleFileSaveClick
         AddHandler Button10.Click, AddressOf HandleFileSaveAsClick
-        AddHandler SaveButton.Click, AddressOf SetRunModeClicked
+        AddHandler ToolStripButtonFileRun.Click, AddressOf SetRunModeClicked
         AddHandler Button14.Click, AddressOf HandleEditOperation0Click
         AddHandler Button15.Click, AddressOf HandleEditOperation1Click
         AddHandler Button11.Click, AddressOf HandleEditOperation2Click
@@ -311,7 +311,7 @@ Partial Public Class FormFormDesigner
             MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
-    Private Sub OnPrintClicked(sender As System.Object, e As System.EventArgs) Handles CloseProjectMenu.Click
+    Private Sub OnPrintClicked(sender As System.Object, e As System.EventArgs) Handles PrintToolStripMenuItem.Click
         Try
             _projectPrinter.Print()
         Catch ex As Exception

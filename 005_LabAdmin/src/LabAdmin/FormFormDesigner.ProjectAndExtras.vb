@@ -4,15 +4,9 @@ Partial Public Class FormFormDesigner
     Inherits System.Windows.Forms.Form
 
     Friend WithEvents FileMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents NewProjectMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents OpenProjectMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents SaveProjectMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents CloseProjectMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents EditMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ExportMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents SaveButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents FileSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents ImportMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolsSeparator As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents ItemsMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ViewMenu As System.Windows.Forms.ToolStripMenuItem
@@ -27,24 +21,13 @@ Partial Public Class FormFormDesigner
     Friend WithEvents EditSeparator As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents DeleteMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents CopyMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents PasteMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents CutMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents SelectAllMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SelectSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents RunMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents StopMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents BuildMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents BuildSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents CheckMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents CheckSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents ReportMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents PrintMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents PrintSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents WindowMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents NameColumn As System.Windows.Forms.ColumnHeader
     Friend WithEvents ValueColumn As System.Windows.Forms.ColumnHeader
     Friend WithEvents ListSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents ProjectPropertiesMenu As System.Windows.Forms.ToolStripMenuItem
 
     ''' <summary>
     ''' Gibt an oder legt fest, ob das Form als Vorlage verwendet wird.
