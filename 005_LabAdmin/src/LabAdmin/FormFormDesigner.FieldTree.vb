@@ -17,7 +17,7 @@ Partial Public Class FormFormDesigner
 
     Private Sub UpdateFields()
         ' A period of -1 stops the timer; nothing here restarts it.
-        _fieldTreeTimer.Change(-1, -1)
+        _fieldTreeTimer.Change(Threading.Timeout.Infinite, Threading.Timeout.Infinite)
 
         ' Stays True for the whole rebuild and is reset only after every node is updated.
         Me._isUpdatingFieldTree = True

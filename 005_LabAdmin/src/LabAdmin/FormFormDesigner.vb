@@ -151,7 +151,7 @@ Partial Public Class FormFormDesigner
     ''' until Change is called on it. The callback runs on a thread-pool thread, so
     ''' HandleFieldTreeTimer must use Invoke before touching any control.
     ''' </summary>
-    Private _fieldTreeTimer As New System.Threading.Timer(New System.Threading.TimerCallback(AddressOf HandleFieldTreeTimer), Nothing, -1, -1)
+    Private _fieldTreeTimer As New System.Threading.Timer(New System.Threading.TimerCallback(AddressOf HandleFieldTreeTimer), Nothing, System.Threading.Timeout.Infinite, System.Threading.Timeout.Infinite)
     Public Event FormSaved As FormSavedEventHandler
     Private _isDirty As Boolean
 
