@@ -64,8 +64,7 @@ Partial Public Class FormFormDesigner
         _searchReplace.Project = Designer.Project
         ' Show(Me) makes it a non-modal window owned by the designer.
         _searchReplace.Show(Me)
-        Dim ret As Boolean
-        ret = _searchReplace.Focus
+        _searchReplace.Focus()
 
     End Sub
 

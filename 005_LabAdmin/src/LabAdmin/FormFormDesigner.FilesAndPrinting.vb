@@ -114,7 +114,7 @@ Partial Public Class FormFormDesigner
         End Using
     End Sub
     Private Sub NewProject()
-        Dim erg = ConfirmSaveChanges(False)
+        ConfirmSaveChanges(False)
         Project = New LabEngine.Project(Actions.TextHelpers.CurrentLabData, True)
         ProjectFileName = ""
     End Sub

@@ -42,7 +42,7 @@ Partial Public Class FormFormDesigner
                 ' A row can stand for several items, so deleting it removes the extra with that
                 ' key from every selected item that has it.
                 For Each ba As BaseItemExtra In CType(lvi.Tag, List(Of BaseItemExtra))
-                    Dim res As Boolean = ba.BaseItem.Extras.Remove(ba.Extra)
+                    ba.BaseItem.Extras.Remove(ba.Extra)
                 Next
             Next
             ' The list is rebuilt from the designer's selection instead of removing rows, so rows
@@ -75,7 +75,7 @@ Partial Public Class FormFormDesigner
         If Designer.SelectedItems.Count > 0 Then
             For Each bi As BaseItem In Designer.SelectedItems
                 For Each baEx As BaseItem.Extra In bi.Extras
-                    Dim lvi As LabEngine.AdvancedListView.AdvancedListViewItem = FindOrAddListItem(baEx, bi)
+                    FindOrAddListItem(baEx, bi)
                 Next
             Next
             ' The list and the add button (ButtonExtraAdd) are usable only while at least one item
