@@ -165,7 +165,7 @@ Partial Public Class FormFormDesigner
     End Sub
     Private Sub OnDesignerLoad(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         ' One-shot callback 100 ms after load. It runs on a thread-pool thread, not the UI thread.
-        Me._formTimer = New Threading.Timer(AddressOf HandleLayoutTimer, Nothing, 100, Threading.Timeout.Infinite)
+        Me._layoutTimer = New Threading.Timer(AddressOf HandleLayoutTimer, Nothing, 100, Threading.Timeout.Infinite)
         AddHandler Designer.MouseUp, AddressOf HandleDesignerMouseUp
         AddHandler Designer.ModeChanged, AddressOf HandleDesignerModeChanged
 

@@ -144,7 +144,7 @@ Partial Public Class FormFormDesigner
     Private _projectPrinter As New LabEngine.ProjectPrinter
     Private _printerSettings As New System.Drawing.Printing.PrinterSettings
     Private _isLayoutPending As Boolean = True
-    Private _formTimer As System.Threading.Timer
+    Private _layoutTimer As System.Threading.Timer
     Private _searchReplace As SearchReplace
     ''' <summary>
     ''' A due time and period of -1 (Timeout.Infinite) create the timer stopped, so nothing fires
