@@ -55,8 +55,8 @@ Partial Public Class FormFormDesigner
         ' not added again on later opens.
         If _searchReplace Is Nothing Then
             _searchReplace = New SearchReplace
-            AddHandler _searchReplace.ItemsFound, AddressOf SearchReplace1_ItemsFound
-            AddHandler _searchReplace.FormClosed, AddressOf SearchReplace1_FormClosed
+            AddHandler _searchReplace.ItemsFound, AddressOf SearchReplace_ItemsFound
+            AddHandler _searchReplace.FormClosed, AddressOf SearchReplace_FormClosed
         End If
 
         ' The project is reassigned on every open so the window follows the designer's current

@@ -9,11 +9,11 @@ Partial Public Class FormFormDesigner
         UpdateFields()
     End Sub
 
-    Private Sub SearchReplace1_ItemsFound(sender As Object, e As SearchReplace.ItemsFoundEventArgs)
+    Private Sub SearchReplace_ItemsFound(sender As Object, e As SearchReplace.ItemsFoundEventArgs)
         Designer.SetSelectedItems(e.Items)
     End Sub
 
-    Private Sub SearchReplace1_FormClosed(sender As Object, e As FormClosedEventArgs)
+    Private Sub SearchReplace_FormClosed(sender As Object, e As FormClosedEventArgs)
         _searchReplace = Nothing
     End Sub
 
