@@ -15,25 +15,25 @@ Partial Public Class MinDistanceBetweenRectsSides
         Dim p1() = LabEngine.MinDistanceBetweenRectsSides.GetRectPoints(r1)
         Dim p2() = LabEngine.MinDistanceBetweenRectsSides.GetRectPoints(r2)
 
-        Dim num As Double
-        Dim min_num As Double = Double.MaxValue
+        Dim distance As Double
+        Dim minDistance As Double = Double.MaxValue
 
         ' If either point array is empty, both returned points stay at (0, 0).
-        Dim min_points(1) As Point
+        Dim minPoints(1) As Point
         For i As Integer = 0 To p1.Length - 1
-            For p As Integer = 0 To p2.Length - 1
-                num = Math.Sqrt((Math.Pow((p2(p).Y - p1(i).Y), 2)) + (Math.Pow(p2(p).X - p1(i).X, 2)))
+            For j As Integer = 0 To p2.Length - 1
+                distance = Math.Sqrt((Math.Pow((p2(j).Y - p1(i).Y), 2)) + (Math.Pow(p2(j).X - p1(i).X, 2)))
                 ' Strict less-than keeps the first pair found when distances tie; (0,0) to (3,4)
                 ' gives 5.
-                If num < min_num Then
-                    min_points(0) = p1(i)
-                    min_points(1) = p2(p)
-                    min_num = num
+                If distance < minDistance Then
+                    minPoints(0) = p1(i)
+                    minPoints(1) = p2(j)
+                    minDistance = distance
                 End If
             Next
         Next
 
-        Return min_points
+        Return minPoints
     End Function
 
 End Class
