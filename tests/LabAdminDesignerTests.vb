@@ -92,13 +92,13 @@ Public Class LabAdminDesignerTests
                 Dim closer As New Timer With {.Interval = 1500, .Enabled = True}
                 AddHandler closer.Tick, Sub()
                                             closer.Stop()
-                                            Application.OpenForms.OfType(Of LabAdmin.CoolPrintPreviewDialog).Single.Close()
+                                            Application.OpenForms.OfType(Of LabAdmin.DesignerPrintPreviewDialog).Single.Close()
                                         End Sub
                 Member(Of ToolStripMenuItem)(f, "_MenuItem14").PerformClick()
                 Member(Of LabEngine.ProjectPrinter)(f, "_projectPrinter").PrinterSettings.PrinterName = "PDF"
                 Dim pdfDir = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
                 Dim before = If(IO.Directory.Exists(pdfDir), IO.Directory.GetFiles(pdfDir).Length, 0)
-                Member(Of ToolStripMenuItem)(f, "_CloseProjectMenu").PerformClick()
+                Member(Of ToolStripMenuItem)(f, "_PrintToolStripMenuItem").PerformClick()
                 Assert.True(WaitFor(Function() IO.Directory.Exists(pdfDir) AndAlso IO.Directory.GetFiles(pdfDir).Length > before, 30))
                 Pump(0.5)
                 f.Close()

@@ -132,26 +132,26 @@ Partial Public Class FormFormDesigner
     Friend WithEvents ItemList As LabEngine.AdvancedListView
     Friend WithEvents ColumnHeaderKey As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeaderValue As System.Windows.Forms.ColumnHeader
-    Friend WithEvents ButtonExtraDelete As System.Windows.Forms.Button
-    Friend WithEvents AddButton As System.Windows.Forms.Button
+    Friend WithEvents ButtonExtraAdd As System.Windows.Forms.Button
+    Friend WithEvents ButtonExtraRemove As System.Windows.Forms.Button
     Friend WithEvents ToolStripMenuItem15 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents InsertTemplateToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 
     Private _form As LabEngine.form
     Private _isModified As Boolean
     Private _paperSize As System.Drawing.Size
-    Private _isPrintPreview As Boolean
+    Private _isUpdatingFieldTree As Boolean
     Private _projectPrinter As New LabEngine.ProjectPrinter
     Private _printerSettings As New System.Drawing.Printing.PrinterSettings
-    Private _isInitialized As Boolean = True
-    Private _formTimer As System.Threading.Timer
+    Private _isLayoutPending As Boolean = True
+    Private _layoutTimer As System.Threading.Timer
     Private _searchReplace As SearchReplace
     ''' <summary>
     ''' A due time and period of -1 (Timeout.Infinite) create the timer stopped, so nothing fires
     ''' until Change is called on it. The callback runs on a thread-pool thread, so
-    ''' HandleDesignerRefresh must use Invoke before touching any control.
+    ''' HandleFieldTreeTimer must use Invoke before touching any control.
     ''' </summary>
-    Private _timerCallback As New System.Threading.Timer(New System.Threading.TimerCallback(AddressOf HandleDesignerRefresh), Nothing, -1, -1)
+    Private _fieldTreeTimer As New System.Threading.Timer(New System.Threading.TimerCallback(AddressOf HandleFieldTreeTimer), Nothing, System.Threading.Timeout.Infinite, System.Threading.Timeout.Infinite)
     Public Event FormSaved As FormSavedEventHandler
     Private _isDirty As Boolean
 
@@ -180,14 +180,14 @@ Partial Public Class FormFormDesigner
         ' Only one key/value row can be selected, so the selection handlers deal with a single
         ' item.
         Me.ItemList.MultiSelect = False
-        AddHandler Me.ItemList.KeyUp, AddressOf HandleKeyDown
+        AddHandler Me.ItemList.KeyUp, AddressOf HandleItemListKeyUp
         AddHandler Me.ItemList.SelectedIndexChanged, AddressOf HandleListSelectionChanged
         AddHandler Me.ItemList.SubItemChanged, AddressOf SyncSubItemValues
-        AddHandler Me.ButtonExtraDelete.Click, AddressOf HandleStateRefresh
+        AddHandler Me.ButtonExtraAdd.Click, AddressOf HandleExtraAddClick
         ' Both list buttons start disabled, so neither can act before a row exists to act on.
-        Me.ButtonExtraDelete.Enabled = False
-        AddHandler Me.AddButton.Click, AddressOf HandleDeleteClick
-        Me.AddButton.Enabled = False
+        Me.ButtonExtraAdd.Enabled = False
+        AddHandler Me.ButtonExtraRemove.Click, AddressOf HandleExtraRemoveClick
+        Me.ButtonExtraRemove.Enabled = False
         Me.FileTree.ForeColor = Color.White
         Me.FileTree.BackColor = Color.DimGray
         ' An empty 16x16 bitmap is added first, so it sits at index 0, ahead of every field-type

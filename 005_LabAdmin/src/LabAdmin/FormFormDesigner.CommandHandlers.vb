@@ -48,14 +48,14 @@ Partial Public Class FormFormDesigner
 
     End Sub
 
-    Private Sub ShowSearchReplace(sender As Object, e As EventArgs) Handles ImportMenu.Click
+    Private Sub ShowSearchReplace(sender As Object, e As EventArgs) Handles SearchReplaceToolStripMenuItem.Click
 
         ' The window is created once and reused, so its handlers are attached only here and are
         ' not added again on later opens.
         If _searchReplace Is Nothing Then
             _searchReplace = New SearchReplace
-            AddHandler _searchReplace.ItemsFound, AddressOf SearchReplace1_ItemsFound
-            AddHandler _searchReplace.FormClosed, AddressOf SearchReplace1_FormClosed
+            AddHandler _searchReplace.ItemsFound, AddressOf SearchReplace_ItemsFound
+            AddHandler _searchReplace.FormClosed, AddressOf SearchReplace_FormClosed
         End If
 
         ' The project is reassigned on every open so the window follows the designer's current
@@ -63,12 +63,11 @@ Partial Public Class FormFormDesigner
         _searchReplace.Project = Designer.Project
         ' Show(Me) makes it a non-modal window owned by the designer.
         _searchReplace.Show(Me)
-        Dim ret As Boolean
-        ret = _searchReplace.Focus
+        _searchReplace.Focus()
 
     End Sub
 
-    Private Sub ImportTemplateFields(sender As Object, e As EventArgs) Handles ProjectPropertiesMenu.Click
+    Private Sub ImportTemplateFields(sender As Object, e As EventArgs) Handles InsertTemplateToolStripMenuItem.Click
 
         ' The template project is rebuilt from the current lab data on each click.
         Dim sysProject As Project = Project.GetTemplateProject(TextHelpers.CurrentLabData)
@@ -79,11 +78,11 @@ Partial Public Class FormFormDesigner
 
     End Sub
 
-    Private Sub HandleDesignerRefresh(sender As Object)
+    Private Sub HandleFieldTreeTimer(sender As Object)
         RefreshOnUiThread()
     End Sub
 
-    Private Sub HandleKeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub HandleItemListKeyUp(sender As Object, e As KeyEventArgs)
         If e.KeyCode = Keys.Delete Then
             RemoveSelectedExtras()
         End If
@@ -95,7 +94,7 @@ Partial Public Class FormFormDesigner
 
     Private Sub UpdateRemoveButtonState()
         ' Enabled only while at least one row is selected.
-        AddButton.Enabled = ItemList.SelectedItems.Count > 0
+        ButtonExtraRemove.Enabled = ItemList.SelectedItems.Count > 0
     End Sub
 
     ''' <summary>
@@ -114,11 +113,11 @@ Partial Public Class FormFormDesigner
         Designer.Project.HasChanged = True
     End Sub
 
-    Private Sub HandleStateRefresh(sender As Object, e As EventArgs)
+    Private Sub HandleExtraAddClick(sender As Object, e As EventArgs)
         AddExtrasToSelection()
     End Sub
 
-    Private Sub HandleDeleteClick(sender As Object, e As EventArgs)
+    Private Sub HandleExtraRemoveClick(sender As Object, e As EventArgs)
         RemoveSelectedExtras()
     End Sub
 
@@ -130,7 +129,7 @@ Partial Public Class FormFormDesigner
         UpdateTitle()
     End Sub
 
-    Private Sub HandlePropertyChangedUpdate(sender As Object, e As PropertyChangedEventArgs)
+    Private Sub HandleSettingsPropertyChanged(sender As Object, e As PropertyChangedEventArgs)
         UpdateViewMenuChecks()
     End Sub
 
@@ -138,16 +137,16 @@ Partial Public Class FormFormDesigner
         Return field.IsTemplate
     End Function
 
-    Private Sub HandleWorkerCompleted(sender As Object)
-        InvokeRefresh()
+    Private Sub HandleLayoutTimer(sender As Object)
+        InvokeRestoreWindowLayout()
     End Sub
 
-    Private Sub InvokeRefresh()
+    Private Sub InvokeRestoreWindowLayout()
         ' Invoke blocks the calling thread until RestoreWindowLayout has run on the UI thread.
         Me.Invoke(New MethodInvoker(AddressOf RestoreWindowLayout))
     End Sub
 
-    Private Sub HandleInspectorMouseUp(sender As Object, e As MouseEventArgs)
+    Private Sub HandleDesignerMouseUp(sender As Object, e As MouseEventArgs)
         RefreshInspector()
     End Sub
 
@@ -155,7 +154,7 @@ Partial Public Class FormFormDesigner
         Inspector.Refresh()
     End Sub
 
-    Private Sub HandlePreviewClick(sender As Object, e As EventArgs)
+    Private Sub HandleDesignerModeChanged(sender As Object, e As EventArgs)
         PreviewProject()
     End Sub
 
@@ -200,35 +199,35 @@ Partial Public Class FormFormDesigner
         Close()
     End Sub
 
-    Private Sub HandleSaveClick(sender As Object, e As EventArgs)
-        SaveProjectNow()
+    Private Sub HandleFileNewClick(sender As Object, e As EventArgs)
+        FileNew()
     End Sub
 
-    Private Sub SaveProjectNow()
+    Private Sub FileNew()
         NewProject()
     End Sub
 
-    Private Sub HandleExportClick(sender As Object, e As EventArgs)
-        ExportProject()
+    Private Sub HandleFileOpenClick(sender As Object, e As EventArgs)
+        FileOpen()
     End Sub
 
-    Private Sub ExportProject()
+    Private Sub FileOpen()
         OpenProject()
     End Sub
 
-    Private Sub HandleLayoutModeOffClick(sender As Object, e As EventArgs)
-        ClearLayoutMode()
+    Private Sub HandleFileSaveClick(sender As Object, e As EventArgs)
+        FileSave()
     End Sub
 
-    Private Sub ClearLayoutMode()
+    Private Sub FileSave()
         SaveProject(False)
     End Sub
 
-    Private Sub HandleLayoutModeOnClick(sender As Object, e As EventArgs)
-        EnableLayoutMode()
+    Private Sub HandleFileSaveAsClick(sender As Object, e As EventArgs)
+        FileSaveAs()
     End Sub
 
-    Private Sub EnableLayoutMode()
+    Private Sub FileSaveAs()
         SaveProjectAs(True)
     End Sub
 
@@ -366,8 +365,8 @@ Partial Public Class FormFormDesigner
         Designer.Project.Settings.ShowLinks = Not Designer.Project.Settings.ShowLinks
     End Sub
 
-    Private Sub HandleExtraClick(sender As Object, e As EventArgs)
-        SelectFieldsReplace()
+    Private Sub HandleSelectAllFieldsClick(sender As Object, e As EventArgs)
+        SelectAllFields()
     End Sub
 
 End Class

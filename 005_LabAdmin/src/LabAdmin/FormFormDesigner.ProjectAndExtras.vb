@@ -4,15 +4,9 @@ Partial Public Class FormFormDesigner
     Inherits System.Windows.Forms.Form
 
     Friend WithEvents FileMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents NewProjectMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents OpenProjectMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents SaveProjectMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents CloseProjectMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents EditMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ExportMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents SaveButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents FileSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents ImportMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolsSeparator As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents ItemsMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ViewMenu As System.Windows.Forms.ToolStripMenuItem
@@ -27,24 +21,13 @@ Partial Public Class FormFormDesigner
     Friend WithEvents EditSeparator As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents DeleteMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents CopyMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents PasteMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents CutMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents SelectAllMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SelectSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents RunMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents StopMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents BuildMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents BuildSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents CheckMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents CheckSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents ReportMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents PrintMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents PrintSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents WindowMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents NameColumn As System.Windows.Forms.ColumnHeader
     Friend WithEvents ValueColumn As System.Windows.Forms.ColumnHeader
     Friend WithEvents ListSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents ProjectPropertiesMenu As System.Windows.Forms.ToolStripMenuItem
 
     ''' <summary>
     ''' Gibt an oder legt fest, ob das Form als Vorlage verwendet wird.
@@ -59,7 +42,7 @@ Partial Public Class FormFormDesigner
                 ' A row can stand for several items, so deleting it removes the extra with that
                 ' key from every selected item that has it.
                 For Each ba As BaseItemExtra In CType(lvi.Tag, List(Of BaseItemExtra))
-                    Dim res As Boolean = ba.BaseItem.Extras.Remove(ba.Extra)
+                    ba.BaseItem.Extras.Remove(ba.Extra)
                 Next
             Next
             ' The list is rebuilt from the designer's selection instead of removing rows, so rows
@@ -92,16 +75,16 @@ Partial Public Class FormFormDesigner
         If Designer.SelectedItems.Count > 0 Then
             For Each bi As BaseItem In Designer.SelectedItems
                 For Each baEx As BaseItem.Extra In bi.Extras
-                    Dim lvi As LabEngine.AdvancedListView.AdvancedListViewItem = FindOrAddListItem(baEx, bi)
+                    FindOrAddListItem(baEx, bi)
                 Next
             Next
-            ' The list and the add button (ButtonExtraDelete) are usable only while at least one item
+            ' The list and the add button (ButtonExtraAdd) are usable only while at least one item
             ' is selected.
             ItemList.Enabled = True
-            ButtonExtraDelete.Enabled = True
+            ButtonExtraAdd.Enabled = True
         Else
             ItemList.Enabled = False
-            ButtonExtraDelete.Enabled = False
+            ButtonExtraAdd.Enabled = False
         End If
         ItemList.AutoResizeColumns(ColumnHeaderAutoResizeStyle.ColumnContent)
     End Sub
@@ -183,10 +166,10 @@ Partial Public Class FormFormDesigner
             ' Change handlers are attached to the newly assigned project, so it must not be
             ' Nothing.
             AddHandler value.ProjectChanged, AddressOf HandleProjectPropertyChanged
-            AddHandler value.Settings.PropertyChanged, AddressOf HandlePropertyChangedUpdate
+            AddHandler value.Settings.PropertyChanged, AddressOf HandleSettingsPropertyChanged
             ' The printer works on the same project instance as the designer.
             _projectPrinter.Project = Designer.Project
-            RestartAutoSaveTimer()
+            RestartFieldTreeTimer()
             Designer.Focus()
             RefreshPropertyGridAndCommands()
             UpdateViewMenuChecks()
