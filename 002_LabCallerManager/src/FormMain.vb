@@ -159,33 +159,33 @@ Public Class FormMain
             db.Dispose()
             db = New LabData()
 
-            Dim startedMessages = (From cm1 In db.Data.call_messages
+            Dim waitingMessages = (From cm1 In db.Data.call_messages
                             Where cm1.status = 0
                             Order By cm1.id, cm1.index).ToList()
 
-            Dim pendingMessages = (From cm1 In db.Data.call_messages
+            Dim operatorCalls = (From cm1 In db.Data.call_messages
                             Where (cm1.operatorId = loggedInOperator.id AndAlso cm1.status > 0 AndAlso cm1.status <> 3)
                             Order By cm1.id, cm1.index).OrderByDescending(Function(cm) cm.status).Take(pageSize).ToList()
 
-            Dim newMessages = (From cm1 In db.Data.call_messages
+            Dim discardedMessages = (From cm1 In db.Data.call_messages
                         Where (cm1.status = 3 AndAlso cm1.operatorId = loggedInOperator.id)
                         Order By cm1.id, cm1.index).Take(pageSize).ToList()
 
             Dim clientsToRemove As New List(Of UserControlClientUI)
 
             Dim messages As New List(Of call_messages)
-            messages.AddRange(pendingMessages)
-            messages.AddRange(startedMessages)
+            messages.AddRange(operatorCalls)
+            messages.AddRange(waitingMessages)
 
             Dim controlsCount As Integer = Me.FlowLayoutPanelContainer.Controls.Count
 
             ' A control stays only while its message is in either list; all others are closed and
             ' removed below.
             For Each child In Me.FlowLayoutPanelContainer.Controls
-                Dim zeroFound As Boolean = messages.Any(Function(cm) cm.id = child.CallMessageId)
-                Dim completedFound As Boolean = newMessages.Any(Function(cm) cm.id = child.CallMessageId)
+                Dim inQueue As Boolean = messages.Any(Function(cm) cm.id = child.CallMessageId)
+                Dim discarded As Boolean = discardedMessages.Any(Function(cm) cm.id = child.CallMessageId)
 
-                If Not zeroFound AndAlso Not completedFound Then
+                If Not inQueue AndAlso Not discarded Then
                     clientsToRemove.Add(child)
                 End If
             Next
@@ -223,7 +223,7 @@ Public Class FormMain
 
             ' The upper bound is inclusive. For example, 5 messages and 2 status 3 messages give i
             ' = 0 to 6.
-            For i = 0 To Math.Min(pageSize - 1, messages.Count + newMessages.Count - 1)
+            For i = 0 To Math.Min(pageSize - 1, messages.Count + discardedMessages.Count - 1)
                 message = Nothing
                 If i - extraStartIndex < messages.Count Then
                     message = messages(i - extraStartIndex)
@@ -231,10 +231,9 @@ Public Class FormMain
                 ' Status 3 messages are inserted where a status 0 run begins after a non-zero
                 ' status, or once messages is used up. extraStartIndex shifts later reads back by
                 ' one for each insert.
-                If message Is Nothing OrElse (lastStatus <> 0 AndAlso message.status = 0 AndAlso newMessages.Count > 0) Then
-                    Dim extra = newMessages(0)
-                    newMessages.RemoveAt(0)
-                    message = extra
+                If message Is Nothing OrElse (lastStatus <> 0 AndAlso message.status = 0 AndAlso discardedMessages.Count > 0) Then
+                    message = discardedMessages(0)
+                    discardedMessages.RemoveAt(0)
                     extraStartIndex += 1
                 End If
 
@@ -282,7 +281,7 @@ Public Class FormMain
                     ' Nor is a next client called while one of the operator's calls is still open.
                     Me.ButtonCallNext.Enabled = Me.ButtonCallNext.Enabled AndAlso messages.All(Function(cm) cm.status = 0 OrElse cm.status = 3)
 
-                    ' startedMessages is not limited by Take, so the count can exceed pageSize,
+                    ' waitingMessages is not limited by Take, so the count can exceed pageSize,
                     ' shown as "20/35".
                     If messages.Count >= pageSize Then
                         Me.LabelPending.Text = String.Format("{0}: {1}/{2}", My.Resources.StdStrPending, pageSize, messages.Count)
