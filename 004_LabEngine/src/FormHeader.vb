@@ -1,5 +1,4 @@
 Imports System.Threading
-Imports ImageCollections
 Public Class FormHeader
 
   'private members

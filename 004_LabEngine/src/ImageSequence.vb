@@ -1,9 +1,6 @@
-Imports LabEngine
-Namespace Global.ImageCollections
-	''' <summary>
-	''' Plain List(Of Image): keeps order and duplicates, and never disposes removed images.
-	''' </summary>
-	Friend Class ImageSequence
-		Inherits List(Of Image)
-	End Class
-End Namespace
+''' <summary>
+''' Plain List(Of Image): keeps order and duplicates, and never disposes removed images.
+''' </summary>
+Friend Class ImageSequence
+	Inherits List(Of Image)
+End Class

@@ -91,7 +91,7 @@ Partial Class LogIn
         '
         'PictureBox1
         '
-        Me.PictureBox1.Image = Global.ImageCollections.Resources2.LoginImage
+        Me.PictureBox1.Image = Global.LabEngine.Resources2.LoginImage
         resources.ApplyResources(Me.PictureBox1, "PictureBox1")
         Me.PictureBox1.Name = "PictureBox1"
         Me.PictureBox1.TabStop = False

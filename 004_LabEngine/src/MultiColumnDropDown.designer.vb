@@ -49,7 +49,7 @@ Partial Class MultiColumnDropDown
         'PictureBoxDropDown
         '
         Me.PictureBoxDropDown.BackColor = System.Drawing.Color.Transparent
-        Me.PictureBoxDropDown.BackgroundImage = Global.ImageCollections.Resources2.down_arrow
+        Me.PictureBoxDropDown.BackgroundImage = Global.LabEngine.Resources2.down_arrow
         Me.PictureBoxDropDown.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Center
         Me.PictureBoxDropDown.Location = New System.Drawing.Point(188, 34)
         Me.PictureBoxDropDown.Name = "PictureBoxDropDown"

@@ -1,5 +1,3 @@
-Imports LabEngine
-Namespace Global.ImageCollections
 ''' <summary>
 ''' Values are explicit, so stored numbers stay fixed if members are reordered.
 ''' </summary>
@@ -10,4 +8,3 @@ Friend Enum Phase
     Three = 3
     Four = 4
 End Enum
-End Namespace

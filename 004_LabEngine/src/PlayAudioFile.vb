@@ -11,9 +11,9 @@ Public Class PlayAudioFile
             Dim remaining As Double
             Dim reader As WaveStream
             Try
-                If fileName.ToLower().EndsWith(ImageCollections.StringTable.GetString(8845)) Then
+                If fileName.ToLower().EndsWith(StringTable.GetString(8845)) Then
                     reader = New Mp3FileReader(fileName)
-                ElseIf fileName.ToLower().EndsWith(ImageCollections.StringTable.GetString(8854)) Then
+                ElseIf fileName.ToLower().EndsWith(StringTable.GetString(8854)) Then
                     reader = New WaveFileReader(fileName)
                 Else
                     Return

@@ -16,7 +16,7 @@ End Enum
 Public Module ResxStringsAccess
 
     Public Function GetResxString(name As ResxStrings) As String
-        Return ImageCollections.Resources2.ResourceManager.GetString(name.ToString)
+        Return Resources2.ResourceManager.GetString(name.ToString)
     End Function
 
 End Module

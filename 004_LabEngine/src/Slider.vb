@@ -203,7 +203,7 @@ Public Class Slider
 
         If KnobVisible Then
             Dim knob = AlongAxis(KnobOffset(), KnobThickness, 0, across - 1)
-            Dim image As Image = If(Focused OrElse _dragging, ImageCollections.KnobSelected, ImageCollections.knob_unsel)
+            Dim image As Image = If(Focused OrElse _dragging, Resources2.KnobSelected, Resources2.knob_unsel)
             If image IsNot Nothing Then g.DrawImage(image, knob)
             g.DrawRectangle(If(Focused, SystemPens.Highlight, SystemPens.ControlDarkDark), knob)
         End If

@@ -1,14 +1,11 @@
-Namespace Global.ImageCollections
+''' <summary>
+''' Stand-in for the hidden-string table: its strings are not decoded here, every id gives an
+''' empty string.
+''' </summary>
+Friend Module StringTable
 
-    ''' <summary>
-    ''' Stand-in for the hidden-string table: its strings are not decoded here, every id gives an
-    ''' empty string.
-    ''' </summary>
-    Friend Module StringTable
+    Public Function GetString(id As Integer) As String
+        Return ""
+    End Function
 
-        Public Function GetString(id As Integer) As String
-            Return ""
-        End Function
-
-    End Module
-End Namespace
+End Module

@@ -279,7 +279,7 @@ Public Class Table
 #End Region
 
         Public Sub New()
-            Me.Font = New Font(ImageCollections.StringTable.GetString(3905), 9.0F, FontStyle.Regular)
+            Me.Font = New Font(StringTable.GetString(3905), 9.0F, FontStyle.Regular)
         End Sub
         Public Sub New(text As String, Optional alignment As HorizontalAlignment = HorizontalAlignment.Left, Optional showBullet As Boolean = False, Optional trimming As StringTrimming = StringTrimming.None)
             Me.New()
@@ -464,7 +464,7 @@ Public Class Table
                             ' marker centred in the gap, so the text appears to loop.
                             If _TextRenderingOffset > _triangleSize Then
                                 r.X += _textwidth + _TextRenderingGap
-                                ImageCollections.GraphicsHelpers.DrawTriangle(g, b, r.X - _TextRenderingGap / 2 - _triangleSize, r.Y + _triangleSize + _triangleSize / 2, _triangleSize, _triangleSize)
+                                GraphicsHelpers.DrawTriangle(g, b, r.X - _TextRenderingGap / 2 - _triangleSize, r.Y + _triangleSize + _triangleSize / 2, _triangleSize, _triangleSize)
                                 g.DrawString(_text, _font, b, r, _stringFormat)
                             End If
                             g.ResetClip()

@@ -15,7 +15,7 @@ Namespace My.Resources
         ''' </summary>
         Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
-                Return Global.ImageCollections.Resources2.ResourceManager
+                Return Global.LabEngine.Resources2.ResourceManager
             End Get
         End Property
 

@@ -2,7 +2,6 @@ Option Strict On
 Option Explicit On
 
 
-Imports LabEngine
 Namespace My
 
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Editors.SettingsDesigner.SettingsSingleFileGenerator", "11.0.0.0"), _
@@ -20,7 +19,7 @@ Namespace My
     End Class
 End Namespace
 
-Namespace Global.ImageCollections
+Namespace My
     
     <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
