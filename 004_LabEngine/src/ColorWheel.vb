@@ -95,10 +95,10 @@ Public Class ColorWheel
 
     Private Sub DrawColorWheel(ByVal g As Graphics)
 
-        Dim _ColorHLSRGB1 As New ColorSpace.HLSRGB
+        Dim cellColor As New ColorSpace.HLSRGB
         Dim x, y As Integer
-        Dim _ColorHLSRGB2 As New ColorSpace.HLSRGB(HueByLocation(_CurrentLocation.X), 0.5, BrightnessByLocation(_CurrentLocation.Y))
-        Dim currentHue As Single = _ColorHLSRGB2.Hue
+        Dim barColor As New ColorSpace.HLSRGB(HueByLocation(_CurrentLocation.X), 0.5, BrightnessByLocation(_CurrentLocation.Y))
+        Dim currentHue As Single = barColor.Hue
         Dim r As Rectangle
 
         ' Partial cells at the edges are clipped by Intersect. Each row also paints the matching
@@ -106,9 +106,9 @@ Public Class ColorWheel
         For y = 0 To _WheelRectangle.Height - 1 Step _ColorStep
             For x = 0 To _WheelRectangle.Width - 1 Step _ColorStep
 
-                _ColorHLSRGB1.HLS = New ColorSpace.HLSRGB.HueLumSat(HueByLocation(x), _Brightness, BrightnessByLocation(y))
+                cellColor.HLS = New ColorSpace.HLSRGB.HueLumSat(HueByLocation(x), _Brightness, BrightnessByLocation(y))
 
-                Using brush As SolidBrush = New SolidBrush(_ColorHLSRGB1.Color)
+                Using brush As SolidBrush = New SolidBrush(cellColor.Color)
                     r = New Rectangle(x + _WheelRectangle.X, y + _WheelRectangle.Y, _ColorStep, _ColorStep)
                     r.Intersect(_WheelRectangle)
 
@@ -117,9 +117,9 @@ Public Class ColorWheel
             Next
             ' The side bar runs from 1 at the top to 0 at the bottom, the same scale LightnessBar
             ' drags write into _Brightness.
-            _ColorHLSRGB2.HLS = New ColorSpace.HLSRGB.HueLumSat(currentHue, SaturationByLocation(y), 1)
+            barColor.HLS = New ColorSpace.HLSRGB.HueLumSat(currentHue, SaturationByLocation(y), 1)
 
-            Using br As SolidBrush = New SolidBrush(_ColorHLSRGB2.Color)
+            Using br As SolidBrush = New SolidBrush(barColor.Color)
                 r = New Rectangle(_SaturationElementRectangle.X, y + _SaturationElementRectangle.Y, _SaturationElementRectangle.Width, _ColorStep)
                 r.Intersect(_SaturationElementRectangle)
                 g.FillRectangle(br, r)
@@ -130,8 +130,8 @@ Public Class ColorWheel
         ' The checkerboard goes first so the fade shows it. The opaque left end and the
         ' transparent right end match AlphaByLocation.
         DrawTransparency(g, _BrightnessElementRectangle, False)
-        Dim _ColorHLSRGB3 As New ColorSpace.HLSRGB(HueByLocation(_CurrentLocation.X), 0.5, BrightnessByLocation(_CurrentLocation.Y))
-        Using bbrush = New System.Drawing.Drawing2D.LinearGradientBrush(_BrightnessElementRectangle, _ColorHLSRGB3.Color, Color.FromArgb(0, Color.White), System.Drawing.Drawing2D.LinearGradientMode.Horizontal)
+        Dim alphaBarColor As New ColorSpace.HLSRGB(HueByLocation(_CurrentLocation.X), 0.5, BrightnessByLocation(_CurrentLocation.Y))
+        Using bbrush = New System.Drawing.Drawing2D.LinearGradientBrush(_BrightnessElementRectangle, alphaBarColor.Color, Color.FromArgb(0, Color.White), System.Drawing.Drawing2D.LinearGradientMode.Horizontal)
             g.FillRectangle(bbrush, _BrightnessElementRectangle)
         End Using
 
@@ -202,7 +202,7 @@ Public Class ColorWheel
     Public Shared Sub DrawTransparency(ByVal g As Graphics, ByVal r As Rectangle, ByVal hasBorder As Boolean)
 
         Dim gray As Boolean = False
-        Dim bbbrush As SolidBrush
+        Dim squareBrush As SolidBrush
         Dim sqR As Rectangle
 
         Const sqSize As Integer = 4
@@ -213,16 +213,16 @@ Public Class ColorWheel
             For y As Integer = If(hasBorder, 1, 0) To r.Height - If(hasBorder, 1, 0) - 1 Step sqSize
 
                 If gray Then
-                    bbbrush = New SolidBrush(Color.White)
+                    squareBrush = New SolidBrush(Color.White)
                 Else
-                    bbbrush = New SolidBrush(Color.Gray)
+                    squareBrush = New SolidBrush(Color.Gray)
                 End If
 
                 ' The literal 4 must match sqSize.
                 sqR = New Rectangle(x + r.X, y + r.Y, 4, 4)
                 sqR.Intersect(r)
-                g.FillRectangle(bbbrush, sqR)
-                bbbrush.Dispose()
+                g.FillRectangle(squareBrush, sqR)
+                squareBrush.Dispose()
                 gray = Not gray
             Next
 
@@ -368,7 +368,7 @@ Public Class ColorWheel
 
         g.DrawEllipse(Pens.Black, rr)
 
-        Dim hls2 As New ColorSpace.HLSRGB(HueByLocation(_CurrentLocation.X), 0.5, BrightnessByLocation(_CurrentLocation.Y))
+        Dim dotColor As New ColorSpace.HLSRGB(HueByLocation(_CurrentLocation.X), 0.5, BrightnessByLocation(_CurrentLocation.Y))
 
         ' The inner dot is 15 \ 4 + 1 = 4 pixels in and 15 \ 2 = 7 wide, roughly centred, and
         ' shows the hue at lightness 0.5.
@@ -377,7 +377,7 @@ Public Class ColorWheel
         rr.Width \= 2
         rr.Height \= 2
 
-        Using b As SolidBrush = New SolidBrush(hls2.Color)
+        Using b As SolidBrush = New SolidBrush(dotColor.Color)
             g.FillEllipse(b, rr)
         End Using
     End Sub
