@@ -236,7 +236,7 @@ Public Class ColorWheel
 
     End Sub
 
-    Private Sub ComputerCurrentLocation()
+    Private Sub ComputeColorFromLocation()
 
         ' Rebuilds the colour from the field position and _Brightness, discarding any RGB typed or
         ' slid since.
@@ -309,7 +309,7 @@ Public Class ColorWheel
 
             End Select
 
-            ComputerCurrentLocation()
+            ComputeColorFromLocation()
             Invalidate()
 
         End If
@@ -494,14 +494,14 @@ Public Class ColorWheel
         End If
     End Sub
 
-    Private Sub sldRed_Scrolling(ByVal ob As Slider) Handles RedSlider.Scrolling, GreenSlider.Scrolling, BlueSlider.Scrolling
+    Private Sub Sliders_Scrolling(ByVal ob As Slider) Handles RedSlider.Scrolling, GreenSlider.Scrolling, BlueSlider.Scrolling
         UpdateRGBFromSliders(True)
 
         CalculateAreas()
 
     End Sub
 
-    Private Sub sldRed_ValueChanged(ByVal ob As Slider, ByVal newValue As Integer) Handles RedSlider.ValueChanged, GreenSlider.ValueChanged, BlueSlider.ValueChanged
+    Private Sub Sliders_ValueChanged(ByVal ob As Slider, ByVal newValue As Integer) Handles RedSlider.ValueChanged, GreenSlider.ValueChanged, BlueSlider.ValueChanged
         UpdateRGBFromSliders(False)
 
     End Sub
