@@ -218,8 +218,7 @@ Public Class ColorWheel
                     squareBrush = New SolidBrush(Color.Gray)
                 End If
 
-                ' The literal 4 must match sqSize.
-                sqR = New Rectangle(x + r.X, y + r.Y, 4, 4)
+                sqR = New Rectangle(x + r.X, y + r.Y, sqSize, sqSize)
                 sqR.Intersect(r)
                 g.FillRectangle(squareBrush, sqR)
                 squareBrush.Dispose()
