@@ -349,7 +349,7 @@ Public Class AdvancedListView
                 textBox.Visible = True
                 textBox.BringToFront()
 
-                Dim b As Boolean = textBox.Focus
+                textBox.Focus()
                 textBox.SelectAll()
 
             Case SubItemEditMode.DropDown
@@ -371,7 +371,7 @@ Public Class AdvancedListView
 
                 comboBox.Visible = True
                 comboBox.BringToFront()
-                Dim b As Boolean = comboBox.Focus()
+                comboBox.Focus()
 
                 ' Opens the list at once, so one click shows the choices.
                 comboBox.DroppedDown = True

@@ -49,7 +49,7 @@ Public Class AutoUpdate
             Dim updateDirectory = LabUpdateDirectory
 
             If Not Directory.Exists(updateDirectory) Then
-                Dim updateDirInfo = Directory.CreateDirectory(updateDirectory)
+                Directory.CreateDirectory(updateDirectory)
             End If
 
             Dim mainUpdateDirInfo As New DirectoryInfo(updateDirectory)

@@ -136,8 +136,7 @@ Public Class FormHeader
       args(1) = dt.Minute.ToString.PadLeft(2, "0")
       args(2) = dt.Second.ToString.PadLeft(2, "0")
       args(3) = displayUnit
-      Dim result As String = String.Format(s, args)
-      Return result
+      Return String.Format(s, args)
     End If
 
     Return String.Format(GetResxString(ResxStrings.STRING_TIME_FORMAT), displayHour.ToString.PadLeft(2, "0"), dt.Minute.ToString.PadLeft(2, "0"), displayUnit)
