@@ -2,7 +2,6 @@ Imports System.Collections.ObjectModel
 Imports System.Collections.Specialized
 
 #Disable Warning BC42105 ' Function doesn't return a value on all code paths
-#Disable Warning BC42105 ' Function doesn't return a value on all code paths
 Public Class MultiColumnDropDown
     Inherits UserControl
     Class Item
@@ -771,5 +770,4 @@ Public Class MultiColumnDropDown
 
 #End Region
 End Class
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
 #Enable Warning BC42105 ' Function doesn't return a value on all code paths
