@@ -7,10 +7,9 @@ Partial Class AnalogClock
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try
             If disposing Then
-                Select Case True
-                    Case components IsNot Nothing
-                        components.Dispose()
-                End Select
+                If components IsNot Nothing Then
+                    components.Dispose()
+                End If
             End If
         Finally
             MyBase.Dispose(disposing)
