@@ -1,7 +1,7 @@
 Public Class LogIn
 
     Private _DB As LabData
-    Private _cache As List(Of String) = New List(Of String)
+    Private _userNames As List(Of String) = New List(Of String)
     Private UserNameLbl, PasswordLbl As label
 
     Public Property DB As LabData
@@ -10,7 +10,7 @@ Public Class LogIn
         End Get
         Set(value As LabData)
             _DB = value
-            NewMethod()
+            InitializeFromDatabase()
         End Set
     End Property
 
@@ -29,7 +29,7 @@ Public Class LogIn
     End Sub
 
     Private Sub TryLogin()
-        Dim idx = _cache.IndexOf(TextBoxUserName.Text)
+        Dim idx = _userNames.IndexOf(TextBoxUserName.Text)
 
 
         If idx <> -1 Then
@@ -60,7 +60,7 @@ Public Class LogIn
 
     End Sub
 
-    Private Sub NewMethod()
+    Private Sub InitializeFromDatabase()
 
         AddHandler TextBoxUserName.TextChanged, Sub()
                                                     LabelError.Visible = False
@@ -115,7 +115,7 @@ Public Class LogIn
 
         TextBoxUserName.AutoCompleteSource = AutoCompleteSource.CustomSource
 
-        _cache = DB.Data.operators_labels.
+        _userNames = DB.Data.operators_labels.
             Where(Function(f) f.labelId = UserNameLbl.id).
             Select(Function(f) f.value).ToList
 
