@@ -71,7 +71,7 @@ Public Class MultiColumnDropDown
     ''' While True, RefreshColumns and RefreshListView return at once. Suspend before adding many
     ''' columns or items, then call Resume to rebuild once.
     ''' </summary>
-    Private m_inhibiteSelection As Boolean
+    Private m_suspended As Boolean
     Private m_selectedItem As Item
     Private m_selectedItemColor As Color = Color.FromArgb(117, 121, 122)
     Private m_columns As New ObservableCollection(Of String)
@@ -111,14 +111,14 @@ Public Class MultiColumnDropDown
 
 #Region "Public methods"
     Public Sub Suspend()
-        m_inhibiteSelection = True
+        m_suspended = True
     End Sub
 
     ''' <summary>
     ''' Rebuilding the columns also rebuilds the rows.
     ''' </summary>
     Public Sub [Resume]()
-        m_inhibiteSelection = False
+        m_suspended = False
         RefreshColumns()
     End Sub
 
@@ -243,7 +243,7 @@ Public Class MultiColumnDropDown
             Else
                 ' If the control is suspended, the rows may be stale, so it resumes to rebuild
                 ' them before indexing.
-                If m_inhibiteSelection Then [Resume]()
+                If m_suspended Then [Resume]()
                 ListViewDropDown.Items(value).Selected = True
             End If
         End Set
@@ -334,7 +334,7 @@ Public Class MultiColumnDropDown
     End Sub
 
     Private Sub RefreshColumns()
-        If m_inhibiteSelection Then Exit Sub
+        If m_suspended Then Exit Sub
         ' Clear removes items as well as columns, so RefreshListView runs after the columns are
         ' added.
         ListViewDropDown.Clear()
@@ -409,7 +409,7 @@ Public Class MultiColumnDropDown
     ' if inhibit multiclic and inhibit selection then return
     Private Sub RefreshListView()
         If m_inhibitMultiSelect Then Exit Sub
-        If m_inhibiteSelection Then Exit Sub
+        If m_suspended Then Exit Sub
 
         m_inhibitMultiSelect = True
 
@@ -519,7 +519,7 @@ Public Class MultiColumnDropDown
 
 #Region "Keyboard"
 
-    Private Sub MultiColumnDropDown1_KeyDown(sender As Object, e As KeyEventArgs) Handles TextBoxCtrl.KeyDown
+    Private Sub TextBoxCtrl_KeyDown(sender As Object, e As KeyEventArgs) Handles TextBoxCtrl.KeyDown
 
         If Not Enabled Then Exit Sub
 
@@ -671,7 +671,7 @@ Public Class MultiColumnDropDown
     Private Sub MultiColumnDropDown_ParentChanged(sender As Object, e As EventArgs) Handles Me.ParentChanged
         Dim ownerForm = FindForm()
         If ownerForm Is Nothing Then Exit Sub
-        AddHandler ownerForm.Closed, AddressOf ParentForm_Closing
+        AddHandler ownerForm.Closed, AddressOf ParentForm_Closed
         AddHandler ownerForm.Move, AddressOf ParentForm_Move
     End Sub
 
@@ -758,7 +758,7 @@ Public Class MultiColumnDropDown
         PaintBorder(g, rect)
     End Sub
 
-    Private Sub ParentForm_Closing(sender As Object, e As EventArgs)
+    Private Sub ParentForm_Closed(sender As Object, e As EventArgs)
         DestroyHost()
     End Sub
 
