@@ -8,10 +8,10 @@ Public Class FormHeader
   Private _title As String
   Private _formattedTime As String
   Private _formattedDate As String
-  Private _fontTitle As Font = New Font(GetResxString(ResxStrings.FONT_COMPANY), 13, FontStyle.Bold)
+  Private _fontCompany As Font = New Font(GetResxString(ResxStrings.FONT_COMPANY), 13, FontStyle.Bold)
   Private _fontName As Font = New Font(GetResxString(ResxStrings.FONT_COMPANY), 9, FontStyle.Regular)
-  Private _fontMoonPhase As Font = New Font(GetResxString(ResxStrings.FONT_ENGINEERING_2), 8, FontStyle.Regular)
-  Private _fontCompany As Font = New Font(GetResxString(ResxStrings.FONT_TIME), 20, FontStyle.Regular)
+  Private _fontDateTime As Font = New Font(GetResxString(ResxStrings.FONT_ENGINEERING_2), 8, FontStyle.Regular)
+  Private _fontTitle As Font = New Font(GetResxString(ResxStrings.FONT_TIME), 20, FontStyle.Regular)
   Private _textSize As Size
   Private _innerPadding As Integer = 8
   Private _textBrush As SolidBrush = New SolidBrush(Color.White)
@@ -22,10 +22,10 @@ Public Class FormHeader
     _textBrush.Dispose()
     _headerBrush.Dispose()
     _separatorPen.Dispose()
-    _fontTitle.Dispose()
-    _fontName.Dispose()
-    _fontMoonPhase.Dispose()
     _fontCompany.Dispose()
+    _fontName.Dispose()
+    _fontDateTime.Dispose()
+    _fontTitle.Dispose()
   End Sub
 
   Private Sub FormHeader_Load(sender As Object, e As EventArgs) Handles Me.Load
@@ -154,12 +154,12 @@ Public Class FormHeader
     displayRectangle.Height -= 1
 
     g.Clear(Color.SteelBlue)
-    g.DrawString(_companyName, _fontTitle, _textBrush, _innerPadding / 2, _innerPadding / 2)
+    g.DrawString(_companyName, _fontCompany, _textBrush, _innerPadding / 2, _innerPadding / 2)
     If _title <> "" Then
       If _textSize.Height = 0 Then
         Dim parent = Me.ParentForm
         If parent IsNot Nothing Then
-          _textSize = TextRenderer.MeasureText(_title, _fontCompany, parent.Size)
+          _textSize = TextRenderer.MeasureText(_title, _fontTitle, parent.Size)
           ' The measured height is raised by an eighth, so a height of 40 becomes 45.
           _textSize.Height += (_textSize.Height / 8)
         End If
@@ -167,17 +167,17 @@ Public Class FormHeader
     End If
     ' The title size is measured only once, on the first paint with a non-empty title and a parent
     ' form. Until then it is zero, so the title's top-left corner sits at the centre.
-    g.DrawString(_title, _fontCompany, _textBrush, (Me.Width / 2) - (_textSize.Width / 2), (Me.Height / 2) - (_textSize.Height / 2))
+    g.DrawString(_title, _fontTitle, _textBrush, (Me.Width / 2) - (_textSize.Width / 2), (Me.Height / 2) - (_textSize.Height / 2))
 
-    GraphicsHelpers.DrawLine(g, _separatorPen, _innerPadding / 2, (_innerPadding / 2) + _fontTitle.Height, (_innerPadding / 2) + g.MeasureString(_companyName, _fontTitle).Width + (_innerPadding * 2), (_innerPadding / 2) + _fontTitle.Height)
-    g.DrawString(_operatorName, _fontName, _headerBrush, _innerPadding, _innerPadding + _fontTitle.Height + 2)
+    GraphicsHelpers.DrawLine(g, _separatorPen, _innerPadding / 2, (_innerPadding / 2) + _fontCompany.Height, (_innerPadding / 2) + g.MeasureString(_companyName, _fontCompany).Width + (_innerPadding * 2), (_innerPadding / 2) + _fontCompany.Height)
+    g.DrawString(_operatorName, _fontName, _headerBrush, _innerPadding, _innerPadding + _fontCompany.Height + 2)
 
     ' The time and date are right-aligned against the clock's left edge, not against the control's
     ' own edge.
     displayRectangle.Width = AnalogClock1.Left
-    g.DrawString(_formattedTime, _fontMoonPhase, _headerBrush, displayRectangle.Width - _innerPadding - g.MeasureString(_formattedTime, _fontMoonPhase).Width, (_innerPadding * 3))
+    g.DrawString(_formattedTime, _fontDateTime, _headerBrush, displayRectangle.Width - _innerPadding - g.MeasureString(_formattedTime, _fontDateTime).Width, (_innerPadding * 3))
 
-    g.DrawString(_formattedDate, _fontMoonPhase, _headerBrush, displayRectangle.Width - _innerPadding - g.MeasureString(_formattedDate, _fontMoonPhase).Width, (_innerPadding * 3) + _fontMoonPhase.Height)
+    g.DrawString(_formattedDate, _fontDateTime, _headerBrush, displayRectangle.Width - _innerPadding - g.MeasureString(_formattedDate, _fontDateTime).Width, (_innerPadding * 3) + _fontDateTime.Height)
   End Sub
 
   Private Sub FormHeader_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
