@@ -12,8 +12,8 @@ Public Class AdvancedListView
 
     Private _enableSubItemEdit As Boolean = False
 
-    Private _selectedSubItem As AdvancedListViewSubItem
-    Private _selectedSubItem2 As AdvancedListViewSubItem
+    Private _hoveredSubItem As AdvancedListViewSubItem
+    Private _editedSubItem As AdvancedListViewSubItem
 
     Private _oldSubItemValue As String
     Private _selectedColumn As ColumnHeader
@@ -49,7 +49,7 @@ Public Class AdvancedListView
                 ' Losing focus any other way, such as a click elsewhere, confirms the edit with
                 ' the current text.
                 If Not _isSaving Then
-                    RaiseEvent SubItemChanged(Me, New SubItemChangedEventArts(_selectedSubItem2, _oldSubItemValue, textBox.Text))
+                    RaiseEvent SubItemChanged(Me, New SubItemChangedEventArts(_editedSubItem, _oldSubItemValue, textBox.Text))
                     textBox.Visible = False
                 End If
             End Sub
@@ -57,7 +57,7 @@ Public Class AdvancedListView
         AddHandler comboBox.LostFocus,
             Sub(s As Object, e As EventArgs)
                 If Not _isSaving Then
-                    RaiseEvent SubItemChanged(Me, New SubItemChangedEventArts(_selectedSubItem2, _oldSubItemValue, comboBox.Text))
+                    RaiseEvent SubItemChanged(Me, New SubItemChangedEventArts(_editedSubItem, _oldSubItemValue, comboBox.Text))
                     comboBox.Visible = False
                 End If
             End Sub
@@ -68,9 +68,9 @@ Public Class AdvancedListView
                 ' from counting as an edit. Typed text is written to the sub-item at once, which
                 ' is why Escape must restore it.
                 If textBox.Visible Then
-                    _selectedSubItem2.Text = textBox.Text
+                    _editedSubItem.Text = textBox.Text
 
-                    RaiseEvent SubItemChanging(Me, New SubItemChangedEventArts(_selectedSubItem2, _oldSubItemValue, textBox.Text))
+                    RaiseEvent SubItemChanging(Me, New SubItemChangedEventArts(_editedSubItem, _oldSubItemValue, textBox.Text))
                 End If
             End Sub
 
@@ -79,9 +79,9 @@ Public Class AdvancedListView
                 ' Clearing, refilling and presetting the list happen before the box is shown, so
                 ' those changes are not reported.
                 If comboBox.Visible Then
-                    _selectedSubItem2.Text = comboBox.Text
+                    _editedSubItem.Text = comboBox.Text
 
-                    RaiseEvent SubItemChanging(Me, New SubItemChangedEventArts(_selectedSubItem2, _oldSubItemValue, comboBox.Text))
+                    RaiseEvent SubItemChanging(Me, New SubItemChangedEventArts(_editedSubItem, _oldSubItemValue, comboBox.Text))
                 End If
             End Sub
 
@@ -94,8 +94,8 @@ Public Class AdvancedListView
                 Select Case e.KeyCode
                     Case Keys.Escape
                         ' Undoes the live updates written by TextChanged.
-                        _selectedSubItem2.Text = _oldSubItemValue
-                        RaiseEvent SubItemChangeCancelled(Me, New SubItemChangedEventArts(_selectedSubItem2, _oldSubItemValue, _oldSubItemValue))
+                        _editedSubItem.Text = _oldSubItemValue
+                        RaiseEvent SubItemChangeCancelled(Me, New SubItemChangedEventArts(_editedSubItem, _oldSubItemValue, _oldSubItemValue))
 
                         textBox.Visible = False
                         e.Handled = True
@@ -103,7 +103,7 @@ Public Class AdvancedListView
                         e.SuppressKeyPress = True
 
                     Case Keys.Enter
-                        RaiseEvent SubItemChanged(Me, New SubItemChangedEventArts(_selectedSubItem2, _oldSubItemValue, textBox.Text))
+                        RaiseEvent SubItemChanged(Me, New SubItemChangedEventArts(_editedSubItem, _oldSubItemValue, textBox.Text))
 
                         textBox.Visible = False
                         ' Moves to the next editable cell, on this row or a later one.
@@ -112,7 +112,7 @@ Public Class AdvancedListView
                         e.SuppressKeyPress = True
 
                     Case Keys.Down
-                        RaiseEvent SubItemChanged(Me, New SubItemChangedEventArts(_selectedSubItem2, _oldSubItemValue, textBox.Text))
+                        RaiseEvent SubItemChanged(Me, New SubItemChangedEventArts(_editedSubItem, _oldSubItemValue, textBox.Text))
 
                         textBox.Visible = False
                         ' Moves to the same column on a following row.
@@ -133,15 +133,15 @@ Public Class AdvancedListView
                 ' Down is not handled here, so the dropdown keeps it for changing its selection.
                 Select Case e.KeyCode
                     Case Keys.Escape
-                        _selectedSubItem2.Text = _oldSubItemValue
-                        RaiseEvent SubItemChangeCancelled(Me, New SubItemChangedEventArts(_selectedSubItem2, _oldSubItemValue, _oldSubItemValue))
+                        _editedSubItem.Text = _oldSubItemValue
+                        RaiseEvent SubItemChangeCancelled(Me, New SubItemChangedEventArts(_editedSubItem, _oldSubItemValue, _oldSubItemValue))
 
                         comboBox.Visible = False
                         e.Handled = True
                         e.SuppressKeyPress = True
 
                     Case Keys.Enter
-                        RaiseEvent SubItemChanged(Me, New SubItemChangedEventArts(_selectedSubItem2, _oldSubItemValue, comboBox.Text))
+                        RaiseEvent SubItemChanged(Me, New SubItemChangedEventArts(_editedSubItem, _oldSubItemValue, comboBox.Text))
 
                         comboBox.Visible = False
                         StartEditing_Move(False)
@@ -223,14 +223,14 @@ Public Class AdvancedListView
 
                 ' The cell comes from the last MouseMove hit test. It is Nothing when the pointer
                 ' was not over a sub-item.
-                _selectedSubItem2 = _selectedSubItem
+                _editedSubItem = _hoveredSubItem
                 ' A DoubleClick cell opens its editor only on a double click.
-                If _selectedSubItem2 IsNot Nothing AndAlso _selectedSubItem2.EditMode = SubItemEditMode.DoubleClick AndAlso e.Clicks < 2 Then Exit Sub
+                If _editedSubItem IsNot Nothing AndAlso _editedSubItem.EditMode = SubItemEditMode.DoubleClick AndAlso e.Clicks < 2 Then Exit Sub
 
                 textBox.Visible = False
                 comboBox.Visible = False
 
-                If _selectedSubItem2 IsNot Nothing Then
+                If _editedSubItem IsNot Nothing Then
                     ' Finds the column under X from running width totals, starting at the row's
                     ' left edge, which is left of 0 when the list is scrolled sideways. Example:
                     ' widths 100 and 80 put X = 150 in the second column (100 to 180). At X = 100
@@ -261,7 +261,7 @@ Public Class AdvancedListView
             Me.Items(0).Selected = True
         End If
 
-        _selectedSubItem2 = Nothing
+        _editedSubItem = Nothing
         _selectedItem = Me.SelectedItems(0)
 
         Dim subitemID As Integer = 0
@@ -271,7 +271,7 @@ Public Class AdvancedListView
         For Each subitem As AdvancedListViewSubItem In _selectedItem.SubItems
 
             If subitem.EditMode <> SubItemEditMode.None Then
-                _selectedSubItem2 = subitem
+                _editedSubItem = subitem
                 _selectedColumn = Me.Columns(subitemID)
                 StartEditingSubItem()
                 Exit For
@@ -306,7 +306,7 @@ Public Class AdvancedListView
 
                     If Not moveDown OrElse (y = columnID AndAlso itemIDOld <> itemID) Then
                         _selectedColumn = Me.Columns(y)
-                        _selectedSubItem2 = CType(Items(itemID).SubItems(y), AdvancedListViewSubItem)
+                        _editedSubItem = CType(Items(itemID).SubItems(y), AdvancedListViewSubItem)
 
                         ' Clearing the selection raises SelectedIndexChanged with nothing
                         ' selected, which sets _selectedItem to Nothing. It is assigned again
@@ -329,21 +329,21 @@ Public Class AdvancedListView
 
     Private Sub StartEditingSubItem()
         ' Kept as OldText for all three events and restored on Escape.
-        _oldSubItemValue = _selectedSubItem2.Text
+        _oldSubItemValue = _editedSubItem.Text
 
-        Select Case _selectedSubItem2.EditMode
+        Select Case _editedSubItem.EditMode
             Case SubItemEditMode.TextBox, SubItemEditMode.DoubleClick
                 ' The first sub-item's Bounds cover the whole row, so the editor takes the row's
                 ' bounds and is narrowed to column 0.
-                If _selectedSubItem2.IsFirst Then
+                If _editedSubItem.IsFirst Then
                     textBox.Bounds = _selectedItem.Bounds
                     textBox.Width = Me.Columns(0).Width
                 Else
-                    textBox.Bounds = _selectedSubItem2.Bounds
+                    textBox.Bounds = _editedSubItem.Bounds
                 End If
 
-                textBox.Text = _selectedSubItem2.Text
-                textBox.Font = _selectedSubItem2.Font
+                textBox.Text = _editedSubItem.Text
+                textBox.Font = _editedSubItem.Font
                 textBox.TextAlign = _selectedColumn.TextAlign
 
                 textBox.Visible = True
@@ -353,21 +353,21 @@ Public Class AdvancedListView
                 textBox.SelectAll()
 
             Case SubItemEditMode.DropDown
-                If _selectedSubItem2.IsFirst Then
+                If _editedSubItem.IsFirst Then
                     comboBox.Bounds = _selectedItem.Bounds
                     comboBox.Width = Me.Columns(0).Width
                 Else
-                    comboBox.Bounds = _selectedSubItem2.Bounds
+                    comboBox.Bounds = _editedSubItem.Bounds
                 End If
 
                 comboBox.Items.Clear()
 
-                For Each value As String In _selectedSubItem2.Values
+                For Each value As String In _editedSubItem.Values
                     comboBox.Items.Add(value)
                 Next
 
-                comboBox.SelectedItem = _selectedSubItem2.Text
-                comboBox.Font = _selectedSubItem2.Font
+                comboBox.SelectedItem = _editedSubItem.Text
+                comboBox.Font = _editedSubItem.Font
 
                 comboBox.Visible = True
                 comboBox.BringToFront()
@@ -383,7 +383,7 @@ Public Class AdvancedListView
 
     Private Sub AdvancedListView_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseMove
         If Me._enableSubItemEdit Then
-            _selectedSubItem = CType(Me.HitTest(e.Location).SubItem, AdvancedListViewSubItem)
+            _hoveredSubItem = CType(Me.HitTest(e.Location).SubItem, AdvancedListViewSubItem)
         End If
     End Sub
 
@@ -417,15 +417,15 @@ Public Class AdvancedListView
 
             If textBox.Visible Then
                 Me.Invoke(New MethodInvoker(Sub()
-                                                If textBox.Left <> _selectedSubItem2.Bounds.X Then
-                                                    textBox.Left = _selectedSubItem2.Bounds.X
+                                                If textBox.Left <> _editedSubItem.Bounds.X Then
+                                                    textBox.Left = _editedSubItem.Bounds.X
                                                 End If
                                             End Sub))
 
             ElseIf comboBox.Visible Then
                 Me.Invoke(New MethodInvoker(Sub()
-                                                If comboBox.Left <> _selectedSubItem2.Bounds.X Then
-                                                    comboBox.Left = _selectedSubItem2.Bounds.X
+                                                If comboBox.Left <> _editedSubItem.Bounds.X Then
+                                                    comboBox.Left = _editedSubItem.Bounds.X
                                                 End If
                                             End Sub))
             End If
