@@ -10,7 +10,7 @@ Public Class LabData
 #Region "Predefined types"
     ''' <summary>
     ''' Each value is a row index into DefaultLabelTypes. The display name has several spellings,
-    ''' all the one Name type; UserName and Operator_Name stay apart because 005 compares their
+    ''' all the one Name type; UserName and Operator_Name stay apart because LabAdmin compares their
     ''' ToString with the type names.
     ''' </summary>
     Public Enum PredefinedFieldTypes
