@@ -98,12 +98,12 @@ Public Class ColorEditorUI
 
     End Sub
 
-    Private Sub listBox_SelectedIndexChanged(sender As Object, e As EventArgs) Handles NamedColorList.SelectedIndexChanged
+    Private Sub NamedColorList_SelectedIndexChanged(sender As Object, e As EventArgs) Handles NamedColorList.SelectedIndexChanged
         ' The names come from KnownColor, so every entry resolves to a known colour.
         WheelControl.Color = Color.FromName(CStr(NamedColorList.SelectedItem))
     End Sub
 
-    Private Sub listBox_DoubleClick(sender As Object, e As EventArgs) Handles NamedColorList.DoubleClick
+    Private Sub NamedColorList_DoubleClick(sender As Object, e As EventArgs) Handles NamedColorList.DoubleClick
         SetReturnValue()
     End Sub
 
