@@ -38,8 +38,8 @@ Public Class LogIn
 
 
             If selectedOperators.Any Then
-                Dim selectedOperator = selectedOperators.Single.operatorId
-                Dim password = DB.GetOperatorsLabelsByLabelType(LabData.PredefinedFieldTypes.Password).Where(Function(f) f.operatorId = selectedOperator).Single.value
+                Dim selectedOperatorId = selectedOperators.Single.operatorId
+                Dim password = DB.GetOperatorsLabelsByLabelType(LabData.PredefinedFieldTypes.Password).Where(Function(f) f.operatorId = selectedOperatorId).Single.value
 
                 If LabData.VerifyPassword(TextBoxPassword.Text, password) Then
                     DialogResult = Windows.Forms.DialogResult.OK
