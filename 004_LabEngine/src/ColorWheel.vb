@@ -2,8 +2,8 @@ Imports System.Math
 Public Class ColorWheel
 
     ''' <summary>
-    ''' ComputeTarget maps Picker to _WheelRectangle, LightnessBar to _SaturationElementRectangle
-    ''' and AlphaBar to _BrightnessElementRectangle.
+    ''' ComputeTarget maps Picker to _WheelRectangle, LightnessBar to _LightnessBarRectangle
+    ''' and AlphaBar to _AlphaBarRectangle.
     ''' </summary>
     Private Enum DragTarget
         None
@@ -41,8 +41,8 @@ Public Class ColorWheel
     Private _IsDragging As Boolean
 
     Private _WheelRectangle As Rectangle
-    Private _SaturationElementRectangle As Rectangle
-    Private _BrightnessElementRectangle As Rectangle
+    Private _LightnessBarRectangle As Rectangle
+    Private _AlphaBarRectangle As Rectangle
 
     Private _UpdatingDisplay As Boolean
 
@@ -120,8 +120,8 @@ Public Class ColorWheel
             barColor.HLS = New ColorSpace.HLSRGB.HueLumSat(currentHue, SaturationByLocation(y), 1)
 
             Using br As SolidBrush = New SolidBrush(barColor.Color)
-                r = New Rectangle(_SaturationElementRectangle.X, y + _SaturationElementRectangle.Y, _SaturationElementRectangle.Width, _ColorStep)
-                r.Intersect(_SaturationElementRectangle)
+                r = New Rectangle(_LightnessBarRectangle.X, y + _LightnessBarRectangle.Y, _LightnessBarRectangle.Width, _ColorStep)
+                r.Intersect(_LightnessBarRectangle)
                 g.FillRectangle(br, r)
             End Using
         Next
@@ -129,15 +129,15 @@ Public Class ColorWheel
 
         ' The checkerboard goes first so the fade shows it. The opaque left end and the
         ' transparent right end match AlphaByLocation.
-        DrawTransparency(g, _BrightnessElementRectangle, False)
+        DrawTransparency(g, _AlphaBarRectangle, False)
         Dim alphaBarColor As New ColorSpace.HLSRGB(HueByLocation(_CurrentLocation.X), 0.5, BrightnessByLocation(_CurrentLocation.Y))
-        Using bbrush = New System.Drawing.Drawing2D.LinearGradientBrush(_BrightnessElementRectangle, alphaBarColor.Color, Color.FromArgb(0, Color.White), System.Drawing.Drawing2D.LinearGradientMode.Horizontal)
-            g.FillRectangle(bbrush, _BrightnessElementRectangle)
+        Using bbrush = New System.Drawing.Drawing2D.LinearGradientBrush(_AlphaBarRectangle, alphaBarColor.Color, Color.FromArgb(0, Color.White), System.Drawing.Drawing2D.LinearGradientMode.Horizontal)
+            g.FillRectangle(bbrush, _AlphaBarRectangle)
         End Using
 
         g.DrawRectangle(Pens.Gray, _WheelRectangle)
-        g.DrawRectangle(Pens.Gray, _SaturationElementRectangle)
-        g.DrawRectangle(Pens.Gray, _BrightnessElementRectangle)
+        g.DrawRectangle(Pens.Gray, _LightnessBarRectangle)
+        g.DrawRectangle(Pens.Gray, _AlphaBarRectangle)
 
     End Sub
 
@@ -173,13 +173,13 @@ Public Class ColorWheel
 
     Private Function SaturationByLocation(ByVal y As Integer) As Single
 
-        Return CSng(1 - (y / _SaturationElementRectangle.Height))
+        Return CSng(1 - (y / _LightnessBarRectangle.Height))
 
     End Function
 
     Private Function LocationBySaturation(ByVal saturation As Single) As Integer
 
-        Return CInt(((1 - saturation) * _SaturationElementRectangle.Height))
+        Return CInt(((1 - saturation) * _LightnessBarRectangle.Height))
 
     End Function
 
@@ -189,13 +189,13 @@ Public Class ColorWheel
     ''' </summary>
     Private Function AlphaByLocation(ByVal x As Integer) As Byte
 
-        Return CByte(255 - (x / _BrightnessElementRectangle.Width) * 255)
+        Return CByte(255 - (x / _AlphaBarRectangle.Width) * 255)
 
     End Function
 
     Private Function LocationByAlpha(ByVal alpha As Byte) As Integer
 
-        Return CInt(_BrightnessElementRectangle.Width - (alpha * _BrightnessElementRectangle.Width / 255))
+        Return CInt(_AlphaBarRectangle.Width - (alpha * _AlphaBarRectangle.Width / 255))
 
     End Function
 
@@ -301,10 +301,10 @@ Public Class ColorWheel
                     _CurrentLocation = location
 
                 Case DragTarget.LightnessBar
-                    _Brightness = SaturationByLocation(Min(Max(location.Y - _SaturationElementRectangle.Y, 0), _SaturationElementRectangle.Height - 2))
+                    _Brightness = SaturationByLocation(Min(Max(location.Y - _LightnessBarRectangle.Y, 0), _LightnessBarRectangle.Height - 2))
 
                 Case DragTarget.AlphaBar
-                    _Alpha = AlphaByLocation(Min(Max(location.X - _BrightnessElementRectangle.X, 0), _BrightnessElementRectangle.Width - 2))
+                    _Alpha = AlphaByLocation(Min(Max(location.X - _AlphaBarRectangle.X, 0), _AlphaBarRectangle.Width - 2))
 
             End Select
 
@@ -323,10 +323,10 @@ Public Class ColorWheel
         If _WheelRectangle.IntersectsWith(r) Then
             _dragTarget = DragTarget.Picker
             Cursor = Cursors.SizeAll
-        ElseIf _SaturationElementRectangle.IntersectsWith(r) Then
+        ElseIf _LightnessBarRectangle.IntersectsWith(r) Then
             _dragTarget = DragTarget.LightnessBar
             Cursor = Cursors.SizeNS
-        ElseIf _BrightnessElementRectangle.IntersectsWith(r) Then
+        ElseIf _AlphaBarRectangle.IntersectsWith(r) Then
             _dragTarget = DragTarget.AlphaBar
             Cursor = Cursors.SizeWE
         Else
@@ -347,7 +347,7 @@ Public Class ColorWheel
         g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
 
         DrawKnob(g)
-        DrawSaturationElementKnob(g)
+        DrawLightnessBarKnob(g)
         DrawAlphaElementKnob(g)
         DrawAlphaElementColor(g)
 
@@ -381,7 +381,7 @@ Public Class ColorWheel
         End Using
     End Sub
 
-    Private Sub DrawSaturationElementKnob(ByVal g As Graphics)
+    Private Sub DrawLightnessBarKnob(ByVal g As Graphics)
 
         Dim poly(2) As Point
 
@@ -390,8 +390,8 @@ Public Class ColorWheel
         ' This equals size, so the marker is 8 pixels tall and 4 wide.
         Dim halfSize As Integer = size
 
-        poly(1).X = _SaturationElementRectangle.Left - 1
-        poly(1).Y = _SaturationElementRectangle.Y + LocationBySaturation(_Brightness) + 1
+        poly(1).X = _LightnessBarRectangle.Left - 1
+        poly(1).Y = _LightnessBarRectangle.Y + LocationBySaturation(_Brightness) + 1
 
 
         poly(0).X = poly(1).X - size
@@ -411,8 +411,8 @@ Public Class ColorWheel
         Dim size As Integer = 4
         Dim halfSize As Integer = size
 
-        poly(0).X = _BrightnessElementRectangle.X + LocationByAlpha(CByte(_Alpha))
-        poly(0).Y = _BrightnessElementRectangle.Y - 1
+        poly(0).X = _AlphaBarRectangle.X + LocationByAlpha(CByte(_Alpha))
+        poly(0).Y = _AlphaBarRectangle.Y - 1
 
         poly(1).X = poly(0).X - size
         poly(1).Y = poly(0).Y - halfSize
@@ -428,7 +428,7 @@ Public Class ColorWheel
 
         ' The swatch sits under the side bar, level with the alpha bar, and the checkerboard lets
         ' its alpha show.
-        Dim r As New Rectangle(_SaturationElementRectangle.X, _BrightnessElementRectangle.Y, _SaturationElementRectangle.Width, _BrightnessElementRectangle.Height)
+        Dim r As New Rectangle(_LightnessBarRectangle.X, _AlphaBarRectangle.Y, _LightnessBarRectangle.Width, _AlphaBarRectangle.Height)
 
         DrawTransparency(g, r, False)
 
@@ -447,8 +447,8 @@ Public Class ColorWheel
     Private Sub ColorWheel_SizeChanged(ByVal sender As Object, ByVal e As EventArgs)
 
         _WheelRectangle = New Rectangle(_Area.X, _Area.Y, Max(_Area.Width - KnobSize - PointerSize, 1), Max(_Area.Height - KnobSize - PointerSize, 1))
-        _SaturationElementRectangle = New Rectangle(_WheelRectangle.Right + PointerSize, _Area.Y, KnobSize, _WheelRectangle.Height)
-        _BrightnessElementRectangle = New Rectangle(_Area.X, _WheelRectangle.Bottom + PointerSize, _WheelRectangle.Width, KnobSize)
+        _LightnessBarRectangle = New Rectangle(_WheelRectangle.Right + PointerSize, _Area.Y, KnobSize, _WheelRectangle.Height)
+        _AlphaBarRectangle = New Rectangle(_Area.X, _WheelRectangle.Bottom + PointerSize, _WheelRectangle.Width, KnobSize)
 
     End Sub
 
