@@ -66,7 +66,7 @@ Public Class MultiColumnDropDown
     ''' text, so SelectedIndexChanged, ItemChecked and TextChanged do not feed back into each other.
     ''' For example, writing the text in SelectedItemsChanged does not re-filter the list.
     ''' </summary>
-    Private m_inhibitMultiSelect As Boolean
+    Private m_updating As Boolean
     ''' <summary>
     ''' While True, RefreshColumns and RefreshListView return at once. Suspend before adding many
     ''' columns or items, then call Resume to rebuild once.
@@ -129,33 +129,33 @@ Public Class MultiColumnDropDown
     ''' </summary>
     Public Sub CheckAll()
         If CheckBoxes Then
-            m_inhibitMultiSelect = True
+            m_updating = True
             For Each i As ListViewItem In ListViewDropDown.Items
                 i.Checked = True
             Next
-            m_inhibitMultiSelect = False
+            m_updating = False
             SelectedItemsChanged()
         End If
     End Sub
 
     Public Sub CheckNone()
         If CheckBoxes Then
-            m_inhibitMultiSelect = True
+            m_updating = True
             For Each i As ListViewItem In ListViewDropDown.Items
                 i.Checked = False
             Next
-            m_inhibitMultiSelect = False
+            m_updating = False
             SelectedItemsChanged()
         End If
     End Sub
 
     Public Sub CheckInverse()
         If CheckBoxes Then
-            m_inhibitMultiSelect = True
+            m_updating = True
             For Each i As ListViewItem In ListViewDropDown.Items
                 i.Checked = Not i.Checked
             Next
-            m_inhibitMultiSelect = False
+            m_updating = False
             SelectedItemsChanged()
         End If
     End Sub
@@ -367,8 +367,8 @@ Public Class MultiColumnDropDown
     ''' once. An empty string matches the starting row.
     ''' </summary>
     Private Sub RefreshSelectedItem(Optional ByVal selectNext As Boolean = False)
-        If m_inhibitMultiSelect Then Exit Sub
-        m_inhibitMultiSelect = True
+        If m_updating Then Exit Sub
+        m_updating = True
 
         Dim find As String = TextBoxCtrl.Text.ToLower
         Dim found As Boolean
@@ -403,15 +403,15 @@ Public Class MultiColumnDropDown
             End If
         Loop Until found
 
-        m_inhibitMultiSelect = False
+        m_updating = False
     End Sub
 
-    ' if inhibit multiclic and inhibit selection then return
+    ' returns at once while updating or suspended
     Private Sub RefreshListView()
-        If m_inhibitMultiSelect Then Exit Sub
+        If m_updating Then Exit Sub
         If m_suspended Then Exit Sub
 
-        m_inhibitMultiSelect = True
+        m_updating = True
 
         Dim find As String = TextBoxCtrl.Text.ToLower
         ListViewDropDown.Items.Clear()
@@ -437,7 +437,7 @@ Public Class MultiColumnDropDown
             ListViewDropDown.AutoResizeColumns(ColumnHeaderAutoResizeStyle.ColumnContent)
         End If
 
-        m_inhibitMultiSelect = False
+        m_updating = False
 
     End Sub
 
@@ -635,8 +635,8 @@ Public Class MultiColumnDropDown
     End Sub
 
     Private Sub SelectedItemsChanged()
-        If m_inhibitMultiSelect Then Exit Sub
-        m_inhibitMultiSelect = True
+        If m_updating Then Exit Sub
+        m_updating = True
         If CheckBoxes Then
             If ListViewDropDown.CheckedItems.Count > 0 Then
                 ' Checked rows are joined in list order, for example "Alpha,Beta".
@@ -657,7 +657,7 @@ Public Class MultiColumnDropDown
         End If
         ' Puts the caret at the end so typing continues after the written text.
         TextBoxCtrl.SelectionStart = TextBoxCtrl.Text.Length
-        m_inhibitMultiSelect = False
+        m_updating = False
     End Sub
 
 #End Region
@@ -712,7 +712,7 @@ Public Class MultiColumnDropDown
     End Sub
 
     Private Sub ListViewDropDown_ItemChecked(sender As Object, e As ItemCheckedEventArgs)
-        If m_inhibitMultiSelect Then Exit Sub
+        If m_updating Then Exit Sub
         SelectedItemsChanged()
         RaiseEvent ItemChecked(sender, e)
     End Sub
