@@ -2,7 +2,6 @@ Imports System.Collections.ObjectModel
 Imports System.Collections.Specialized
 
 #Disable Warning BC42105 ' Function doesn't return a value on all code paths
-#Disable Warning BC42105 ' Function doesn't return a value on all code paths
 Public Class MultiColumnDropDown
     Inherits UserControl
     Class Item
@@ -67,12 +66,12 @@ Public Class MultiColumnDropDown
     ''' text, so SelectedIndexChanged, ItemChecked and TextChanged do not feed back into each other.
     ''' For example, writing the text in SelectedItemsChanged does not re-filter the list.
     ''' </summary>
-    Private m_inhibitMultiSelect As Boolean
+    Private m_updating As Boolean
     ''' <summary>
     ''' While True, RefreshColumns and RefreshListView return at once. Suspend before adding many
     ''' columns or items, then call Resume to rebuild once.
     ''' </summary>
-    Private m_inhibiteSelection As Boolean
+    Private m_suspended As Boolean
     Private m_selectedItem As Item
     Private m_selectedItemColor As Color = Color.FromArgb(117, 121, 122)
     Private m_columns As New ObservableCollection(Of String)
@@ -112,14 +111,14 @@ Public Class MultiColumnDropDown
 
 #Region "Public methods"
     Public Sub Suspend()
-        m_inhibiteSelection = True
+        m_suspended = True
     End Sub
 
     ''' <summary>
     ''' Rebuilding the columns also rebuilds the rows.
     ''' </summary>
     Public Sub [Resume]()
-        m_inhibiteSelection = False
+        m_suspended = False
         RefreshColumns()
     End Sub
 
@@ -130,33 +129,33 @@ Public Class MultiColumnDropDown
     ''' </summary>
     Public Sub CheckAll()
         If CheckBoxes Then
-            m_inhibitMultiSelect = True
+            m_updating = True
             For Each i As ListViewItem In ListViewDropDown.Items
                 i.Checked = True
             Next
-            m_inhibitMultiSelect = False
+            m_updating = False
             SelectedItemsChanged()
         End If
     End Sub
 
     Public Sub CheckNone()
         If CheckBoxes Then
-            m_inhibitMultiSelect = True
+            m_updating = True
             For Each i As ListViewItem In ListViewDropDown.Items
                 i.Checked = False
             Next
-            m_inhibitMultiSelect = False
+            m_updating = False
             SelectedItemsChanged()
         End If
     End Sub
 
     Public Sub CheckInverse()
         If CheckBoxes Then
-            m_inhibitMultiSelect = True
+            m_updating = True
             For Each i As ListViewItem In ListViewDropDown.Items
                 i.Checked = Not i.Checked
             Next
-            m_inhibitMultiSelect = False
+            m_updating = False
             SelectedItemsChanged()
         End If
     End Sub
@@ -244,7 +243,7 @@ Public Class MultiColumnDropDown
             Else
                 ' If the control is suspended, the rows may be stale, so it resumes to rebuild
                 ' them before indexing.
-                If m_inhibiteSelection Then [Resume]()
+                If m_suspended Then [Resume]()
                 ListViewDropDown.Items(value).Selected = True
             End If
         End Set
@@ -335,7 +334,7 @@ Public Class MultiColumnDropDown
     End Sub
 
     Private Sub RefreshColumns()
-        If m_inhibiteSelection Then Exit Sub
+        If m_suspended Then Exit Sub
         ' Clear removes items as well as columns, so RefreshListView runs after the columns are
         ' added.
         ListViewDropDown.Clear()
@@ -368,8 +367,8 @@ Public Class MultiColumnDropDown
     ''' once. An empty string matches the starting row.
     ''' </summary>
     Private Sub RefreshSelectedItem(Optional ByVal selectNext As Boolean = False)
-        If m_inhibitMultiSelect Then Exit Sub
-        m_inhibitMultiSelect = True
+        If m_updating Then Exit Sub
+        m_updating = True
 
         Dim find As String = TextBoxCtrl.Text.ToLower
         Dim found As Boolean
@@ -404,15 +403,15 @@ Public Class MultiColumnDropDown
             End If
         Loop Until found
 
-        m_inhibitMultiSelect = False
+        m_updating = False
     End Sub
 
-    ' if inhibit multiclic and inhibit selection then return
+    ' returns at once while updating or suspended
     Private Sub RefreshListView()
-        If m_inhibitMultiSelect Then Exit Sub
-        If m_inhibiteSelection Then Exit Sub
+        If m_updating Then Exit Sub
+        If m_suspended Then Exit Sub
 
-        m_inhibitMultiSelect = True
+        m_updating = True
 
         Dim find As String = TextBoxCtrl.Text.ToLower
         ListViewDropDown.Items.Clear()
@@ -438,7 +437,7 @@ Public Class MultiColumnDropDown
             ListViewDropDown.AutoResizeColumns(ColumnHeaderAutoResizeStyle.ColumnContent)
         End If
 
-        m_inhibitMultiSelect = False
+        m_updating = False
 
     End Sub
 
@@ -520,7 +519,7 @@ Public Class MultiColumnDropDown
 
 #Region "Keyboard"
 
-    Private Sub MultiColumnDropDown1_KeyDown(sender As Object, e As KeyEventArgs) Handles TextBoxCtrl.KeyDown
+    Private Sub TextBoxCtrl_KeyDown(sender As Object, e As KeyEventArgs) Handles TextBoxCtrl.KeyDown
 
         If Not Enabled Then Exit Sub
 
@@ -636,8 +635,8 @@ Public Class MultiColumnDropDown
     End Sub
 
     Private Sub SelectedItemsChanged()
-        If m_inhibitMultiSelect Then Exit Sub
-        m_inhibitMultiSelect = True
+        If m_updating Then Exit Sub
+        m_updating = True
         If CheckBoxes Then
             If ListViewDropDown.CheckedItems.Count > 0 Then
                 ' Checked rows are joined in list order, for example "Alpha,Beta".
@@ -658,7 +657,7 @@ Public Class MultiColumnDropDown
         End If
         ' Puts the caret at the end so typing continues after the written text.
         TextBoxCtrl.SelectionStart = TextBoxCtrl.Text.Length
-        m_inhibitMultiSelect = False
+        m_updating = False
     End Sub
 
 #End Region
@@ -672,7 +671,7 @@ Public Class MultiColumnDropDown
     Private Sub MultiColumnDropDown_ParentChanged(sender As Object, e As EventArgs) Handles Me.ParentChanged
         Dim ownerForm = FindForm()
         If ownerForm Is Nothing Then Exit Sub
-        AddHandler ownerForm.Closed, AddressOf ParentForm_Closing
+        AddHandler ownerForm.Closed, AddressOf ParentForm_Closed
         AddHandler ownerForm.Move, AddressOf ParentForm_Move
     End Sub
 
@@ -713,7 +712,7 @@ Public Class MultiColumnDropDown
     End Sub
 
     Private Sub ListViewDropDown_ItemChecked(sender As Object, e As ItemCheckedEventArgs)
-        If m_inhibitMultiSelect Then Exit Sub
+        If m_updating Then Exit Sub
         SelectedItemsChanged()
         RaiseEvent ItemChecked(sender, e)
     End Sub
@@ -759,7 +758,7 @@ Public Class MultiColumnDropDown
         PaintBorder(g, rect)
     End Sub
 
-    Private Sub ParentForm_Closing(sender As Object, e As EventArgs)
+    Private Sub ParentForm_Closed(sender As Object, e As EventArgs)
         DestroyHost()
     End Sub
 
@@ -771,5 +770,4 @@ Public Class MultiColumnDropDown
 
 #End Region
 End Class
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
 #Enable Warning BC42105 ' Function doesn't return a value on all code paths
