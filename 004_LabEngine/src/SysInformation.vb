@@ -1,7 +1,6 @@
 Imports System.IO
 Imports System.Security
 Imports System.Xml.Linq
-Imports ImageCollections
 
 Public Class SysInformation
 
