@@ -1,7 +1,5 @@
 Imports LabEngine
 Imports LabEngine.AdvancedListView
-Imports LabEngine.TestAttributesCodes
-Imports LabEngine.StoresOrders
 Imports System.Drawing.Printing
 Imports System.IO
 Imports MySql.Data.MySqlClient
