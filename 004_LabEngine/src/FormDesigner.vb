@@ -154,7 +154,7 @@ Partial Public Class FormDesigner
 
 #Region " From Designer "
 
-    Private Sub _pictureBox_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
+    Private Sub FormDesigner_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
         ' This is function running when "drop" event is fired
         Dim dropPoint As Point = New Point(e.X, e.Y)
         ' Drag coordinates are screen-based, so they are converted to client coordinates and then
@@ -202,7 +202,7 @@ Partial Public Class FormDesigner
         Invalidate()
     End Sub
 
-    Private Sub _pictureBox_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragEnter
+    Private Sub FormDesigner_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragEnter
         e.Effect = DragDropEffects.None
         Dim sDataFormat As String
         For Each sDataFormat In e.Data.GetFormats()
@@ -476,7 +476,7 @@ Partial Public Class FormDesigner
     ''' <param name="sender">The control that should be redrawn</param>
     ''' <param name="e">Parameters for drawing</param>
     ''' <remarks></remarks>
-    Private Sub _pictureBox_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
+    Private Sub FormDesigner_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
         ' PreRender and PostRender are raised even without a project; the other render events are
         ' raised only with one.
         RaiseEvent PreRender(sender, e)
