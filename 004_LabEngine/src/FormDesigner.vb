@@ -10,7 +10,7 @@ Partial Public Class FormDesigner
     ''' Values 1 to 9 follow a 3x3 grid read row by row, with Move at the centre.
     ''' </summary>
     Private Enum ResizeHandle
-        None2 = 0
+        None = 0
         TopLeft = 1
         TopCenter = 2
         TopRight = 3
@@ -847,7 +847,7 @@ Partial Public Class FormDesigner
         mpptDrawLinkPoint2 = pt
         If myMode = Modes.Design Then
             UpdateCurrentMovingEdge(pt)
-            If mptCurrentMovingEdge = ResizeHandle.None2 Then
+            If mptCurrentMovingEdge = ResizeHandle.None Then
                 Draw(pt)
                 If ncliSelectedItems.Count > 0 Then mptCurrentMovingEdge = ResizeHandle.Move
             End If
@@ -872,7 +872,7 @@ Partial Public Class FormDesigner
         End If
         If Not mpblnDoMovingEdges AndAlso pt = mpptDrawLinkPoint2 Then Return
         mpblnDoMovingEdges = True
-        If mptCurrentMovingEdge = ResizeHandle.None2 Then
+        If mptCurrentMovingEdge = ResizeHandle.None Then
             Dim s As Point = mpptDrawLinkPoint2
             ngSelectionStartPoint = Rectangle.FromLTRB(Math.Min(s.X, pt.X), Math.Min(s.Y, pt.Y), Math.Max(s.X, pt.X), Math.Max(s.Y, pt.Y))
         ElseIf ncliSelectedItems.Count > 0 AndAlso mptCurrentMovingEdge <> ResizeHandle.Pivot Then
@@ -1232,7 +1232,7 @@ Partial Public Class FormDesigner
 
     Private Sub UpdateCurrentMovingEdge(ByVal ptLocation As Point)
         Dim oRectangle As New Rectangle(ptLocation, ncsizELinkMaxSize)
-        mptCurrentMovingEdge = ResizeHandle.None2
+        mptCurrentMovingEdge = ResizeHandle.None
         For Each oEdge In mdicMovingEdges
             ' Disabled handles are skipped, so with a Field in the selection only the move handle
             ' responds.
@@ -1245,7 +1245,7 @@ Partial Public Class FormDesigner
         Next
 
         Select Case mptCurrentMovingEdge
-            Case ResizeHandle.None2
+            Case ResizeHandle.None
                 Cursor = Cursors.Arrow
             Case ResizeHandle.TopLeft, ResizeHandle.BottomRight
                 Cursor = Cursors.SizeNWSE
@@ -1683,7 +1683,7 @@ Partial Public Class FormDesigner
                 Next
                 ncliSelectedItems.Clear()
                 Cursor = Cursors.Arrow
-                mptCurrentMovingEdge = ResizeHandle.None2
+                mptCurrentMovingEdge = ResizeHandle.None
         End Select
         RaiseEvent SelectionChanged(Me, New System.EventArgs())
         Invalidate()
