@@ -84,7 +84,7 @@ Partial Public Class FormDesigner
     ''' <summary>
     ''' Index of the current snapshot in mlistProjects, where index 0 is the oldest.
     ''' </summary>
-    Private mint As Integer
+    Private mintHistoryIndex As Integer
     Private mblnRecordHistory As Boolean
 
 
@@ -341,7 +341,7 @@ Partial Public Class FormDesigner
                 ncdicAllItems.Clear()
                 If mEnableUndoRedo Then
                     mlistProjects.Clear()
-                    mint = 0
+                    mintHistoryIndex = 0
 
                     If mpobjProject IsNot Nothing Then
                         AddProjectHandling()
@@ -1557,13 +1557,13 @@ Partial Public Class FormDesigner
     ''' </summary>
     Public ReadOnly Property [CanUndo]() As Boolean
         Get
-            Return mint > 0
+            Return mintHistoryIndex > 0
         End Get
     End Property
 
     Public ReadOnly Property [CanRedo]() As Boolean
         Get
-            Return mint < mlistProjects.Count - 1
+            Return mintHistoryIndex < mlistProjects.Count - 1
         End Get
     End Property
 
@@ -1580,20 +1580,20 @@ Partial Public Class FormDesigner
     Public Sub EditSelected(ByVal aMode As EditOperation)
         Select Case aMode
             Case EditOperation.Undo
-                If mint > 0 Then
-                    mint -= 1
+                If mintHistoryIndex > 0 Then
+                    mintHistoryIndex -= 1
                     ' A copy of the stored snapshot becomes the live project, so edits made after
                     ' an undo leave the history entry as it was. ProjectChanged is not raised here.
-                    mpobjProject = CType(mlistProjects(mint).Clone, Project)
+                    mpobjProject = CType(mlistProjects(mintHistoryIndex).Clone, Project)
                     mpobjProject.HasChanged = True
                     AddProjectHandling()
                     ncliSelectedItems.Clear()
                     RaiseEvent SelectionChanged(Me, New System.EventArgs())
                 End If
             Case EditOperation.Redo
-                If mint < mlistProjects.Count - 1 Then
-                    mint += 1
-                    mpobjProject = CType(mlistProjects(mint).Clone, Project)
+                If mintHistoryIndex < mlistProjects.Count - 1 Then
+                    mintHistoryIndex += 1
+                    mpobjProject = CType(mlistProjects(mintHistoryIndex).Clone, Project)
                     mpobjProject.HasChanged = True
                     AddProjectHandling()
                     ncliSelectedItems.Clear()
@@ -1749,21 +1749,21 @@ Partial Public Class FormDesigner
         If mpblnDoMovingEdges Then Return
         If Not mblnRecordHistory Then Return
 
-        mint += 1
+        mintHistoryIndex += 1
         ' The history is capped at 100 entries. When the index reaches 100, the oldest snapshot is
         ' dropped and the index steps back. For example, with 100 snapshots and index 99, the
         ' clone lands at index 99 again.
-        If mint = 100 Then
+        If mintHistoryIndex = 100 Then
             Dim projs = mlistProjects.ToArray
             Array.Copy(projs, 1, projs, 0, projs.Length - 1)
             Array.Resize(projs, projs.Length - 1)
             mlistProjects.Clear()
             mlistProjects.AddRange(projs)
-            mint -= 1
+            mintHistoryIndex -= 1
         Else
-            ' Trims the pending redo snapshots, so the clone lands exactly at mint. For example,
-            ' 3 entries and mint 2 become mint 3 with the clone at index 3.
-            While mint < mlistProjects.Count
+            ' Trims the pending redo snapshots, so the clone lands exactly at mintHistoryIndex. For
+            ' example, 3 entries and index 2 become index 3 with the clone at index 3.
+            While mintHistoryIndex < mlistProjects.Count
                 mlistProjects.Remove(mlistProjects.Last)
             End While
         End If
