@@ -64,7 +64,7 @@ Partial Public Class FormDesigner
     ''' <summary>
     ''' Ruler band size from the last paint; it is empty when the ruler is hidden.
     ''' </summary>
-    Private ncsizTemp As Size
+    Private ncsizRuler As Size
     Private ncptDesignerOffset As Point
     Private myMode As Modes
     Private mblnShowScrollbars As Boolean
@@ -494,12 +494,12 @@ Partial Public Class FormDesigner
         End If
 
         Dim objRectangleClip As New Rectangle(Point.Empty, mpobjProject.Size)
-        ' This runs before ncsizTemp is reset below, so the scroll range uses the ruler size from
+        ' This runs before ncsizRuler is reset below, so the scroll range uses the ruler size from
         ' the previous paint.
         UpdateScrollBars()
 
         ' Set back color and attributes
-        ncsizTemp = New Size
+        ncsizRuler = New Size
         obj2DGraphic.Clear(Color.LightGray)
         obj2DGraphic.ScaleTransform(CSng(Zoom), CSng(Zoom))
         DrawRuler(obj2DGraphic, objRectangleClip)
@@ -611,7 +611,7 @@ Partial Public Class FormDesigner
             obj2DGraphic.ResetClip()
             obj2DGraphic.ResetTransform()
             obj2DGraphic.ScaleTransform(CSng(Zoom), CSng(Zoom))
-            obj2DGraphic.DrawRectangle(Pens.LightGray, ncsizTemp.Width, ncsizTemp.Height, mpobjProject.Size.Width + ncptDesignerOffset.X, mpobjProject.Size.Height + ncptDesignerOffset.Y)
+            obj2DGraphic.DrawRectangle(Pens.LightGray, ncsizRuler.Width, ncsizRuler.Height, mpobjProject.Size.Width + ncptDesignerOffset.X, mpobjProject.Size.Height + ncptDesignerOffset.Y)
 
             ' Draw Scrollbars
             If mblnShowScrollbars Then
@@ -648,13 +648,13 @@ Partial Public Class FormDesigner
         If VerticalScrollBar.Enabled Then
             ' The range is the zoomed overflow plus three ruler bands plus 128. For example, a
             ' page 1000 high at zoom 1 with 600 visible and a ruler of 20 gives 588.
-            VerticalScrollBar.Maximum = CType(mpobjProject.Size.Height * mpsngCurrentZoom - DisplayRectangle.Height + ncsizTemp.Height * 3 + (128), Integer)
+            VerticalScrollBar.Maximum = CType(mpobjProject.Size.Height * mpsngCurrentZoom - DisplayRectangle.Height + ncsizRuler.Height * 3 + (128), Integer)
             VerticalScrollBar.Minimum = 0
         End If
 
         HorizontalScrollBar.Enabled = DisplayRectangle.Width < mpobjProject.Size.Width * mpsngCurrentZoom
         If HorizontalScrollBar.Enabled Then
-            HorizontalScrollBar.Maximum = CType(mpobjProject.Size.Width * mpsngCurrentZoom - DisplayRectangle.Width + ncsizTemp.Width * 3 + (128), Integer)
+            HorizontalScrollBar.Maximum = CType(mpobjProject.Size.Width * mpsngCurrentZoom - DisplayRectangle.Width + ncsizRuler.Width * 3 + (128), Integer)
             HorizontalScrollBar.Minimum = 0
         End If
 
@@ -756,16 +756,16 @@ Partial Public Class FormDesigner
             'Ensure one draw
             If rulerjmp = 0 Then rulerjmp = 10 : unitjmp = rulerjmp * 5
             sformat.Alignment = StringAlignment.Far
-            ncsizTemp = TextRenderer.MeasureText("88888", Project.Settings.RulerFont)
+            ncsizRuler = TextRenderer.MeasureText("88888", Project.Settings.RulerFont)
             ' Snaps the ruler band down to a grid multiple and then adds 5. For example, text of
             ' 38x13 with a 10x10 grid gives 35x15. GridSize components must be nonzero, because
             ' integer Mod by zero throws.
-            ncsizTemp.Width -= ncsizTemp.Width Mod Project.Settings.GridSize.Width
-            ncsizTemp.Height -= ncsizTemp.Height Mod Project.Settings.GridSize.Height
-            ncsizTemp.Width += 5 : ncsizTemp.Height += 5
-            FillNoContent(objGraphics, New Rectangle(Point.Empty, mpobjProject.Size + ncsizTemp))
+            ncsizRuler.Width -= ncsizRuler.Width Mod Project.Settings.GridSize.Width
+            ncsizRuler.Height -= ncsizRuler.Height Mod Project.Settings.GridSize.Height
+            ncsizRuler.Width += 5 : ncsizRuler.Height += 5
+            FillNoContent(objGraphics, New Rectangle(Point.Empty, mpobjProject.Size + ncsizRuler))
             position = 0
-            For ndraw = ncsizTemp.Width To mpobjProject.Size.Width + ncsizTemp.Width Step rulerjmp
+            For ndraw = ncsizRuler.Width To mpobjProject.Size.Width + ncsizRuler.Width Step rulerjmp
                 If (position > 0) Then
                     'horizontal ruler
                     Dim intDraw = ndraw + ncptDesignerOffset.X
@@ -773,7 +773,7 @@ Partial Public Class FormDesigner
                     ' a third of the band and even ones a quarter, for example 5 and 3 pixels in a
                     ' 15-pixel band. Only the offset along the ruler's own axis applies, so the
                     ' ruler stays at the edge while scrolling.
-                    objGraphics.DrawLine(Pens.LightGray, intDraw, ncsizTemp.Height - 1, intDraw, If(position Mod 50 = 0, 0, ncsizTemp.Height - ncsizTemp.Height \ If((position - rulerjmp) Mod (rulerjmp * 2) = 0, 3, 4)))
+                    objGraphics.DrawLine(Pens.LightGray, intDraw, ncsizRuler.Height - 1, intDraw, If(position Mod 50 = 0, 0, ncsizRuler.Height - ncsizRuler.Height \ If((position - rulerjmp) Mod (rulerjmp * 2) = 0, 3, 4)))
                     If (position Mod unitjmp = 0) Then
                         If (Project.Settings.Unit = LabEngine.Project.DesignerSettings.Units.Pixels) Then
                             objGraphics.DrawString(position.ToString(), Project.Settings.RulerFont, Brushes.Black, intDraw - 2, -2, sformat)
@@ -790,10 +790,10 @@ Partial Public Class FormDesigner
             sformat.FormatFlags = StringFormatFlags.DirectionVertical
             position = 0
 
-            For ndraw = ncsizTemp.Height To mpobjProject.Size.Height + ncsizTemp.Height Step rulerjmp
+            For ndraw = ncsizRuler.Height To mpobjProject.Size.Height + ncsizRuler.Height Step rulerjmp
                 If (position > 0) Then
                     Dim intDraw = ndraw + ncptDesignerOffset.Y
-                    objGraphics.DrawLine(Pens.LightGray, ncsizTemp.Width - 1, intDraw, If(position Mod 50 = 0, 0, ncsizTemp.Width - ncsizTemp.Width \ If((position - rulerjmp) Mod (rulerjmp * 2) = 0, 3, 4)) - 1, intDraw)
+                    objGraphics.DrawLine(Pens.LightGray, ncsizRuler.Width - 1, intDraw, If(position Mod 50 = 0, 0, ncsizRuler.Width - ncsizRuler.Width \ If((position - rulerjmp) Mod (rulerjmp * 2) = 0, 3, 4)) - 1, intDraw)
 
                     If (position Mod unitjmp = 0) Then
                         If (Project.Settings.Unit = LabEngine.Project.DesignerSettings.Units.Pixels) Then
@@ -806,10 +806,10 @@ Partial Public Class FormDesigner
                 End If
                 position += rulerjmp
             Next ndraw
-            objGraphics.FillRectangle(Brushes.White, New Rectangle(Point.Empty, ncsizTemp))
+            objGraphics.FillRectangle(Brushes.White, New Rectangle(Point.Empty, ncsizRuler))
             ' Later drawing starts inside the page, past the ruler band. Without a ruler,
-            ' ncsizTemp stays empty and no shift happens.
-            objGraphics.TranslateTransform(ncsizTemp.Width, ncsizTemp.Height)
+            ' ncsizRuler stays empty and no shift happens.
+            objGraphics.TranslateTransform(ncsizRuler.Width, ncsizRuler.Height)
         Else
             FillNoContent(objGraphics, New Rectangle(Point.Empty, mpobjProject.Size))
         End If
@@ -1273,7 +1273,7 @@ Partial Public Class FormDesigner
         ' and the scroll offset. For example, zoom 2, client point (100, 60), ruler 40x20 and
         ' offset (0, -30) give (50, 30) and then (10, 40). The ruler size is whatever the last
         ' paint measured.
-        points(0).Offset(0 - ncsizTemp.Width - ncptDesignerOffset.X, 0 - ncsizTemp.Height - ncptDesignerOffset.Y)
+        points(0).Offset(0 - ncsizRuler.Width - ncptDesignerOffset.X, 0 - ncsizRuler.Height - ncptDesignerOffset.Y)
         Return points(0)
     End Function
 
