@@ -35,7 +35,7 @@ Partial Public Class FormDesigner
     End Structure
 
     Private ngMovingRectangle As New System.Drawing.Rectangle
-    Private ngSelectionStartPoint As New System.Drawing.Rectangle
+    Private ngSelectionBand As New System.Drawing.Rectangle
     ''' <summary>
     ''' Handle rectangles from the last paint, keyed by handle.
     ''' </summary>
@@ -534,8 +534,8 @@ Partial Public Class FormDesigner
                 End If
 
                 If mpblnDoMovingEdges Then
-                    obj2DGraphic.FillRectangle(mpobjBrushLevel0, ngSelectionStartPoint)
-                    obj2DGraphic.DrawRectangle(mpobjPenLevel0, ngSelectionStartPoint)
+                    obj2DGraphic.FillRectangle(mpobjBrushLevel0, ngSelectionBand)
+                    obj2DGraphic.DrawRectangle(mpobjPenLevel0, ngSelectionBand)
                 End If
 
                 If mpobjProject.Settings.ShowLinks OrElse ncblnDoLink OrElse ncblnDoUnlink Then
@@ -874,7 +874,7 @@ Partial Public Class FormDesigner
         mpblnDoMovingEdges = True
         If mptCurrentMovingEdge = ResizeHandle.None Then
             Dim s As Point = mpptDrawLinkPoint2
-            ngSelectionStartPoint = Rectangle.FromLTRB(Math.Min(s.X, pt.X), Math.Min(s.Y, pt.Y), Math.Max(s.X, pt.X), Math.Max(s.Y, pt.Y))
+            ngSelectionBand = Rectangle.FromLTRB(Math.Min(s.X, pt.X), Math.Min(s.Y, pt.Y), Math.Max(s.X, pt.X), Math.Max(s.Y, pt.Y))
         ElseIf ncliSelectedItems.Count > 0 AndAlso mptCurrentMovingEdge <> ResizeHandle.Pivot Then
             ' Handles 1 to 9 read as a 3x3 grid: column 0/2 moves the left/right edge, row 0/2 the
             ' top/bottom edge, and the centre (Move) shifts the whole selection.
@@ -915,11 +915,11 @@ Partial Public Class FormDesigner
                 AddStatusToList()
                 ' A band of zero width selects nothing and is kept. Only FieldTypes are picked,
                 ' never whole Fields, and the rectangle rebuilt below equals the band itself.
-                If ngSelectionStartPoint.Width > 0 Then
+                If ngSelectionBand.Width > 0 Then
                     ncliSelectedItems.Clear()
                     For Each childItem In ncdicAllItems
-                        Dim tlPoint As Point = ngSelectionStartPoint.Location
-                        Dim brPoint As Point = New Point(ngSelectionStartPoint.Right, ngSelectionStartPoint.Bottom)
+                        Dim tlPoint As Point = ngSelectionBand.Location
+                        Dim brPoint As Point = New Point(ngSelectionBand.Right, ngSelectionBand.Bottom)
                         brPoint.X -= tlPoint.X
                         brPoint.Y -= tlPoint.Y
                         Dim moRectangle = New Rectangle(tlPoint, CType(brPoint, Size))
@@ -927,7 +927,7 @@ Partial Public Class FormDesigner
                             ncliSelectedItems.Add(childItem.Key)
                         End If
                     Next childItem
-                    ngSelectionStartPoint = Rectangle.Empty
+                    ngSelectionBand = Rectangle.Empty
                 End If
             ElseIf e.Button = Windows.Forms.MouseButtons.Right Then
                 ' Outside rubber-band mode, the right button opens the field menu.
