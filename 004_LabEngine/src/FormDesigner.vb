@@ -44,7 +44,7 @@ Partial Public Class FormDesigner
     Private mpblnDoMovingEdges As Boolean
     Private mblnControlPressed As Boolean
     Private mpptDrawLinkPoint2 As Point
-    Private mpptTemp As Point
+    Private mpptDragPoint As Point
     Private mpptDrawLinkPoint1 As Point
     Private mpobjPenLevel0 As New Pen(Color.SteelBlue)
     Private mpobjBrushLevel0 As New SolidBrush(Color.FromArgb(40, Color.SteelBlue))
@@ -843,7 +843,7 @@ Partial Public Class FormDesigner
     ''' </summary>
     Private Sub FormDesigner_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
         Dim pt As Point = ConvertPointToMatrixScale(e.Location)
-        mpptTemp = pt
+        mpptDragPoint = pt
         mpptDrawLinkPoint2 = pt
         If myMode = Modes.Design Then
             UpdateCurrentMovingEdge(pt)
@@ -880,14 +880,14 @@ Partial Public Class FormDesigner
             ' top/bottom edge, and the centre (Move) shifts the whole selection.
             Dim col As Integer = (mptCurrentMovingEdge - 1) Mod 3, row As Integer = (mptCurrentMovingEdge - 1) \ 3
             Dim cur As Rectangle = ncliSelectedItems.Select(Function(o) o.Bounds).Aggregate(AddressOf Rectangle.Union)
-            Dim dx As Integer = pt.X - mpptTemp.X, dy As Integer = pt.Y - mpptTemp.Y
+            Dim dx As Integer = pt.X - mpptDragPoint.X, dy As Integer = pt.Y - mpptDragPoint.Y
             If mpobjProject.Settings.SnapToGrid Then
                 ' The dragged edge lands on the grid, rounded as a dropped field's location is.
                 Dim ex As Integer = If(col = 2, cur.Right, cur.Left) + dx, ey As Integer = If(row = 2, cur.Bottom, cur.Top) + dy
                 dx = ex - ex Mod mpobjProject.Settings.GridSize.Width - If(col = 2, cur.Right, cur.Left)
                 dy = ey - ey Mod mpobjProject.Settings.GridSize.Height - If(row = 2, cur.Bottom, cur.Top)
             End If
-            mpptTemp.Offset(dx, dy)
+            mpptDragPoint.Offset(dx, dy)
             For Each oItem In ncliSelectedItems
                 ' A part whose field is selected too moves with its field.
                 If TypeOf oItem Is FieldType AndAlso ncliSelectedItems.Contains(CType(oItem, FieldType).Parent) Then Continue For
@@ -946,7 +946,7 @@ Partial Public Class FormDesigner
                 If TypeOf ncliSelectedItems(0) Is FieldType Then
                     Dim TmpFieldType As FieldType = CType(ncliSelectedItems(0), FieldType)
 
-                    Dim MousePoint As New Rectangle(mpptTemp, ncsizELinkMaxSize)
+                    Dim MousePoint As New Rectangle(mpptDragPoint, ncsizELinkMaxSize)
                     Select Case TmpFieldType.Type
                         ' Text and range fields open their editor only when the click falls on the
                         ' value area; other types open on any click.
@@ -1134,9 +1134,9 @@ Partial Public Class FormDesigner
                         EditComboBox.DroppedDown = True
                     Case Multi.SelectionMode.Multiple
                         ' Items and ValuesBounds are index-aligned. The item whose bounds meet the
-                        ' probe at mpptTemp becomes the value, and a click between items changes
-                        ' nothing.
-                        Dim boundsValue As New Rectangle(mpptTemp, ncsizELinkMaxSize)
+                        ' probe at mpptDragPoint becomes the value, and a click between items
+                        ' changes nothing.
+                        Dim boundsValue As New Rectangle(mpptDragPoint, ncsizELinkMaxSize)
                         For iValues As Integer = 0 To tmpMulti.ValuesBounds.Count - 1
                             If tmpMulti.ValuesBounds(iValues).IntersectsWith(boundsValue) Then
                                 tmpMulti.Value = tmpMulti.Items(iValues).Value
