@@ -73,7 +73,7 @@ Partial Public Class FormDesigner
     ''' <summary>
     ''' Lower bound for Zoom, shared by all instances.
     ''' </summary>
-    Private Shared mdblZoom As Object = 0.01
+    Private Shared mdblMinZoom As Object = 0.01
     Private mpobjItemForLinking As BaseItem
     Private mlistCopiedTypes As New List(Of BaseItem)
 
@@ -302,8 +302,8 @@ Partial Public Class FormDesigner
             If value = mpsngCurrentZoom Then
                 Return
             Else
-                ' Clamped to the shared lower bound mdblZoom.
-                mpsngCurrentZoom = Math.Max(value, CDbl(mdblZoom))
+                ' Clamped to the shared lower bound mdblMinZoom.
+                mpsngCurrentZoom = Math.Max(value, CDbl(mdblMinZoom))
                 Invalidate()
             End If
         End Set
@@ -1863,7 +1863,7 @@ Partial Public Class FormDesigner
 
         If mblnControlPressed Then
             mpsngCurrentZoom += delta / 1000
-            mpsngCurrentZoom = Math.Max(CDbl(mdblZoom), mpsngCurrentZoom)
+            mpsngCurrentZoom = Math.Max(CDbl(mdblMinZoom), mpsngCurrentZoom)
             Invalidate()
         Else
             If VerticalScrollBar.Enabled Then
