@@ -73,7 +73,7 @@ Partial Public Class FormDesigner
     ''' <summary>
     ''' Lower bound for Zoom, shared by all instances.
     ''' </summary>
-    Private Shared mdblMinZoom As Object = 0.01
+    Private Shared mdblMinZoom As Double = 0.01
     Private mpobjItemForLinking As BaseItem
     Private mlistCopiedTypes As New List(Of BaseItem)
 
@@ -303,7 +303,7 @@ Partial Public Class FormDesigner
                 Return
             Else
                 ' Clamped to the shared lower bound mdblMinZoom.
-                mpsngCurrentZoom = Math.Max(value, CDbl(mdblMinZoom))
+                mpsngCurrentZoom = Math.Max(value, mdblMinZoom)
                 Invalidate()
             End If
         End Set
@@ -1863,7 +1863,7 @@ Partial Public Class FormDesigner
 
         If mblnControlPressed Then
             mpsngCurrentZoom += delta / 1000
-            mpsngCurrentZoom = Math.Max(CDbl(mdblMinZoom), mpsngCurrentZoom)
+            mpsngCurrentZoom = Math.Max(mdblMinZoom, mpsngCurrentZoom)
             Invalidate()
         Else
             If VerticalScrollBar.Enabled Then
