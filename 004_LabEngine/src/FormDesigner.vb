@@ -694,12 +694,12 @@ Partial Public Class FormDesigner
         If Not mpblnDoMovingEdges Then Return
 
         If Project.Settings.ShowGuides AndAlso Mode = Modes.Design Then
-            Using objector As New Pen(Project.Settings.GuidesColor)
-                objGraphics.DrawLine(objector, 0, ngMovingRectangle.Top, mpobjProject.Size.Width, ngMovingRectangle.Top)
-                objGraphics.DrawLine(objector, 0, ngMovingRectangle.Bottom, mpobjProject.Size.Width, ngMovingRectangle.Bottom)
+            Using guidesPen As New Pen(Project.Settings.GuidesColor)
+                objGraphics.DrawLine(guidesPen, 0, ngMovingRectangle.Top, mpobjProject.Size.Width, ngMovingRectangle.Top)
+                objGraphics.DrawLine(guidesPen, 0, ngMovingRectangle.Bottom, mpobjProject.Size.Width, ngMovingRectangle.Bottom)
 
-                objGraphics.DrawLine(objector, ngMovingRectangle.Left, 0, ngMovingRectangle.Left, mpobjProject.Size.Height)
-                objGraphics.DrawLine(objector, ngMovingRectangle.Right, 0, ngMovingRectangle.Right, mpobjProject.Size.Height)
+                objGraphics.DrawLine(guidesPen, ngMovingRectangle.Left, 0, ngMovingRectangle.Left, mpobjProject.Size.Height)
+                objGraphics.DrawLine(guidesPen, ngMovingRectangle.Right, 0, ngMovingRectangle.Right, mpobjProject.Size.Height)
             End Using
         End If
 
