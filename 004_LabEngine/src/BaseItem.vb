@@ -264,7 +264,7 @@ Public MustInherit Class BaseItem
         Me._Bounds = Project.ParseString(Of Rectangle)(xml.Elements(xItem).Elements(xBounds).Value)
         ' On a missing or non-numeric value TryParse leaves ZOrder at 0. The ReadOnly parse below
         ' likewise falls back to False.
-        Dim b As Boolean = Integer.TryParse(xml.Elements(xItem).Elements(xZOrder).Value, _ZOrder)
+        Integer.TryParse(xml.Elements(xItem).Elements(xZOrder).Value, _ZOrder)
         ' _Binding exists only after Project has been set, so Project must be assigned before
         ' loading.
         Me._Binding.SetFromXML(xml.Elements(xItem).Elements(xBinding)(0))

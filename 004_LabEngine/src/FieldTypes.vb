@@ -663,8 +663,8 @@ Partial Public Class FieldTypes
             ' VB copies a property passed ByRef back after the call, and TryParse writes its
             ' default on failure. So a missing or bad element sets ValuePadding to 0 and
             ' ValueVisible to False through their setters.
-            Dim r4Padding = Integer.TryParse(xml.Elements(xproperties).Elements(xpad).Value, ValuePadding)
-            Dim r4VisibleValue = Boolean.TryParse(xml.Elements(xproperties).Elements(xmulti).Value, ValueVisible)
+            Integer.TryParse(xml.Elements(xproperties).Elements(xpad).Value, ValuePadding)
+            Boolean.TryParse(xml.Elements(xproperties).Elements(xmulti).Value, ValueVisible)
 
             Dim tmpa As ContentAlignment = ContentAlignment.MiddleCenter
             If [Enum].TryParse(xml.Elements(xproperties).Elements(xa).Value, tmpa) Then ValueAlignment = tmpa
@@ -2271,8 +2271,8 @@ exitproc:
             _bcolor_value = Color.FromArgb(CInt(xml.Elements(xbcolor).Value))
             _font_value = Project.XMLToFont(xml.Elements(xfont)(0))
             ' TryParse writes 0 and False on failure.
-            Dim tr4tbindex As Boolean = Integer.TryParse(xml.Elements(xtabindex).Value, _tindex)
-            Dim tr4tbstop As Boolean = Boolean.TryParse(xml.Elements(xtabstop).Value, _stab)
+            Integer.TryParse(xml.Elements(xtabindex).Value, _tindex)
+            Boolean.TryParse(xml.Elements(xtabstop).Value, _stab)
             Dim tmpa As ContentAlignment = ContentAlignment.BottomLeft
             ' Alignment, WordWrap and Padding go through their setters and notify; an unknown
             ' alignment name keeps the current one.

@@ -195,7 +195,7 @@ Partial Public Class FormDesigner
                 End If
             End If
         Next
-        Dim llFocus = Focus()
+        Focus()
         ' Replaces the selection with whatever lies topmost at the drop point.
         If loObject IsNot Nothing Then Draw(loObject.Location)
         RaiseEvent SelectionChanged(Me, New System.EventArgs())
@@ -1151,7 +1151,7 @@ Partial Public Class FormDesigner
             ' Selecting all lets typing replace the old value.
             EditTextBox.SelectAll()
         ElseIf EditComboBox.Visible Then
-            Dim f = EditComboBox.Focus()
+            EditComboBox.Focus()
         End If
     End Sub
 
@@ -1308,7 +1308,7 @@ Partial Public Class FormDesigner
                     Dim dblValue As Double
                     ' An entry that does not parse is stored as "0", since TryParse leaves 0 in
                     ' the output on failure.
-                    Dim blnParsed = Double.TryParse(EditTextBox.Text, dblValue)
+                    Double.TryParse(EditTextBox.Text, dblValue)
                     CType(oFieldType, FieldTypes.Range).Value = CStr(dblValue)
             End Select
         ElseIf EditComboBox.Visible Then
@@ -1328,7 +1328,7 @@ Partial Public Class FormDesigner
             RunCloseEditor()
             EditTextBox.Visible = False
 
-            Dim llFocus = Focus()
+            Focus()
             ' Enter commits the value and moves to the next tab-stop, editable field type below.
             ' Only text, range and single-choice types reopen an editor.
             Dim poSonFieldType = GetFieldTypeByDirection(ncliSelectedItems(0), SearchDirection.Down, True)
@@ -1610,7 +1610,7 @@ Partial Public Class FormDesigner
             Case EditOperation.Paste
                 ' Pasting needs at most one target; with none, the types go into new fields.
                 If ncliSelectedItems.Count > 1 Then
-                    Dim resp = MsgBox("Select a single parent", MsgBoxStyle.Information, "Info")
+                    MsgBox("Select a single parent", MsgBoxStyle.Information, "Info")
                     Exit Sub
                 End If
 
@@ -1673,12 +1673,12 @@ Partial Public Class FormDesigner
                         Dim oFieldType As FieldType = CType(oItem, FieldType)
                         ' A field left without types is removed entirely.
                         If oFieldType.Parent.Types.Count = 1 Then
-                            Dim temp = mpobjProject.Fields.Remove(CType(oFieldType.Parent, Field))
+                            mpobjProject.Fields.Remove(CType(oFieldType.Parent, Field))
                         Else
-                            Dim temp = oFieldType.Parent.Types.Remove(CType(oFieldType, FieldType))
+                            oFieldType.Parent.Types.Remove(CType(oFieldType, FieldType))
                         End If
                     ElseIf TypeOf oItem Is Field Then
-                        Dim temp = mpobjProject.Fields.Remove(CType(oItem, Field))
+                        mpobjProject.Fields.Remove(CType(oItem, Field))
                     End If
                 Next
                 ncliSelectedItems.Clear()

@@ -77,7 +77,7 @@ Public Class CustomPrinterDocument
         ' The footer sits at the bottom margin, outside the body clip.
         g.ResetClip()
 
-        Dim footerHeight As Point = Me.Provider.RenderFooter(g, e.MarginBounds.X, e.MarginBounds.Bottom, Me.PageNumber, Me.TotalPages)
+        Me.Provider.RenderFooter(g, e.MarginBounds.X, e.MarginBounds.Bottom, Me.PageNumber, Me.TotalPages)
 
         e.HasMorePages = Me.PageNumber < Me.TotalPages
     End Sub

@@ -83,7 +83,5 @@ Public Class OptionConverter
     ''' </summary>
     Private Sub pp(sender As Object, e As PropertyChangedEventArgs)
         update()
-        Dim l = GetStandardValues()
-
     End Sub
 End Class
