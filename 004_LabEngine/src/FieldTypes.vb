@@ -363,10 +363,10 @@ Partial Public Class FieldTypes
                     ' "10 div 4" gives 2.5, with '.' as the decimal point in any culture. A
                     ' result CLng can't convert throws. CLng rounds half to even, so 2.5 gives
                     ' 2 and 3.5 gives 4.
-                    Dim num = Long.Parse(CLng(_number_evaluator.Evaluate(value)))
+                    Dim num = CLng(_number_evaluator.Evaluate(value))
                     Return num.ToString
                 Case FormatTypes.NumberThousands
-                    Dim num = Long.Parse(CLng(_number_evaluator.Evaluate(value)))
+                    Dim num = CLng(_number_evaluator.Evaluate(value))
                     ' "N0" adds group separators and rounds to a whole number in the current
                     ' culture; 1234567 shows as 1,234,567 under en-US.
                     Return num.ToString("N0")
@@ -435,7 +435,7 @@ Partial Public Class FieldTypes
                 Case FormatTypes.RomanNumeral
                     ' CInt rounds half to even and throws outside the Integer range.
                     ' ToRomanNum then applies its own 0 to 3999 limit.
-                    Dim num = Integer.Parse(CInt(_number_evaluator.Evaluate(value)))
+                    Dim num = CInt(_number_evaluator.Evaluate(value))
                     Return ToRomanNum(num)
                 ' None, Password and any unlisted type show the raw bound value, not the text
                 ' passed in.

@@ -1455,7 +1455,7 @@ Partial Public Class FormDesigner
                 ' gap, and Increase or Decrease shifts it by one grid cell. For example, spans
                 ' 0-50, 60-100 and 130-150 give gaps 10 and 30, so the third item moves to 110.
                 For i As Integer = 1 To selectedItems.Count - 1
-                    smallJump = Math.Min(smallJump, CType(selectedItems(i), BaseItem).Bounds.Left - CType(selectedItems(i - 1), BaseItem).Bounds.Right)
+                    smallJump = Math.Min(smallJump, selectedItems(i).Bounds.Left - selectedItems(i - 1).Bounds.Right)
                 Next
 
                 Select Case aMode
@@ -1469,7 +1469,7 @@ Partial Public Class FormDesigner
                  ItemsFormatMode.VerticalIncrease,
                  ItemsFormatMode.VerticalDecrease
                 For i As Integer = 1 To selectedItems.Count - 1
-                    smallJump = Math.Min(smallJump, CType(selectedItems(i), BaseItem).Bounds.Top - CType(selectedItems(i - 1), BaseItem).Bounds.Bottom)
+                    smallJump = Math.Min(smallJump, selectedItems(i).Bounds.Top - selectedItems(i - 1).Bounds.Bottom)
                 Next
 
                 Select Case aMode
@@ -1673,9 +1673,9 @@ Partial Public Class FormDesigner
                         Dim oFieldType As FieldType = CType(oItem, FieldType)
                         ' A field left without types is removed entirely.
                         If oFieldType.Parent.Types.Count = 1 Then
-                            mpobjProject.Fields.Remove(CType(oFieldType.Parent, Field))
+                            mpobjProject.Fields.Remove(oFieldType.Parent)
                         Else
-                            oFieldType.Parent.Types.Remove(CType(oFieldType, FieldType))
+                            oFieldType.Parent.Types.Remove(oFieldType)
                         End If
                     ElseIf TypeOf oItem Is Field Then
                         mpobjProject.Fields.Remove(CType(oItem, Field))

@@ -45,7 +45,7 @@ Public Class ProjectPrinter
 
         Me.m_currentPageIndex += 1
         ' A project 2500 high with margin height 1000 gives Ceiling(2.5) = 3 pages.
-        Me.m_numberOfPages = CInt(Math.Ceiling(CDbl(Me.m_project.Size.Height) / CDbl(e.MarginBounds.Height)))
+        Me.m_numberOfPages = CInt(Math.Ceiling(Me.m_project.Size.Height / e.MarginBounds.Height))
         e.HasMorePages = (Me.m_currentPageIndex < Me.m_numberOfPages)
     End Sub
 
