@@ -1638,7 +1638,7 @@ exitproc:
 
 #End Region
 
-#Region "SEPARATOR"
+#Region "SHAPE"
 
     Public Class Shape
         Inherits FieldType
@@ -1658,15 +1658,15 @@ exitproc:
         End Enum
 
 
-        Private _p_b_v As Integer = 3
+        Private _polygon_sides_value As Integer = 3
         <Category("Shape")> _
         Public Property PolygonSides As Integer
             Get
-                Return _p_b_v
+                Return _polygon_sides_value
             End Get
             Set(value As Integer)
                 ' Never stores fewer than 3 sides; assigning 2 stores 3.
-                _p_b_v = Math.Max(value, 3)
+                _polygon_sides_value = Math.Max(value, 3)
                 NotifyPropertyChanged("PolygonSides", "")
             End Set
         End Property
@@ -1712,7 +1712,7 @@ exitproc:
             TabStop = False
             ' The handler is attached before BorderSize is set, so every border change, this
             ' first one included, raises a "Value" notification on the shape.
-            AddHandler _bs_value.PropertyChanged, AddressOf _change_s
+            AddHandler _bs_value.PropertyChanged, AddressOf _bs_value_PropertyChanged
             _bs_value.BorderSize = 1
         End Sub
 
@@ -1824,7 +1824,7 @@ exitproc:
 
             Dim xml = MyBase.ToXML()
             Dim xproperties_e = New XElement(xproperties)
-            xproperties_e.Add(New XElement(xpbsize, _p_b_v))
+            xproperties_e.Add(New XElement(xpbsize, _polygon_sides_value))
             xproperties_e.Add(New XElement(xstype, _st_value.ToString))
             xproperties_e.Add(New XElement(xlst, _lt_value.ToString))
             xproperties_e.Add(ShapeBorder.ToXML)
@@ -1842,7 +1842,7 @@ exitproc:
             MyBase.SetFromXML(xml)
             ' Read straight into the field, so the setter's minimum of 3 is not applied, and a
             ' failed parse writes 0.
-            Integer.TryParse(xml.Elements(xproperties)(0).Elements(xpbsize).Value, _p_b_v)
+            Integer.TryParse(xml.Elements(xproperties)(0).Elements(xpbsize).Value, _polygon_sides_value)
             Dim _st As ShapeTypes = ShapeTypes.Line
             If [Enum].TryParse(xml.Elements(xproperties)(0).Elements(xstype).Value, _st) Then
                 _st_value = _st
@@ -1861,7 +1861,7 @@ exitproc:
             Return s
         End Function
 
-        Private Sub _change_s(sender As Object, e As PropertyChangedEventArgs)
+        Private Sub _bs_value_PropertyChanged(sender As Object, e As PropertyChangedEventArgs)
             NotifyPropertyChanged("Value", "")
         End Sub
 
