@@ -578,7 +578,7 @@ Partial Public Class FieldTypes
             Dim xa As XName = ns.GetName("ValueAlignment")
             Dim xcf As XName = ns.GetName("ValueCustomFormat")
             Dim xpad As XName = ns.GetName("ValuePadding")
-            Dim xmulti As XName = ns.GetName("ValueVisible")
+            Dim xvvisible As XName = ns.GetName("ValueVisible")
             Dim xvprefix As XName = ns.GetName("ValuePrefix")
             Dim xvpostfix As XName = ns.GetName("ValuePostfix")
             Dim xft As XName = ns.GetName("ValueFormatType")
@@ -607,7 +607,7 @@ Partial Public Class FieldTypes
             Dim eAlignment = New XElement(xa, _calign_value.ToString)
             Dim eCustomFormat = New XElement(xcf, _cformat_value)
             Dim ePadding = New XElement(xpad, _cpadding_value.ToString)
-            Dim eMultiline = New XElement(xmulti, _vvisible_value.ToString)
+            Dim eValueVisible = New XElement(xvvisible, _vvisible_value.ToString)
             Dim ePrefix = New XElement(xvprefix, _cprefix_value)
             Dim ePostfix = New XElement(xvpostfix, _cpostfix_value)
             Dim eFormatType = New XElement(xft, _ftv_value.ToString)
@@ -620,7 +620,7 @@ Partial Public Class FieldTypes
                     eAlignment,
                     eCustomFormat,
                     ePadding,
-                    eMultiline,
+                    eValueVisible,
                     ePrefix,
                     ePostfix,
                     eFormatType,
@@ -646,7 +646,7 @@ Partial Public Class FieldTypes
             Dim xvfont As XName = ns.GetName("ValueFont")
             Dim xcf As XName = ns.GetName("ValueCustomFormat")
             Dim xpad As XName = ns.GetName("ValuePadding")
-            Dim xmulti As XName = ns.GetName("ValueVisible")
+            Dim xvvisible As XName = ns.GetName("ValueVisible")
             Dim xa As XName = ns.GetName("ValueAlignment")
             Dim xft As XName = ns.GetName("ValueFormatType")
             Dim xwl As XName = ns.GetName("ValueWrittenLanguage")
@@ -664,7 +664,7 @@ Partial Public Class FieldTypes
             ' default on failure. So a missing or bad element sets ValuePadding to 0 and
             ' ValueVisible to False through their setters.
             Integer.TryParse(xml.Elements(xproperties).Elements(xpad).Value, ValuePadding)
-            Boolean.TryParse(xml.Elements(xproperties).Elements(xmulti).Value, ValueVisible)
+            Boolean.TryParse(xml.Elements(xproperties).Elements(xvvisible).Value, ValueVisible)
 
             Dim tmpa As ContentAlignment = ContentAlignment.MiddleCenter
             If [Enum].TryParse(xml.Elements(xproperties).Elements(xa).Value, tmpa) Then ValueAlignment = tmpa
@@ -1557,14 +1557,14 @@ Partial Public Class FieldTypes
             Dim xmax As XName = ns.GetName("Max")
             Dim xunit = ns.GetName("Unit")
             Dim xgpdown = ns.GetName("GlyphDown")
-            Dim xgport = ns.GetName("GlyphUp")
+            Dim xgpup = ns.GetName("GlyphUp")
             Dim xgpnormal = ns.GetName("GlyphNormal")
             xml.Elements(xproperties)(0).Add(New XElement(xmin, _min_value.ToString))
             xml.Elements(xproperties)(0).Add(New XElement(xmax, _max_value.ToString))
             xml.Elements(xproperties)(0).Add(New XElement(xunit, _unit_value.ToString))
 
             xml.Elements(xproperties)(0).Add(New XElement(xgpdown, _glyph_down_value))
-            xml.Elements(xproperties)(0).Add(New XElement(xgport, _glyph_up_value))
+            xml.Elements(xproperties)(0).Add(New XElement(xgpup, _glyph_up_value))
             xml.Elements(xproperties)(0).Add(New XElement(xgpnormal, _glyph_normal_value))
             Return xml
         End Function
@@ -1582,7 +1582,7 @@ Partial Public Class FieldTypes
             Dim xunit = ns.GetName("Unit")
             Dim xgpdown = ns.GetName("GlyphDown")
             Dim xgpup = ns.GetName("GlyphUp")
-            Dim xgppnormal = ns.GetName("GlyphNormal")
+            Dim xgpnormal = ns.GetName("GlyphNormal")
             ' Double.TryParse writes 0 on failure, so a missing Min or Max loads as 0 rather
             ' than the 0 and 100 defaults. Both use the current culture, as does
             ' Double.ToString in ToXML.
@@ -1591,7 +1591,7 @@ Partial Public Class FieldTypes
             _unit_value = xml.Elements(xproperties)(0).Elements(xunit).Value
             _glyph_down_value = xml.Elements(xproperties)(0).Elements(xgpdown).Value
             _glyph_up_value = xml.Elements(xproperties)(0).Elements(xgpup).Value
-            _glyph_normal_value = xml.Elements(xproperties)(0).Elements(xgppnormal).Value
+            _glyph_normal_value = xml.Elements(xproperties)(0).Elements(xgpnormal).Value
             MyBase.SetFromXML(xml)
         End Sub
 
