@@ -5,16 +5,16 @@ Public Class OptionConverter
     Inherits StringConverter
 
 
-    Private ds As Binding
-    Private ils As New List(Of String)
+    Private _binding As Binding
+    Private _fieldNames As New List(Of String)
 
     ''' <summary>
-    ''' ds must already be set by GetStandardValuesSupported; before that it is Nothing.
+    ''' _binding must already be set by GetStandardValuesSupported; before that it is Nothing.
     ''' </summary>
-    Private Sub update()
-        ils.Clear()
-        For Each f In ds.Fields
-            ils.Add(f.Name)
+    Private Sub UpdateFieldNames()
+        _fieldNames.Clear()
+        For Each f In _binding.Fields
+            _fieldNames.Add(f.Name)
         Next
     End Sub
 
@@ -39,15 +39,15 @@ Public Class OptionConverter
     End Function
 
     ''' <summary>
-    ''' Text that matches a field name returns the matching key from ds.Data. Other text goes to
-    ''' StringConverter, which returns it unchanged.
+    ''' Text that matches a field name returns the matching key from _binding.Data. Other text
+    ''' goes to StringConverter, which returns it unchanged.
     ''' </summary>
     Public Overrides Function ConvertFrom(context As ITypeDescriptorContext, culture As Globalization.CultureInfo, value As Object) As Object
         Dim g = value
         If TypeOf (g) Is String Then
-            For Each m In ds.Fields
+            For Each m In _binding.Fields
                 If m.Name = g Then
-                    Return (From f In ds.Data Where f.Key.Name = g Select f.Key).First
+                    Return (From f In _binding.Data Where f.Key.Name = g Select f.Key).First
                 End If
             Next
         End If
@@ -61,10 +61,10 @@ Public Class OptionConverter
     Public Overrides Function GetStandardValuesSupported(context As ITypeDescriptorContext) As Boolean
         Try
             ' The handler goes on the edited Binding once, however often the grid asks.
-            If ds IsNot Nothing Then RemoveHandler ds.PropertyChanged, AddressOf pp
-            ds = context.Instance
-            update()
-            AddHandler ds.PropertyChanged, AddressOf pp
+            If _binding IsNot Nothing Then RemoveHandler _binding.PropertyChanged, AddressOf Binding_PropertyChanged
+            _binding = context.Instance
+            UpdateFieldNames()
+            AddHandler _binding.PropertyChanged, AddressOf Binding_PropertyChanged
             Return True
         Catch : Return False : End Try
     End Function
@@ -75,13 +75,13 @@ Public Class OptionConverter
     End Function
 
     Public Overrides Function GetStandardValues(context As ITypeDescriptorContext) As TypeConverter.StandardValuesCollection
-        Return New StandardValuesCollection(ils)
+        Return New StandardValuesCollection(_fieldNames)
     End Function
 
     ''' <summary>
     ''' Rebuilds the choices whenever the Binding reports a change.
     ''' </summary>
-    Private Sub pp(sender As Object, e As PropertyChangedEventArgs)
-        update()
+    Private Sub Binding_PropertyChanged(sender As Object, e As PropertyChangedEventArgs)
+        UpdateFieldNames()
     End Sub
 End Class
