@@ -43,15 +43,14 @@ Public Class OptionConverter
     ''' goes to StringConverter, which returns it unchanged.
     ''' </summary>
     Public Overrides Function ConvertFrom(context As ITypeDescriptorContext, culture As Globalization.CultureInfo, value As Object) As Object
-        Dim g = value
-        If TypeOf (g) Is String Then
+        If TypeOf (value) Is String Then
             For Each m In _binding.Fields
-                If m.Name = g Then
-                    Return (From f In _binding.Data Where f.Key.Name = g Select f.Key).First
+                If m.Name = value Then
+                    Return (From f In _binding.Data Where f.Key.Name = value Select f.Key).First
                 End If
             Next
         End If
-        Return MyBase.ConvertFrom(context, culture, g)
+        Return MyBase.ConvertFrom(context, culture, value)
     End Function
 
     ''' <summary>
