@@ -90,12 +90,12 @@ Public Class Binding
         Get
             Dim vals As New List(Of String)
             If _Source <> BindSource.None Then
-                Dim LBL_Value = (From l In _prj.DB.Data.labels Where l.guid = _fieldInfo.GUID).First.id
+                Dim labelId = (From l In _prj.DB.Data.labels Where l.guid = _fieldInfo.GUID).First.id
                 Select Case _Source
                     Case BindSource.Clients
-                        vals = (From c In _prj.DB.Data.clients_labels Where c.labelId = LBL_Value Select c.value).ToList
+                        vals = (From c In _prj.DB.Data.clients_labels Where c.labelId = labelId Select c.value).ToList
                     Case BindSource.Operators
-                        vals = (From c In _prj.DB.Data.operators_labels Where c.labelId = LBL_Value Select c.value).ToList
+                        vals = (From c In _prj.DB.Data.operators_labels Where c.labelId = labelId Select c.value).ToList
                 End Select
             End If
             Return vals
