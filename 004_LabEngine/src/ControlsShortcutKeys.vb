@@ -125,7 +125,7 @@ Public Class ControlsShortcutKeys
     ''' </summary>
     Private Function FormatKeys(ByVal key As Keys) As String
         Dim sText As String = ""
-        Dim sText2 As String = ""
+        Dim sKeyText As String = ""
         Dim modifiers As Keys = key And Keys.Modifiers
         Dim code As Keys = key And Keys.KeyCode
         If modifiers <> Keys.None Then
@@ -136,8 +136,8 @@ Public Class ControlsShortcutKeys
                 sText += "+"
             End If
         End If
-        sText2 = code.ToString()
-        Return sText.ToUpper().Replace(", ", "+") + sText2
+        sKeyText = code.ToString()
+        Return sText.ToUpper().Replace(", ", "+") + sKeyText
     End Function
     ''' <summary>
     ''' Adds each parent's offset while walking up until a Form parent converts the point to screen
