@@ -144,10 +144,8 @@ Public Class ControlsShortcutKeys
     ''' coordinates. The control must have a Form among its ancestors.
     ''' </summary>
     Private Function ComputeScreenPos(ByVal c As Control, ByVal pt As Point) As Point
-        Dim tmp As Point
         If TypeOf c.Parent Is System.Windows.Forms.Form Then
-            tmp = c.Parent.PointToScreen(pt)
-            Return tmp
+            Return c.Parent.PointToScreen(pt)
         End If
         pt.X += c.Parent.Left
         pt.Y += c.Parent.Top
