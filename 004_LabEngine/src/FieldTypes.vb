@@ -1150,7 +1150,7 @@ Partial Public Class FieldTypes
         ''' False only while SetFromXML adds loaded items, so they keep their saved names and
         ''' values. True lets the handler rename items that still match a fresh Item.
         ''' </summary>
-        Private ItemsLoading As Boolean = True
+        Private RenameAddedItems As Boolean = True
 
         Public Overrides Sub Render(g As Graphics)
             DrawBackground(g)
@@ -1320,13 +1320,13 @@ Partial Public Class FieldTypes
                 ReCreateValues()
             End If
             ' Clear raises Reset rather than Add, so the handler ignores it. Loaded items then
-            ' skip renaming, and no Items notification is raised, while ItemsLoading is False.
+            ' skip renaming, and no Items notification is raised, while RenameAddedItems is False.
             _items_value.Clear()
-            ItemsLoading = False
+            RenameAddedItems = False
             For Each citem In xml.Elements(xproperties).Elements(xitems).Elements(xitem)
                 _items_value.Add(Item.FromXML(citem))
             Next
-            ItemsLoading = True
+            RenameAddedItems = True
         End Sub
 
         ''' <summary>
@@ -1336,7 +1336,7 @@ Partial Public Class FieldTypes
         ''' </summary>
         Private Sub _items_value_CollectionChanged(sender As Object, e As Specialized.NotifyCollectionChangedEventArgs)
             If e.Action = Specialized.NotifyCollectionChangedAction.Add Then
-                If Not ItemsLoading Then Exit Sub
+                If Not RenameAddedItems Then Exit Sub
                 Dim newi = New Item
                 Dim c = _items_value.Count
                 For Each i As Item In e.NewItems()
