@@ -1431,7 +1431,7 @@ Partial Public Class FieldTypes
             ValueAlignment = ContentAlignment.MiddleRight
             ' Attached after the defaults are set, so the glyph logic does not run during
             ' construction.
-            AddHandler PropertyChanged, AddressOf _modify_type_handler
+            AddHandler PropertyChanged, AddressOf _glyph_postfix_handler
         End Sub
 
         Private _glyph_up_value As String
@@ -1571,7 +1571,7 @@ Partial Public Class FieldTypes
 
         ''' <summary>
         ''' Own fields load before MyBase.SetFromXML on purpose. The base ends by assigning
-        ''' Value, whose notification reaches _modify_type_handler, and that handler needs Min,
+        ''' Value, whose notification reaches _glyph_postfix_handler, and that handler needs Min,
         ''' Max and the glyphs already in place.
         ''' </summary>
         Public Overrides Sub SetFromXML(xml As System.Xml.Linq.XElement)
@@ -1607,7 +1607,7 @@ Partial Public Class FieldTypes
         ''' GlyphUp, and anything from Min to Max inclusive gives GlyphNormal. With Min 0 and
         ''' Max 100, a Value of 150 shows GlyphUp and 100 shows GlyphNormal.
         ''' </summary>
-        Private Sub _modify_type_handler(sender As Object, e As PropertyChangedEventArgs)
+        Private Sub _glyph_postfix_handler(sender As Object, e As PropertyChangedEventArgs)
             ' Non-numeric values leave the postfix untouched. IsNumeric and CDbl follow the
             ' current culture.
             If IsNumeric(Value) Then
@@ -1985,7 +1985,7 @@ exitproc:
                 _parent = value
                 ' Only the parent's Alignment change is handled, and it recomputes
                 ' InnerBounds.
-                AddHandler _parent.PropertyChanged, AddressOf FType_PropertyChanged
+                AddHandler _parent.PropertyChanged, AddressOf Parent_PropertyChanged
             End Set
         End Property
 
@@ -2184,7 +2184,7 @@ exitproc:
             Return g.MeasureString(Caption, Font, 0, TextFormat).ToSize
         End Function
 
-        Private Sub FType_PropertyChanged(sender As Object, e As PropertyChangedEventArgs)
+        Private Sub Parent_PropertyChanged(sender As Object, e As PropertyChangedEventArgs)
             Dim tmps = e.PropertyName.Split(":")(0)
             Select Case tmps
                 Case "Alignment"
