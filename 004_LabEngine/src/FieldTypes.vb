@@ -583,7 +583,7 @@ Partial Public Class FieldTypes
             Dim xvpostfix As XName = ns.GetName("ValuePostfix")
             Dim xft As XName = ns.GetName("ValueFormatType")
             Dim xwl As XName = ns.GetName("ValueWrittenLanguage")
-            Dim xkinc As XName = ns.GetName("ReferenceFieldType")
+            Dim xreftype As XName = ns.GetName("ReferenceFieldType")
 
             Dim eProperties = New XElement(xproperties)
 
@@ -612,7 +612,7 @@ Partial Public Class FieldTypes
             Dim ePostfix = New XElement(xvpostfix, _cpostfix_value)
             Dim eFormatType = New XElement(xft, _ftv_value.ToString)
             Dim eWrittenLanguage = New XElement(xwl, _cwrittenlang_value.ToString)
-            Dim eReferenceKind = New XElement(xkinc, _guidtypelink_value.ToString)
+            Dim eReferenceKind = New XElement(xreftype, _guidtypelink_value.ToString)
             eProperties.Add(eValue,
                     eValueForeColor,
                     eValueBackColor,
@@ -650,7 +650,7 @@ Partial Public Class FieldTypes
             Dim xa As XName = ns.GetName("ValueAlignment")
             Dim xft As XName = ns.GetName("ValueFormatType")
             Dim xwl As XName = ns.GetName("ValueWrittenLanguage")
-            Dim xkinc As XName = ns.GetName("ReferenceFieldType")
+            Dim xreftype As XName = ns.GetName("ReferenceFieldType")
             Dim xv As XName = ns.GetName("Value")
             MyBase.SetFromXML(xml)
             _cprefix_value = xml.Elements(xproperties).Elements(xvprefix).Value
@@ -683,8 +683,8 @@ Partial Public Class FieldTypes
 
             ' Guid.Parse throws on malformed text, which ends the load before Value is
             ' assigned.
-            If xml.Elements(xproperties).Elements(xkinc).Value <> "" Then
-                _guidtypelink_value = Guid.Parse(xml.Elements(xproperties).Elements(xkinc).Value)
+            If xml.Elements(xproperties).Elements(xreftype).Value <> "" Then
+                _guidtypelink_value = Guid.Parse(xml.Elements(xproperties).Elements(xreftype).Value)
             End If
             ' This must stay last. Setting Value re-derives the unformatted text and runs
             ' FormatContents with the prefix, postfix, font, format type and custom format
