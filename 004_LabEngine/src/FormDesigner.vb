@@ -43,7 +43,7 @@ Partial Public Class FormDesigner
     Private mptCurrentMovingEdge As ResizeHandle
     Private mpblnDoMovingEdges As Boolean
     Private mblnControlPressed As Boolean
-    Private mpptDrawLinkPoint2 As Point
+    Private mpptMouseDownPoint As Point
     Private mpptDragPoint As Point
     Private mpptDrawLinkPoint1 As Point
     Private mpobjPenLevel0 As New Pen(Color.SteelBlue)
@@ -844,7 +844,7 @@ Partial Public Class FormDesigner
     Private Sub FormDesigner_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
         Dim pt As Point = ConvertPointToMatrixScale(e.Location)
         mpptDragPoint = pt
-        mpptDrawLinkPoint2 = pt
+        mpptMouseDownPoint = pt
         If myMode = Modes.Design Then
             UpdateCurrentMovingEdge(pt)
             If mptCurrentMovingEdge = ResizeHandle.None Then
@@ -870,10 +870,10 @@ Partial Public Class FormDesigner
             UpdateCurrentMovingEdge(pt)
             Return
         End If
-        If Not mpblnDoMovingEdges AndAlso pt = mpptDrawLinkPoint2 Then Return
+        If Not mpblnDoMovingEdges AndAlso pt = mpptMouseDownPoint Then Return
         mpblnDoMovingEdges = True
         If mptCurrentMovingEdge = ResizeHandle.None Then
-            Dim s As Point = mpptDrawLinkPoint2
+            Dim s As Point = mpptMouseDownPoint
             ngSelectionBand = Rectangle.FromLTRB(Math.Min(s.X, pt.X), Math.Min(s.Y, pt.Y), Math.Max(s.X, pt.X), Math.Max(s.Y, pt.Y))
         ElseIf ncliSelectedItems.Count > 0 AndAlso mptCurrentMovingEdge <> ResizeHandle.Pivot Then
             ' Handles 1 to 9 read as a 3x3 grid: column 0/2 moves the left/right edge, row 0/2 the
