@@ -45,7 +45,7 @@ Partial Public Class FormDesigner
     Private mblnControlPressed As Boolean
     Private mpptMouseDownPoint As Point
     Private mpptDragPoint As Point
-    Private mpptDrawLinkPoint1 As Point
+    Private mpptDrawLinkPoint As Point
     Private mpobjPenLevel0 As New Pen(Color.SteelBlue)
     Private mpobjBrushLevel0 As New SolidBrush(Color.FromArgb(40, Color.SteelBlue))
     Private mpobjPenLevel1 As New Pen(Color.SlateGray, 2)
@@ -594,9 +594,9 @@ Partial Public Class FormDesigner
             RaiseEvent PostRenderWithTranslation(sender, e)
 
             If ncblnDoLink AndAlso mpobjItemForLinking IsNot Nothing Then
-                obj2DGraphic.DrawLine(mpobjPenLevel1, New Point(CInt(mpobjItemForLinking.Location.X + mpobjItemForLinking.Size.Width / 2), CInt(mpobjItemForLinking.Location.Y + mpobjItemForLinking.Size.Height / 2)), mpptDrawLinkPoint1)
+                obj2DGraphic.DrawLine(mpobjPenLevel1, New Point(CInt(mpobjItemForLinking.Location.X + mpobjItemForLinking.Size.Width / 2), CInt(mpobjItemForLinking.Location.Y + mpobjItemForLinking.Size.Height / 2)), mpptDrawLinkPoint)
                 obj2DGraphic.DrawRectangle(mpobjPenLevel1, mpobjItemForLinking.Bounds)
-                Dim oRectangle = New Rectangle(mpptDrawLinkPoint1, ncsizELinkMaxSize)
+                Dim oRectangle = New Rectangle(mpptDrawLinkPoint, ncsizELinkMaxSize)
                 ' While a link is pending, only the topmost type under the cursor box is
                 ' highlighted.
                 For Each oItem In mpobjProject.GetAllFieldTypes(True).OrderByDescending(Function(oType) oType.ZOrder)
@@ -863,7 +863,7 @@ Partial Public Class FormDesigner
     ''' </summary>
     Private Sub FormDesigner_MouseMove(sender As Object, e As MouseEventArgs) Handles Me.MouseMove
         Dim pt As Point = ConvertPointToMatrixScale(e.Location)
-        mpptDrawLinkPoint1 = pt
+        mpptDrawLinkPoint = pt
         If ncblnDoLink Then Invalidate()
         If myMode <> Modes.Design Then Return
         If e.Button <> Windows.Forms.MouseButtons.Left Then
