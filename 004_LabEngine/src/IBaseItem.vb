@@ -2,7 +2,7 @@ Imports System.Collections.ObjectModel
 Imports System.Xml.Linq
 
 ''' <summary>
-''' Defines the base requirements for any item in the Actions list of an Action type
+''' Defines the base requirements for any item of a form: a Field or one of its field types
 ''' </summary>
 Public Interface IBaseItem
 

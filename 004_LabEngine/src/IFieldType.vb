@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports System.Drawing
 Imports System.Xml.Linq
 ''' <summary>
-''' Defines the base requirements for any field type that resides in a FieldGroupBox
+''' Defines the base requirements for any field type that resides in a Field
 ''' </summary>
 Public Interface IFieldType
 
