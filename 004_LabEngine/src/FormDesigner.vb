@@ -197,7 +197,7 @@ Partial Public Class FormDesigner
         Next
         Focus()
         ' Replaces the selection with whatever lies topmost at the drop point.
-        If loObject IsNot Nothing Then Draw(loObject.Location)
+        If loObject IsNot Nothing Then SelectItemAt(loObject.Location)
         RaiseEvent SelectionChanged(Me, New System.EventArgs())
         Invalidate()
     End Sub
@@ -209,7 +209,7 @@ Partial Public Class FormDesigner
             If sDataFormat.Contains("LabEngine.") Then
                 e.Effect = DragDropEffects.Copy
                 ' Selecting here decides which field a later drop adds to.
-                Draw(ConvertPointToMatrixScale(PointToClient(New Point(e.X, e.Y))))
+                SelectItemAt(ConvertPointToMatrixScale(PointToClient(New Point(e.X, e.Y))))
                 Invalidate()
                 Exit For
             End If
@@ -848,11 +848,11 @@ Partial Public Class FormDesigner
         If myMode = Modes.Design Then
             UpdateCurrentMovingEdge(pt)
             If mptCurrentMovingEdge = ResizeHandle.None Then
-                Draw(pt)
+                SelectItemAt(pt)
                 If ncliSelectedItems.Count > 0 Then mptCurrentMovingEdge = ResizeHandle.Move
             End If
         ElseIf myMode = Modes.Run Then
-            Draw(pt)
+            SelectItemAt(pt)
         End If
         Focus()
     End Sub
@@ -1158,7 +1158,7 @@ Partial Public Class FormDesigner
     ''' <summary>
     ''' Selects the topmost item found at the given point
     ''' </summary>
-    Private Sub Draw(ByVal ptLocation As Point)
+    Private Sub SelectItemAt(ByVal ptLocation As Point)
         ncliSelectedItems.Clear()
         ' Fields are searched from the highest ZOrder down. Within a field a type wins over the
         ' field's own rectangle, and the first field with any hit ends the search.
