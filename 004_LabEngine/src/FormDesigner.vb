@@ -60,7 +60,7 @@ Partial Public Class FormDesigner
     ''' Bounds of every item from the last paint, used for hit-testing.
     ''' </summary>
     Private ncdicAllItems As New Dictionary(Of BaseItem, Rectangle)
-    Private ncsizELinkMaxSize As New Size(1, 1)
+    Private ncsizHitProbe As New Size(1, 1)
     ''' <summary>
     ''' Ruler band size from the last paint; it is empty when the ruler is hidden.
     ''' </summary>
@@ -596,7 +596,7 @@ Partial Public Class FormDesigner
             If ncblnDoLink AndAlso mpobjItemForLinking IsNot Nothing Then
                 obj2DGraphic.DrawLine(mpobjPenLevel1, New Point(CInt(mpobjItemForLinking.Location.X + mpobjItemForLinking.Size.Width / 2), CInt(mpobjItemForLinking.Location.Y + mpobjItemForLinking.Size.Height / 2)), mpptDrawLinkPoint)
                 obj2DGraphic.DrawRectangle(mpobjPenLevel1, mpobjItemForLinking.Bounds)
-                Dim oRectangle = New Rectangle(mpptDrawLinkPoint, ncsizELinkMaxSize)
+                Dim oRectangle = New Rectangle(mpptDrawLinkPoint, ncsizHitProbe)
                 ' While a link is pending, only the topmost type under the cursor box is
                 ' highlighted.
                 For Each oItem In mpobjProject.GetAllFieldTypes(True).OrderByDescending(Function(oType) oType.ZOrder)
@@ -946,7 +946,7 @@ Partial Public Class FormDesigner
                 If TypeOf ncliSelectedItems(0) Is FieldType Then
                     Dim TmpFieldType As FieldType = CType(ncliSelectedItems(0), FieldType)
 
-                    Dim MousePoint As New Rectangle(mpptDragPoint, ncsizELinkMaxSize)
+                    Dim MousePoint As New Rectangle(mpptDragPoint, ncsizHitProbe)
                     Select Case TmpFieldType.Type
                         ' Text and range fields open their editor only when the click falls on the
                         ' value area; other types open on any click.
@@ -1136,7 +1136,7 @@ Partial Public Class FormDesigner
                         ' Items and ValuesBounds are index-aligned. The item whose bounds meet the
                         ' probe at mpptDragPoint becomes the value, and a click between items
                         ' changes nothing.
-                        Dim boundsValue As New Rectangle(mpptDragPoint, ncsizELinkMaxSize)
+                        Dim boundsValue As New Rectangle(mpptDragPoint, ncsizHitProbe)
                         For iValues As Integer = 0 To tmpMulti.ValuesBounds.Count - 1
                             If tmpMulti.ValuesBounds(iValues).IntersectsWith(boundsValue) Then
                                 tmpMulti.Value = tmpMulti.Items(iValues).Value
@@ -1165,14 +1165,14 @@ Partial Public Class FormDesigner
         For Each oField In mpobjProject.Fields.OrderByDescending(Function(oSortField) oSortField.ZOrder)
             Dim oRectangle As Rectangle
             For Each oFieldType In oField.Types.OrderByDescending(Function(oSortType) oSortType.ZOrder)
-                oRectangle = New Rectangle(ptLocation, ncsizELinkMaxSize)
+                oRectangle = New Rectangle(ptLocation, ncsizHitProbe)
                 If oFieldType.Bounds.IntersectsWith(oRectangle) Then
                     ncliSelectedItems.Add(oFieldType)
                     Exit For
                 End If
             Next
             If ncliSelectedItems.Count > 0 Then Return
-            oRectangle = New Rectangle(ptLocation, ncsizELinkMaxSize)
+            oRectangle = New Rectangle(ptLocation, ncsizHitProbe)
             If oField.Bounds(True).IntersectsWith(oRectangle) Then
                 ncliSelectedItems.Add(oField)
                 Return
@@ -1231,7 +1231,7 @@ Partial Public Class FormDesigner
     End Sub
 
     Private Sub UpdateCurrentMovingEdge(ByVal ptLocation As Point)
-        Dim oRectangle As New Rectangle(ptLocation, ncsizELinkMaxSize)
+        Dim oRectangle As New Rectangle(ptLocation, ncsizHitProbe)
         mptCurrentMovingEdge = ResizeHandle.None
         For Each oEdge In mdicMovingEdges
             ' Disabled handles are skipped, so with a Field in the selection only the move handle
