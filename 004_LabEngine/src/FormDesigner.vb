@@ -638,7 +638,7 @@ Partial Public Class FormDesigner
     ''' Only TypeValueBase carries a read-only flag for navigation, so other types count as
     ''' editable.
     ''' </summary>
-    Private Function ReadOnlyResults(oFieldType As FieldType) As Boolean
+    Private Function IsReadOnlyValue(oFieldType As FieldType) As Boolean
         If TypeOf oFieldType Is TypeValueBase Then Return CType(oFieldType, TypeValueBase).ReadOnly
         Return False
     End Function
@@ -1806,7 +1806,7 @@ Partial Public Class FormDesigner
                         If StopAtFirstField Then
                             If TypeOf item.Key Is FieldType Then
                                 Dim fieldZ = CType(item.Key, FieldType)
-                                If fieldZ.TabStop AndAlso Not ReadOnlyResults(fieldZ) Then
+                                If fieldZ.TabStop AndAlso Not IsReadOnlyValue(fieldZ) Then
                                     Return CType(item.Key, FieldType)
                                 End If
                             End If
