@@ -363,10 +363,10 @@ Partial Public Class FieldTypes
                     ' "10 div 4" gives 2.5, with '.' as the decimal point in any culture. A
                     ' result CLng can't convert throws. CLng rounds half to even, so 2.5 gives
                     ' 2 and 3.5 gives 4.
-                    Dim num = Long.Parse(CLng(_number_evaluator.Evaluate(value)))
+                    Dim num = CLng(_number_evaluator.Evaluate(value))
                     Return num.ToString
                 Case FormatTypes.NumberThousands
-                    Dim num = Long.Parse(CLng(_number_evaluator.Evaluate(value)))
+                    Dim num = CLng(_number_evaluator.Evaluate(value))
                     ' "N0" adds group separators and rounds to a whole number in the current
                     ' culture; 1234567 shows as 1,234,567 under en-US.
                     Return num.ToString("N0")
@@ -435,7 +435,7 @@ Partial Public Class FieldTypes
                 Case FormatTypes.RomanNumeral
                     ' CInt rounds half to even and throws outside the Integer range.
                     ' ToRomanNum then applies its own 0 to 3999 limit.
-                    Dim num = Integer.Parse(CInt(_number_evaluator.Evaluate(value)))
+                    Dim num = CInt(_number_evaluator.Evaluate(value))
                     Return ToRomanNum(num)
                 ' None, Password and any unlisted type show the raw bound value, not the text
                 ' passed in.
@@ -578,12 +578,12 @@ Partial Public Class FieldTypes
             Dim xa As XName = ns.GetName("ValueAlignment")
             Dim xcf As XName = ns.GetName("ValueCustomFormat")
             Dim xpad As XName = ns.GetName("ValuePadding")
-            Dim xmulti As XName = ns.GetName("ValueVisible")
+            Dim xvvisible As XName = ns.GetName("ValueVisible")
             Dim xvprefix As XName = ns.GetName("ValuePrefix")
             Dim xvpostfix As XName = ns.GetName("ValuePostfix")
             Dim xft As XName = ns.GetName("ValueFormatType")
             Dim xwl As XName = ns.GetName("ValueWrittenLanguage")
-            Dim xkinc As XName = ns.GetName("ReferenceFieldType")
+            Dim xreftype As XName = ns.GetName("ReferenceFieldType")
 
             Dim eProperties = New XElement(xproperties)
 
@@ -607,12 +607,12 @@ Partial Public Class FieldTypes
             Dim eAlignment = New XElement(xa, _calign_value.ToString)
             Dim eCustomFormat = New XElement(xcf, _cformat_value)
             Dim ePadding = New XElement(xpad, _cpadding_value.ToString)
-            Dim eMultiline = New XElement(xmulti, _vvisible_value.ToString)
+            Dim eValueVisible = New XElement(xvvisible, _vvisible_value.ToString)
             Dim ePrefix = New XElement(xvprefix, _cprefix_value)
             Dim ePostfix = New XElement(xvpostfix, _cpostfix_value)
             Dim eFormatType = New XElement(xft, _ftv_value.ToString)
             Dim eWrittenLanguage = New XElement(xwl, _cwrittenlang_value.ToString)
-            Dim eReferenceKind = New XElement(xkinc, _guidtypelink_value.ToString)
+            Dim eReferenceKind = New XElement(xreftype, _guidtypelink_value.ToString)
             eProperties.Add(eValue,
                     eValueForeColor,
                     eValueBackColor,
@@ -620,7 +620,7 @@ Partial Public Class FieldTypes
                     eAlignment,
                     eCustomFormat,
                     ePadding,
-                    eMultiline,
+                    eValueVisible,
                     ePrefix,
                     ePostfix,
                     eFormatType,
@@ -646,11 +646,11 @@ Partial Public Class FieldTypes
             Dim xvfont As XName = ns.GetName("ValueFont")
             Dim xcf As XName = ns.GetName("ValueCustomFormat")
             Dim xpad As XName = ns.GetName("ValuePadding")
-            Dim xmulti As XName = ns.GetName("ValueVisible")
+            Dim xvvisible As XName = ns.GetName("ValueVisible")
             Dim xa As XName = ns.GetName("ValueAlignment")
             Dim xft As XName = ns.GetName("ValueFormatType")
             Dim xwl As XName = ns.GetName("ValueWrittenLanguage")
-            Dim xkinc As XName = ns.GetName("ReferenceFieldType")
+            Dim xreftype As XName = ns.GetName("ReferenceFieldType")
             Dim xv As XName = ns.GetName("Value")
             MyBase.SetFromXML(xml)
             _cprefix_value = xml.Elements(xproperties).Elements(xvprefix).Value
@@ -663,8 +663,8 @@ Partial Public Class FieldTypes
             ' VB copies a property passed ByRef back after the call, and TryParse writes its
             ' default on failure. So a missing or bad element sets ValuePadding to 0 and
             ' ValueVisible to False through their setters.
-            Dim r4Padding = Integer.TryParse(xml.Elements(xproperties).Elements(xpad).Value, ValuePadding)
-            Dim r4VisibleValue = Boolean.TryParse(xml.Elements(xproperties).Elements(xmulti).Value, ValueVisible)
+            Integer.TryParse(xml.Elements(xproperties).Elements(xpad).Value, ValuePadding)
+            Boolean.TryParse(xml.Elements(xproperties).Elements(xvvisible).Value, ValueVisible)
 
             Dim tmpa As ContentAlignment = ContentAlignment.MiddleCenter
             If [Enum].TryParse(xml.Elements(xproperties).Elements(xa).Value, tmpa) Then ValueAlignment = tmpa
@@ -683,8 +683,8 @@ Partial Public Class FieldTypes
 
             ' Guid.Parse throws on malformed text, which ends the load before Value is
             ' assigned.
-            If xml.Elements(xproperties).Elements(xkinc).Value <> "" Then
-                _guidtypelink_value = Guid.Parse(xml.Elements(xproperties).Elements(xkinc).Value)
+            If xml.Elements(xproperties).Elements(xreftype).Value <> "" Then
+                _guidtypelink_value = Guid.Parse(xml.Elements(xproperties).Elements(xreftype).Value)
             End If
             ' This must stay last. Setting Value re-derives the unformatted text and runs
             ' FormatContents with the prefix, postfix, font, format type and custom format
@@ -1150,7 +1150,7 @@ Partial Public Class FieldTypes
         ''' False only while SetFromXML adds loaded items, so they keep their saved names and
         ''' values. True lets the handler rename items that still match a fresh Item.
         ''' </summary>
-        Private ItemsLoading As Boolean = True
+        Private RenameAddedItems As Boolean = True
 
         Public Overrides Sub Render(g As Graphics)
             DrawBackground(g)
@@ -1320,13 +1320,13 @@ Partial Public Class FieldTypes
                 ReCreateValues()
             End If
             ' Clear raises Reset rather than Add, so the handler ignores it. Loaded items then
-            ' skip renaming, and no Items notification is raised, while ItemsLoading is False.
+            ' skip renaming, and no Items notification is raised, while RenameAddedItems is False.
             _items_value.Clear()
-            ItemsLoading = False
+            RenameAddedItems = False
             For Each citem In xml.Elements(xproperties).Elements(xitems).Elements(xitem)
                 _items_value.Add(Item.FromXML(citem))
             Next
-            ItemsLoading = True
+            RenameAddedItems = True
         End Sub
 
         ''' <summary>
@@ -1336,7 +1336,7 @@ Partial Public Class FieldTypes
         ''' </summary>
         Private Sub _items_value_CollectionChanged(sender As Object, e As Specialized.NotifyCollectionChangedEventArgs)
             If e.Action = Specialized.NotifyCollectionChangedAction.Add Then
-                If Not ItemsLoading Then Exit Sub
+                If Not RenameAddedItems Then Exit Sub
                 Dim newi = New Item
                 Dim c = _items_value.Count
                 For Each i As Item In e.NewItems()
@@ -1431,7 +1431,7 @@ Partial Public Class FieldTypes
             ValueAlignment = ContentAlignment.MiddleRight
             ' Attached after the defaults are set, so the glyph logic does not run during
             ' construction.
-            AddHandler PropertyChanged, AddressOf _modify_type_handler
+            AddHandler PropertyChanged, AddressOf _glyph_postfix_handler
         End Sub
 
         Private _glyph_up_value As String
@@ -1557,21 +1557,21 @@ Partial Public Class FieldTypes
             Dim xmax As XName = ns.GetName("Max")
             Dim xunit = ns.GetName("Unit")
             Dim xgpdown = ns.GetName("GlyphDown")
-            Dim xgport = ns.GetName("GlyphUp")
+            Dim xgpup = ns.GetName("GlyphUp")
             Dim xgpnormal = ns.GetName("GlyphNormal")
             xml.Elements(xproperties)(0).Add(New XElement(xmin, _min_value.ToString))
             xml.Elements(xproperties)(0).Add(New XElement(xmax, _max_value.ToString))
             xml.Elements(xproperties)(0).Add(New XElement(xunit, _unit_value.ToString))
 
             xml.Elements(xproperties)(0).Add(New XElement(xgpdown, _glyph_down_value))
-            xml.Elements(xproperties)(0).Add(New XElement(xgport, _glyph_up_value))
+            xml.Elements(xproperties)(0).Add(New XElement(xgpup, _glyph_up_value))
             xml.Elements(xproperties)(0).Add(New XElement(xgpnormal, _glyph_normal_value))
             Return xml
         End Function
 
         ''' <summary>
         ''' Own fields load before MyBase.SetFromXML on purpose. The base ends by assigning
-        ''' Value, whose notification reaches _modify_type_handler, and that handler needs Min,
+        ''' Value, whose notification reaches _glyph_postfix_handler, and that handler needs Min,
         ''' Max and the glyphs already in place.
         ''' </summary>
         Public Overrides Sub SetFromXML(xml As System.Xml.Linq.XElement)
@@ -1582,7 +1582,7 @@ Partial Public Class FieldTypes
             Dim xunit = ns.GetName("Unit")
             Dim xgpdown = ns.GetName("GlyphDown")
             Dim xgpup = ns.GetName("GlyphUp")
-            Dim xgppnormal = ns.GetName("GlyphNormal")
+            Dim xgpnormal = ns.GetName("GlyphNormal")
             ' Double.TryParse writes 0 on failure, so a missing Min or Max loads as 0 rather
             ' than the 0 and 100 defaults. Both use the current culture, as does
             ' Double.ToString in ToXML.
@@ -1591,7 +1591,7 @@ Partial Public Class FieldTypes
             _unit_value = xml.Elements(xproperties)(0).Elements(xunit).Value
             _glyph_down_value = xml.Elements(xproperties)(0).Elements(xgpdown).Value
             _glyph_up_value = xml.Elements(xproperties)(0).Elements(xgpup).Value
-            _glyph_normal_value = xml.Elements(xproperties)(0).Elements(xgppnormal).Value
+            _glyph_normal_value = xml.Elements(xproperties)(0).Elements(xgpnormal).Value
             MyBase.SetFromXML(xml)
         End Sub
 
@@ -1607,7 +1607,7 @@ Partial Public Class FieldTypes
         ''' GlyphUp, and anything from Min to Max inclusive gives GlyphNormal. With Min 0 and
         ''' Max 100, a Value of 150 shows GlyphUp and 100 shows GlyphNormal.
         ''' </summary>
-        Private Sub _modify_type_handler(sender As Object, e As PropertyChangedEventArgs)
+        Private Sub _glyph_postfix_handler(sender As Object, e As PropertyChangedEventArgs)
             ' Non-numeric values leave the postfix untouched. IsNumeric and CDbl follow the
             ' current culture.
             If IsNumeric(Value) Then
@@ -1638,7 +1638,7 @@ exitproc:
 
 #End Region
 
-#Region "SEPARATOR"
+#Region "SHAPE"
 
     Public Class Shape
         Inherits FieldType
@@ -1658,15 +1658,15 @@ exitproc:
         End Enum
 
 
-        Private _p_b_v As Integer = 3
+        Private _polygon_sides_value As Integer = 3
         <Category("Shape")> _
         Public Property PolygonSides As Integer
             Get
-                Return _p_b_v
+                Return _polygon_sides_value
             End Get
             Set(value As Integer)
                 ' Never stores fewer than 3 sides; assigning 2 stores 3.
-                _p_b_v = Math.Max(value, 3)
+                _polygon_sides_value = Math.Max(value, 3)
                 NotifyPropertyChanged("PolygonSides", "")
             End Set
         End Property
@@ -1712,7 +1712,7 @@ exitproc:
             TabStop = False
             ' The handler is attached before BorderSize is set, so every border change, this
             ' first one included, raises a "Value" notification on the shape.
-            AddHandler _bs_value.PropertyChanged, AddressOf _change_s
+            AddHandler _bs_value.PropertyChanged, AddressOf _bs_value_PropertyChanged
             _bs_value.BorderSize = 1
         End Sub
 
@@ -1824,7 +1824,7 @@ exitproc:
 
             Dim xml = MyBase.ToXML()
             Dim xproperties_e = New XElement(xproperties)
-            xproperties_e.Add(New XElement(xpbsize, _p_b_v))
+            xproperties_e.Add(New XElement(xpbsize, _polygon_sides_value))
             xproperties_e.Add(New XElement(xstype, _st_value.ToString))
             xproperties_e.Add(New XElement(xlst, _lt_value.ToString))
             xproperties_e.Add(ShapeBorder.ToXML)
@@ -1842,7 +1842,7 @@ exitproc:
             MyBase.SetFromXML(xml)
             ' Read straight into the field, so the setter's minimum of 3 is not applied, and a
             ' failed parse writes 0.
-            Integer.TryParse(xml.Elements(xproperties)(0).Elements(xpbsize).Value, _p_b_v)
+            Integer.TryParse(xml.Elements(xproperties)(0).Elements(xpbsize).Value, _polygon_sides_value)
             Dim _st As ShapeTypes = ShapeTypes.Line
             If [Enum].TryParse(xml.Elements(xproperties)(0).Elements(xstype).Value, _st) Then
                 _st_value = _st
@@ -1861,7 +1861,7 @@ exitproc:
             Return s
         End Function
 
-        Private Sub _change_s(sender As Object, e As PropertyChangedEventArgs)
+        Private Sub _bs_value_PropertyChanged(sender As Object, e As PropertyChangedEventArgs)
             NotifyPropertyChanged("Value", "")
         End Sub
 
@@ -1985,7 +1985,7 @@ exitproc:
                 _parent = value
                 ' Only the parent's Alignment change is handled, and it recomputes
                 ' InnerBounds.
-                AddHandler _parent.PropertyChanged, AddressOf FType_PropertyChanged
+                AddHandler _parent.PropertyChanged, AddressOf Parent_PropertyChanged
             End Set
         End Property
 
@@ -2184,7 +2184,7 @@ exitproc:
             Return g.MeasureString(Caption, Font, 0, TextFormat).ToSize
         End Function
 
-        Private Sub FType_PropertyChanged(sender As Object, e As PropertyChangedEventArgs)
+        Private Sub Parent_PropertyChanged(sender As Object, e As PropertyChangedEventArgs)
             Dim tmps = e.PropertyName.Split(":")(0)
             Select Case tmps
                 Case "Alignment"
@@ -2271,8 +2271,8 @@ exitproc:
             _bcolor_value = Color.FromArgb(CInt(xml.Elements(xbcolor).Value))
             _font_value = Project.XMLToFont(xml.Elements(xfont)(0))
             ' TryParse writes 0 and False on failure.
-            Dim tr4tbindex As Boolean = Integer.TryParse(xml.Elements(xtabindex).Value, _tindex)
-            Dim tr4tbstop As Boolean = Boolean.TryParse(xml.Elements(xtabstop).Value, _stab)
+            Integer.TryParse(xml.Elements(xtabindex).Value, _tindex)
+            Boolean.TryParse(xml.Elements(xtabstop).Value, _stab)
             Dim tmpa As ContentAlignment = ContentAlignment.BottomLeft
             ' Alignment, WordWrap and Padding go through their setters and notify; an unknown
             ' alignment name keeps the current one.

@@ -10,7 +10,7 @@ Partial Public Class FormDesigner
     ''' Values 1 to 9 follow a 3x3 grid read row by row, with Move at the centre.
     ''' </summary>
     Private Enum ResizeHandle
-        None2 = 0
+        None = 0
         TopLeft = 1
         TopCenter = 2
         TopRight = 3
@@ -35,7 +35,7 @@ Partial Public Class FormDesigner
     End Structure
 
     Private ngMovingRectangle As New System.Drawing.Rectangle
-    Private ngSelectionStartPoint As New System.Drawing.Rectangle
+    Private ngSelectionBand As New System.Drawing.Rectangle
     ''' <summary>
     ''' Handle rectangles from the last paint, keyed by handle.
     ''' </summary>
@@ -43,9 +43,9 @@ Partial Public Class FormDesigner
     Private mptCurrentMovingEdge As ResizeHandle
     Private mpblnDoMovingEdges As Boolean
     Private mblnControlPressed As Boolean
-    Private mpptDrawLinkPoint2 As Point
-    Private mpptTemp As Point
-    Private mpptDrawLinkPoint1 As Point
+    Private mpptMouseDownPoint As Point
+    Private mpptDragPoint As Point
+    Private mpptDrawLinkPoint As Point
     Private mpobjPenLevel0 As New Pen(Color.SteelBlue)
     Private mpobjBrushLevel0 As New SolidBrush(Color.FromArgb(40, Color.SteelBlue))
     Private mpobjPenLevel1 As New Pen(Color.SlateGray, 2)
@@ -60,11 +60,11 @@ Partial Public Class FormDesigner
     ''' Bounds of every item from the last paint, used for hit-testing.
     ''' </summary>
     Private ncdicAllItems As New Dictionary(Of BaseItem, Rectangle)
-    Private ncsizELinkMaxSize As New Size(1, 1)
+    Private ncsizHitProbe As New Size(1, 1)
     ''' <summary>
     ''' Ruler band size from the last paint; it is empty when the ruler is hidden.
     ''' </summary>
-    Private ncsizTemp As Size
+    Private ncsizRuler As Size
     Private ncptDesignerOffset As Point
     Private myMode As Modes
     Private mblnShowScrollbars As Boolean
@@ -73,7 +73,7 @@ Partial Public Class FormDesigner
     ''' <summary>
     ''' Lower bound for Zoom, shared by all instances.
     ''' </summary>
-    Private Shared mdblZoom As Object = 0.01
+    Private Shared mdblMinZoom As Double = 0.01
     Private mpobjItemForLinking As BaseItem
     Private mlistCopiedTypes As New List(Of BaseItem)
 
@@ -84,7 +84,7 @@ Partial Public Class FormDesigner
     ''' <summary>
     ''' Index of the current snapshot in mlistProjects, where index 0 is the oldest.
     ''' </summary>
-    Private mint As Integer
+    Private mintHistoryIndex As Integer
     Private mblnRecordHistory As Boolean
 
 
@@ -154,7 +154,7 @@ Partial Public Class FormDesigner
 
 #Region " From Designer "
 
-    Private Sub _pictureBox_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
+    Private Sub FormDesigner_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
         ' This is function running when "drop" event is fired
         Dim dropPoint As Point = New Point(e.X, e.Y)
         ' Drag coordinates are screen-based, so they are converted to client coordinates and then
@@ -195,21 +195,21 @@ Partial Public Class FormDesigner
                 End If
             End If
         Next
-        Dim llFocus = Focus()
+        Focus()
         ' Replaces the selection with whatever lies topmost at the drop point.
-        If loObject IsNot Nothing Then Draw(loObject.Location)
+        If loObject IsNot Nothing Then SelectItemAt(loObject.Location)
         RaiseEvent SelectionChanged(Me, New System.EventArgs())
         Invalidate()
     End Sub
 
-    Private Sub _pictureBox_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragEnter
+    Private Sub FormDesigner_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragEnter
         e.Effect = DragDropEffects.None
         Dim sDataFormat As String
         For Each sDataFormat In e.Data.GetFormats()
             If sDataFormat.Contains("LabEngine.") Then
                 e.Effect = DragDropEffects.Copy
                 ' Selecting here decides which field a later drop adds to.
-                Draw(ConvertPointToMatrixScale(PointToClient(New Point(e.X, e.Y))))
+                SelectItemAt(ConvertPointToMatrixScale(PointToClient(New Point(e.X, e.Y))))
                 Invalidate()
                 Exit For
             End If
@@ -302,8 +302,8 @@ Partial Public Class FormDesigner
             If value = mpsngCurrentZoom Then
                 Return
             Else
-                ' Clamped to the shared lower bound mdblZoom.
-                mpsngCurrentZoom = Math.Max(value, CDbl(mdblZoom))
+                ' Clamped to the shared lower bound mdblMinZoom.
+                mpsngCurrentZoom = Math.Max(value, mdblMinZoom)
                 Invalidate()
             End If
         End Set
@@ -341,7 +341,7 @@ Partial Public Class FormDesigner
                 ncdicAllItems.Clear()
                 If mEnableUndoRedo Then
                     mlistProjects.Clear()
-                    mint = 0
+                    mintHistoryIndex = 0
 
                     If mpobjProject IsNot Nothing Then
                         AddProjectHandling()
@@ -476,7 +476,7 @@ Partial Public Class FormDesigner
     ''' <param name="sender">The control that should be redrawn</param>
     ''' <param name="e">Parameters for drawing</param>
     ''' <remarks></remarks>
-    Private Sub _pictureBox_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
+    Private Sub FormDesigner_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
         ' PreRender and PostRender are raised even without a project; the other render events are
         ' raised only with one.
         RaiseEvent PreRender(sender, e)
@@ -494,12 +494,12 @@ Partial Public Class FormDesigner
         End If
 
         Dim objRectangleClip As New Rectangle(Point.Empty, mpobjProject.Size)
-        ' This runs before ncsizTemp is reset below, so the scroll range uses the ruler size from
+        ' This runs before ncsizRuler is reset below, so the scroll range uses the ruler size from
         ' the previous paint.
         UpdateScrollBars()
 
         ' Set back color and attributes
-        ncsizTemp = New Size
+        ncsizRuler = New Size
         obj2DGraphic.Clear(Color.LightGray)
         obj2DGraphic.ScaleTransform(CSng(Zoom), CSng(Zoom))
         DrawRuler(obj2DGraphic, objRectangleClip)
@@ -534,8 +534,8 @@ Partial Public Class FormDesigner
                 End If
 
                 If mpblnDoMovingEdges Then
-                    obj2DGraphic.FillRectangle(mpobjBrushLevel0, ngSelectionStartPoint)
-                    obj2DGraphic.DrawRectangle(mpobjPenLevel0, ngSelectionStartPoint)
+                    obj2DGraphic.FillRectangle(mpobjBrushLevel0, ngSelectionBand)
+                    obj2DGraphic.DrawRectangle(mpobjPenLevel0, ngSelectionBand)
                 End If
 
                 If mpobjProject.Settings.ShowLinks OrElse ncblnDoLink OrElse ncblnDoUnlink Then
@@ -594,9 +594,9 @@ Partial Public Class FormDesigner
             RaiseEvent PostRenderWithTranslation(sender, e)
 
             If ncblnDoLink AndAlso mpobjItemForLinking IsNot Nothing Then
-                obj2DGraphic.DrawLine(mpobjPenLevel1, New Point(CInt(mpobjItemForLinking.Location.X + mpobjItemForLinking.Size.Width / 2), CInt(mpobjItemForLinking.Location.Y + mpobjItemForLinking.Size.Height / 2)), mpptDrawLinkPoint1)
+                obj2DGraphic.DrawLine(mpobjPenLevel1, New Point(CInt(mpobjItemForLinking.Location.X + mpobjItemForLinking.Size.Width / 2), CInt(mpobjItemForLinking.Location.Y + mpobjItemForLinking.Size.Height / 2)), mpptDrawLinkPoint)
                 obj2DGraphic.DrawRectangle(mpobjPenLevel1, mpobjItemForLinking.Bounds)
-                Dim oRectangle = New Rectangle(mpptDrawLinkPoint1, ncsizELinkMaxSize)
+                Dim oRectangle = New Rectangle(mpptDrawLinkPoint, ncsizHitProbe)
                 ' While a link is pending, only the topmost type under the cursor box is
                 ' highlighted.
                 For Each oItem In mpobjProject.GetAllFieldTypes(True).OrderByDescending(Function(oType) oType.ZOrder)
@@ -611,7 +611,7 @@ Partial Public Class FormDesigner
             obj2DGraphic.ResetClip()
             obj2DGraphic.ResetTransform()
             obj2DGraphic.ScaleTransform(CSng(Zoom), CSng(Zoom))
-            obj2DGraphic.DrawRectangle(Pens.LightGray, ncsizTemp.Width, ncsizTemp.Height, mpobjProject.Size.Width + ncptDesignerOffset.X, mpobjProject.Size.Height + ncptDesignerOffset.Y)
+            obj2DGraphic.DrawRectangle(Pens.LightGray, ncsizRuler.Width, ncsizRuler.Height, mpobjProject.Size.Width + ncptDesignerOffset.X, mpobjProject.Size.Height + ncptDesignerOffset.Y)
 
             ' Draw Scrollbars
             If mblnShowScrollbars Then
@@ -638,7 +638,7 @@ Partial Public Class FormDesigner
     ''' Only TypeValueBase carries a read-only flag for navigation, so other types count as
     ''' editable.
     ''' </summary>
-    Private Function ReadOnlyResults(oFieldType As FieldType) As Boolean
+    Private Function IsReadOnlyValue(oFieldType As FieldType) As Boolean
         If TypeOf oFieldType Is TypeValueBase Then Return CType(oFieldType, TypeValueBase).ReadOnly
         Return False
     End Function
@@ -648,13 +648,13 @@ Partial Public Class FormDesigner
         If VerticalScrollBar.Enabled Then
             ' The range is the zoomed overflow plus three ruler bands plus 128. For example, a
             ' page 1000 high at zoom 1 with 600 visible and a ruler of 20 gives 588.
-            VerticalScrollBar.Maximum = CType(mpobjProject.Size.Height * mpsngCurrentZoom - DisplayRectangle.Height + ncsizTemp.Height * 3 + (128), Integer)
+            VerticalScrollBar.Maximum = CType(mpobjProject.Size.Height * mpsngCurrentZoom - DisplayRectangle.Height + ncsizRuler.Height * 3 + (128), Integer)
             VerticalScrollBar.Minimum = 0
         End If
 
         HorizontalScrollBar.Enabled = DisplayRectangle.Width < mpobjProject.Size.Width * mpsngCurrentZoom
         If HorizontalScrollBar.Enabled Then
-            HorizontalScrollBar.Maximum = CType(mpobjProject.Size.Width * mpsngCurrentZoom - DisplayRectangle.Width + ncsizTemp.Width * 3 + (128), Integer)
+            HorizontalScrollBar.Maximum = CType(mpobjProject.Size.Width * mpsngCurrentZoom - DisplayRectangle.Width + ncsizRuler.Width * 3 + (128), Integer)
             HorizontalScrollBar.Minimum = 0
         End If
 
@@ -694,12 +694,12 @@ Partial Public Class FormDesigner
         If Not mpblnDoMovingEdges Then Return
 
         If Project.Settings.ShowGuides AndAlso Mode = Modes.Design Then
-            Using objector As New Pen(Project.Settings.GuidesColor)
-                objGraphics.DrawLine(objector, 0, ngMovingRectangle.Top, mpobjProject.Size.Width, ngMovingRectangle.Top)
-                objGraphics.DrawLine(objector, 0, ngMovingRectangle.Bottom, mpobjProject.Size.Width, ngMovingRectangle.Bottom)
+            Using guidesPen As New Pen(Project.Settings.GuidesColor)
+                objGraphics.DrawLine(guidesPen, 0, ngMovingRectangle.Top, mpobjProject.Size.Width, ngMovingRectangle.Top)
+                objGraphics.DrawLine(guidesPen, 0, ngMovingRectangle.Bottom, mpobjProject.Size.Width, ngMovingRectangle.Bottom)
 
-                objGraphics.DrawLine(objector, ngMovingRectangle.Left, 0, ngMovingRectangle.Left, mpobjProject.Size.Height)
-                objGraphics.DrawLine(objector, ngMovingRectangle.Right, 0, ngMovingRectangle.Right, mpobjProject.Size.Height)
+                objGraphics.DrawLine(guidesPen, ngMovingRectangle.Left, 0, ngMovingRectangle.Left, mpobjProject.Size.Height)
+                objGraphics.DrawLine(guidesPen, ngMovingRectangle.Right, 0, ngMovingRectangle.Right, mpobjProject.Size.Height)
             End Using
         End If
 
@@ -756,16 +756,16 @@ Partial Public Class FormDesigner
             'Ensure one draw
             If rulerjmp = 0 Then rulerjmp = 10 : unitjmp = rulerjmp * 5
             sformat.Alignment = StringAlignment.Far
-            ncsizTemp = TextRenderer.MeasureText("88888", Project.Settings.RulerFont)
+            ncsizRuler = TextRenderer.MeasureText("88888", Project.Settings.RulerFont)
             ' Snaps the ruler band down to a grid multiple and then adds 5. For example, text of
             ' 38x13 with a 10x10 grid gives 35x15. GridSize components must be nonzero, because
             ' integer Mod by zero throws.
-            ncsizTemp.Width -= ncsizTemp.Width Mod Project.Settings.GridSize.Width
-            ncsizTemp.Height -= ncsizTemp.Height Mod Project.Settings.GridSize.Height
-            ncsizTemp.Width += 5 : ncsizTemp.Height += 5
-            FillNoContent(objGraphics, New Rectangle(Point.Empty, mpobjProject.Size + ncsizTemp))
+            ncsizRuler.Width -= ncsizRuler.Width Mod Project.Settings.GridSize.Width
+            ncsizRuler.Height -= ncsizRuler.Height Mod Project.Settings.GridSize.Height
+            ncsizRuler.Width += 5 : ncsizRuler.Height += 5
+            FillNoContent(objGraphics, New Rectangle(Point.Empty, mpobjProject.Size + ncsizRuler))
             position = 0
-            For ndraw = ncsizTemp.Width To mpobjProject.Size.Width + ncsizTemp.Width Step rulerjmp
+            For ndraw = ncsizRuler.Width To mpobjProject.Size.Width + ncsizRuler.Width Step rulerjmp
                 If (position > 0) Then
                     'horizontal ruler
                     Dim intDraw = ndraw + ncptDesignerOffset.X
@@ -773,7 +773,7 @@ Partial Public Class FormDesigner
                     ' a third of the band and even ones a quarter, for example 5 and 3 pixels in a
                     ' 15-pixel band. Only the offset along the ruler's own axis applies, so the
                     ' ruler stays at the edge while scrolling.
-                    objGraphics.DrawLine(Pens.LightGray, intDraw, ncsizTemp.Height - 1, intDraw, If(position Mod 50 = 0, 0, ncsizTemp.Height - ncsizTemp.Height \ If((position - rulerjmp) Mod (rulerjmp * 2) = 0, 3, 4)))
+                    objGraphics.DrawLine(Pens.LightGray, intDraw, ncsizRuler.Height - 1, intDraw, If(position Mod 50 = 0, 0, ncsizRuler.Height - ncsizRuler.Height \ If((position - rulerjmp) Mod (rulerjmp * 2) = 0, 3, 4)))
                     If (position Mod unitjmp = 0) Then
                         If (Project.Settings.Unit = LabEngine.Project.DesignerSettings.Units.Pixels) Then
                             objGraphics.DrawString(position.ToString(), Project.Settings.RulerFont, Brushes.Black, intDraw - 2, -2, sformat)
@@ -790,10 +790,10 @@ Partial Public Class FormDesigner
             sformat.FormatFlags = StringFormatFlags.DirectionVertical
             position = 0
 
-            For ndraw = ncsizTemp.Height To mpobjProject.Size.Height + ncsizTemp.Height Step rulerjmp
+            For ndraw = ncsizRuler.Height To mpobjProject.Size.Height + ncsizRuler.Height Step rulerjmp
                 If (position > 0) Then
                     Dim intDraw = ndraw + ncptDesignerOffset.Y
-                    objGraphics.DrawLine(Pens.LightGray, ncsizTemp.Width - 1, intDraw, If(position Mod 50 = 0, 0, ncsizTemp.Width - ncsizTemp.Width \ If((position - rulerjmp) Mod (rulerjmp * 2) = 0, 3, 4)) - 1, intDraw)
+                    objGraphics.DrawLine(Pens.LightGray, ncsizRuler.Width - 1, intDraw, If(position Mod 50 = 0, 0, ncsizRuler.Width - ncsizRuler.Width \ If((position - rulerjmp) Mod (rulerjmp * 2) = 0, 3, 4)) - 1, intDraw)
 
                     If (position Mod unitjmp = 0) Then
                         If (Project.Settings.Unit = LabEngine.Project.DesignerSettings.Units.Pixels) Then
@@ -806,10 +806,10 @@ Partial Public Class FormDesigner
                 End If
                 position += rulerjmp
             Next ndraw
-            objGraphics.FillRectangle(Brushes.White, New Rectangle(Point.Empty, ncsizTemp))
+            objGraphics.FillRectangle(Brushes.White, New Rectangle(Point.Empty, ncsizRuler))
             ' Later drawing starts inside the page, past the ruler band. Without a ruler,
-            ' ncsizTemp stays empty and no shift happens.
-            objGraphics.TranslateTransform(ncsizTemp.Width, ncsizTemp.Height)
+            ' ncsizRuler stays empty and no shift happens.
+            objGraphics.TranslateTransform(ncsizRuler.Width, ncsizRuler.Height)
         Else
             FillNoContent(objGraphics, New Rectangle(Point.Empty, mpobjProject.Size))
         End If
@@ -843,16 +843,16 @@ Partial Public Class FormDesigner
     ''' </summary>
     Private Sub FormDesigner_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
         Dim pt As Point = ConvertPointToMatrixScale(e.Location)
-        mpptTemp = pt
-        mpptDrawLinkPoint2 = pt
+        mpptDragPoint = pt
+        mpptMouseDownPoint = pt
         If myMode = Modes.Design Then
             UpdateCurrentMovingEdge(pt)
-            If mptCurrentMovingEdge = ResizeHandle.None2 Then
-                Draw(pt)
+            If mptCurrentMovingEdge = ResizeHandle.None Then
+                SelectItemAt(pt)
                 If ncliSelectedItems.Count > 0 Then mptCurrentMovingEdge = ResizeHandle.Move
             End If
         ElseIf myMode = Modes.Run Then
-            Draw(pt)
+            SelectItemAt(pt)
         End If
         Focus()
     End Sub
@@ -863,31 +863,31 @@ Partial Public Class FormDesigner
     ''' </summary>
     Private Sub FormDesigner_MouseMove(sender As Object, e As MouseEventArgs) Handles Me.MouseMove
         Dim pt As Point = ConvertPointToMatrixScale(e.Location)
-        mpptDrawLinkPoint1 = pt
+        mpptDrawLinkPoint = pt
         If ncblnDoLink Then Invalidate()
         If myMode <> Modes.Design Then Return
         If e.Button <> Windows.Forms.MouseButtons.Left Then
             UpdateCurrentMovingEdge(pt)
             Return
         End If
-        If Not mpblnDoMovingEdges AndAlso pt = mpptDrawLinkPoint2 Then Return
+        If Not mpblnDoMovingEdges AndAlso pt = mpptMouseDownPoint Then Return
         mpblnDoMovingEdges = True
-        If mptCurrentMovingEdge = ResizeHandle.None2 Then
-            Dim s As Point = mpptDrawLinkPoint2
-            ngSelectionStartPoint = Rectangle.FromLTRB(Math.Min(s.X, pt.X), Math.Min(s.Y, pt.Y), Math.Max(s.X, pt.X), Math.Max(s.Y, pt.Y))
+        If mptCurrentMovingEdge = ResizeHandle.None Then
+            Dim s As Point = mpptMouseDownPoint
+            ngSelectionBand = Rectangle.FromLTRB(Math.Min(s.X, pt.X), Math.Min(s.Y, pt.Y), Math.Max(s.X, pt.X), Math.Max(s.Y, pt.Y))
         ElseIf ncliSelectedItems.Count > 0 AndAlso mptCurrentMovingEdge <> ResizeHandle.Pivot Then
             ' Handles 1 to 9 read as a 3x3 grid: column 0/2 moves the left/right edge, row 0/2 the
             ' top/bottom edge, and the centre (Move) shifts the whole selection.
             Dim col As Integer = (mptCurrentMovingEdge - 1) Mod 3, row As Integer = (mptCurrentMovingEdge - 1) \ 3
             Dim cur As Rectangle = ncliSelectedItems.Select(Function(o) o.Bounds).Aggregate(AddressOf Rectangle.Union)
-            Dim dx As Integer = pt.X - mpptTemp.X, dy As Integer = pt.Y - mpptTemp.Y
+            Dim dx As Integer = pt.X - mpptDragPoint.X, dy As Integer = pt.Y - mpptDragPoint.Y
             If mpobjProject.Settings.SnapToGrid Then
                 ' The dragged edge lands on the grid, rounded as a dropped field's location is.
                 Dim ex As Integer = If(col = 2, cur.Right, cur.Left) + dx, ey As Integer = If(row = 2, cur.Bottom, cur.Top) + dy
                 dx = ex - ex Mod mpobjProject.Settings.GridSize.Width - If(col = 2, cur.Right, cur.Left)
                 dy = ey - ey Mod mpobjProject.Settings.GridSize.Height - If(row = 2, cur.Bottom, cur.Top)
             End If
-            mpptTemp.Offset(dx, dy)
+            mpptDragPoint.Offset(dx, dy)
             For Each oItem In ncliSelectedItems
                 ' A part whose field is selected too moves with its field.
                 If TypeOf oItem Is FieldType AndAlso ncliSelectedItems.Contains(CType(oItem, FieldType).Parent) Then Continue For
@@ -915,11 +915,11 @@ Partial Public Class FormDesigner
                 AddStatusToList()
                 ' A band of zero width selects nothing and is kept. Only FieldTypes are picked,
                 ' never whole Fields, and the rectangle rebuilt below equals the band itself.
-                If ngSelectionStartPoint.Width > 0 Then
+                If ngSelectionBand.Width > 0 Then
                     ncliSelectedItems.Clear()
                     For Each childItem In ncdicAllItems
-                        Dim tlPoint As Point = ngSelectionStartPoint.Location
-                        Dim brPoint As Point = New Point(ngSelectionStartPoint.Right, ngSelectionStartPoint.Bottom)
+                        Dim tlPoint As Point = ngSelectionBand.Location
+                        Dim brPoint As Point = New Point(ngSelectionBand.Right, ngSelectionBand.Bottom)
                         brPoint.X -= tlPoint.X
                         brPoint.Y -= tlPoint.Y
                         Dim moRectangle = New Rectangle(tlPoint, CType(brPoint, Size))
@@ -927,7 +927,7 @@ Partial Public Class FormDesigner
                             ncliSelectedItems.Add(childItem.Key)
                         End If
                     Next childItem
-                    ngSelectionStartPoint = Rectangle.Empty
+                    ngSelectionBand = Rectangle.Empty
                 End If
             ElseIf e.Button = Windows.Forms.MouseButtons.Right Then
                 ' Outside rubber-band mode, the right button opens the field menu.
@@ -946,7 +946,7 @@ Partial Public Class FormDesigner
                 If TypeOf ncliSelectedItems(0) Is FieldType Then
                     Dim TmpFieldType As FieldType = CType(ncliSelectedItems(0), FieldType)
 
-                    Dim MousePoint As New Rectangle(mpptTemp, ncsizELinkMaxSize)
+                    Dim MousePoint As New Rectangle(mpptDragPoint, ncsizHitProbe)
                     Select Case TmpFieldType.Type
                         ' Text and range fields open their editor only when the click falls on the
                         ' value area; other types open on any click.
@@ -1134,9 +1134,9 @@ Partial Public Class FormDesigner
                         EditComboBox.DroppedDown = True
                     Case Multi.SelectionMode.Multiple
                         ' Items and ValuesBounds are index-aligned. The item whose bounds meet the
-                        ' probe at mpptTemp becomes the value, and a click between items changes
-                        ' nothing.
-                        Dim boundsValue As New Rectangle(mpptTemp, ncsizELinkMaxSize)
+                        ' probe at mpptDragPoint becomes the value, and a click between items
+                        ' changes nothing.
+                        Dim boundsValue As New Rectangle(mpptDragPoint, ncsizHitProbe)
                         For iValues As Integer = 0 To tmpMulti.ValuesBounds.Count - 1
                             If tmpMulti.ValuesBounds(iValues).IntersectsWith(boundsValue) Then
                                 tmpMulti.Value = tmpMulti.Items(iValues).Value
@@ -1151,28 +1151,28 @@ Partial Public Class FormDesigner
             ' Selecting all lets typing replace the old value.
             EditTextBox.SelectAll()
         ElseIf EditComboBox.Visible Then
-            Dim f = EditComboBox.Focus()
+            EditComboBox.Focus()
         End If
     End Sub
 
     ''' <summary>
     ''' Selects the topmost item found at the given point
     ''' </summary>
-    Private Sub Draw(ByVal ptLocation As Point)
+    Private Sub SelectItemAt(ByVal ptLocation As Point)
         ncliSelectedItems.Clear()
         ' Fields are searched from the highest ZOrder down. Within a field a type wins over the
         ' field's own rectangle, and the first field with any hit ends the search.
         For Each oField In mpobjProject.Fields.OrderByDescending(Function(oSortField) oSortField.ZOrder)
             Dim oRectangle As Rectangle
             For Each oFieldType In oField.Types.OrderByDescending(Function(oSortType) oSortType.ZOrder)
-                oRectangle = New Rectangle(ptLocation, ncsizELinkMaxSize)
+                oRectangle = New Rectangle(ptLocation, ncsizHitProbe)
                 If oFieldType.Bounds.IntersectsWith(oRectangle) Then
                     ncliSelectedItems.Add(oFieldType)
                     Exit For
                 End If
             Next
             If ncliSelectedItems.Count > 0 Then Return
-            oRectangle = New Rectangle(ptLocation, ncsizELinkMaxSize)
+            oRectangle = New Rectangle(ptLocation, ncsizHitProbe)
             If oField.Bounds(True).IntersectsWith(oRectangle) Then
                 ncliSelectedItems.Add(oField)
                 Return
@@ -1231,8 +1231,8 @@ Partial Public Class FormDesigner
     End Sub
 
     Private Sub UpdateCurrentMovingEdge(ByVal ptLocation As Point)
-        Dim oRectangle As New Rectangle(ptLocation, ncsizELinkMaxSize)
-        mptCurrentMovingEdge = ResizeHandle.None2
+        Dim oRectangle As New Rectangle(ptLocation, ncsizHitProbe)
+        mptCurrentMovingEdge = ResizeHandle.None
         For Each oEdge In mdicMovingEdges
             ' Disabled handles are skipped, so with a Field in the selection only the move handle
             ' responds.
@@ -1245,7 +1245,7 @@ Partial Public Class FormDesigner
         Next
 
         Select Case mptCurrentMovingEdge
-            Case ResizeHandle.None2
+            Case ResizeHandle.None
                 Cursor = Cursors.Arrow
             Case ResizeHandle.TopLeft, ResizeHandle.BottomRight
                 Cursor = Cursors.SizeNWSE
@@ -1273,7 +1273,7 @@ Partial Public Class FormDesigner
         ' and the scroll offset. For example, zoom 2, client point (100, 60), ruler 40x20 and
         ' offset (0, -30) give (50, 30) and then (10, 40). The ruler size is whatever the last
         ' paint measured.
-        points(0).Offset(0 - ncsizTemp.Width - ncptDesignerOffset.X, 0 - ncsizTemp.Height - ncptDesignerOffset.Y)
+        points(0).Offset(0 - ncsizRuler.Width - ncptDesignerOffset.X, 0 - ncsizRuler.Height - ncptDesignerOffset.Y)
         Return points(0)
     End Function
 
@@ -1308,7 +1308,7 @@ Partial Public Class FormDesigner
                     Dim dblValue As Double
                     ' An entry that does not parse is stored as "0", since TryParse leaves 0 in
                     ' the output on failure.
-                    Dim blnParsed = Double.TryParse(EditTextBox.Text, dblValue)
+                    Double.TryParse(EditTextBox.Text, dblValue)
                     CType(oFieldType, FieldTypes.Range).Value = CStr(dblValue)
             End Select
         ElseIf EditComboBox.Visible Then
@@ -1328,7 +1328,7 @@ Partial Public Class FormDesigner
             RunCloseEditor()
             EditTextBox.Visible = False
 
-            Dim llFocus = Focus()
+            Focus()
             ' Enter commits the value and moves to the next tab-stop, editable field type below.
             ' Only text, range and single-choice types reopen an editor.
             Dim poSonFieldType = GetFieldTypeByDirection(ncliSelectedItems(0), SearchDirection.Down, True)
@@ -1455,7 +1455,7 @@ Partial Public Class FormDesigner
                 ' gap, and Increase or Decrease shifts it by one grid cell. For example, spans
                 ' 0-50, 60-100 and 130-150 give gaps 10 and 30, so the third item moves to 110.
                 For i As Integer = 1 To selectedItems.Count - 1
-                    smallJump = Math.Min(smallJump, CType(selectedItems(i), BaseItem).Bounds.Left - CType(selectedItems(i - 1), BaseItem).Bounds.Right)
+                    smallJump = Math.Min(smallJump, selectedItems(i).Bounds.Left - selectedItems(i - 1).Bounds.Right)
                 Next
 
                 Select Case aMode
@@ -1469,7 +1469,7 @@ Partial Public Class FormDesigner
                  ItemsFormatMode.VerticalIncrease,
                  ItemsFormatMode.VerticalDecrease
                 For i As Integer = 1 To selectedItems.Count - 1
-                    smallJump = Math.Min(smallJump, CType(selectedItems(i), BaseItem).Bounds.Top - CType(selectedItems(i - 1), BaseItem).Bounds.Bottom)
+                    smallJump = Math.Min(smallJump, selectedItems(i).Bounds.Top - selectedItems(i - 1).Bounds.Bottom)
                 Next
 
                 Select Case aMode
@@ -1557,13 +1557,13 @@ Partial Public Class FormDesigner
     ''' </summary>
     Public ReadOnly Property [CanUndo]() As Boolean
         Get
-            Return mint > 0
+            Return mintHistoryIndex > 0
         End Get
     End Property
 
     Public ReadOnly Property [CanRedo]() As Boolean
         Get
-            Return mint < mlistProjects.Count - 1
+            Return mintHistoryIndex < mlistProjects.Count - 1
         End Get
     End Property
 
@@ -1580,20 +1580,20 @@ Partial Public Class FormDesigner
     Public Sub EditSelected(ByVal aMode As EditOperation)
         Select Case aMode
             Case EditOperation.Undo
-                If mint > 0 Then
-                    mint -= 1
+                If mintHistoryIndex > 0 Then
+                    mintHistoryIndex -= 1
                     ' A copy of the stored snapshot becomes the live project, so edits made after
                     ' an undo leave the history entry as it was. ProjectChanged is not raised here.
-                    mpobjProject = CType(mlistProjects(mint).Clone, Project)
+                    mpobjProject = CType(mlistProjects(mintHistoryIndex).Clone, Project)
                     mpobjProject.HasChanged = True
                     AddProjectHandling()
                     ncliSelectedItems.Clear()
                     RaiseEvent SelectionChanged(Me, New System.EventArgs())
                 End If
             Case EditOperation.Redo
-                If mint < mlistProjects.Count - 1 Then
-                    mint += 1
-                    mpobjProject = CType(mlistProjects(mint).Clone, Project)
+                If mintHistoryIndex < mlistProjects.Count - 1 Then
+                    mintHistoryIndex += 1
+                    mpobjProject = CType(mlistProjects(mintHistoryIndex).Clone, Project)
                     mpobjProject.HasChanged = True
                     AddProjectHandling()
                     ncliSelectedItems.Clear()
@@ -1610,7 +1610,7 @@ Partial Public Class FormDesigner
             Case EditOperation.Paste
                 ' Pasting needs at most one target; with none, the types go into new fields.
                 If ncliSelectedItems.Count > 1 Then
-                    Dim resp = MsgBox("Select a single parent", MsgBoxStyle.Information, "Info")
+                    MsgBox("Select a single parent", MsgBoxStyle.Information, "Info")
                     Exit Sub
                 End If
 
@@ -1673,17 +1673,17 @@ Partial Public Class FormDesigner
                         Dim oFieldType As FieldType = CType(oItem, FieldType)
                         ' A field left without types is removed entirely.
                         If oFieldType.Parent.Types.Count = 1 Then
-                            Dim temp = mpobjProject.Fields.Remove(CType(oFieldType.Parent, Field))
+                            mpobjProject.Fields.Remove(oFieldType.Parent)
                         Else
-                            Dim temp = oFieldType.Parent.Types.Remove(CType(oFieldType, FieldType))
+                            oFieldType.Parent.Types.Remove(oFieldType)
                         End If
                     ElseIf TypeOf oItem Is Field Then
-                        Dim temp = mpobjProject.Fields.Remove(CType(oItem, Field))
+                        mpobjProject.Fields.Remove(CType(oItem, Field))
                     End If
                 Next
                 ncliSelectedItems.Clear()
                 Cursor = Cursors.Arrow
-                mptCurrentMovingEdge = ResizeHandle.None2
+                mptCurrentMovingEdge = ResizeHandle.None
         End Select
         RaiseEvent SelectionChanged(Me, New System.EventArgs())
         Invalidate()
@@ -1749,21 +1749,21 @@ Partial Public Class FormDesigner
         If mpblnDoMovingEdges Then Return
         If Not mblnRecordHistory Then Return
 
-        mint += 1
+        mintHistoryIndex += 1
         ' The history is capped at 100 entries. When the index reaches 100, the oldest snapshot is
         ' dropped and the index steps back. For example, with 100 snapshots and index 99, the
         ' clone lands at index 99 again.
-        If mint = 100 Then
+        If mintHistoryIndex = 100 Then
             Dim projs = mlistProjects.ToArray
             Array.Copy(projs, 1, projs, 0, projs.Length - 1)
             Array.Resize(projs, projs.Length - 1)
             mlistProjects.Clear()
             mlistProjects.AddRange(projs)
-            mint -= 1
+            mintHistoryIndex -= 1
         Else
-            ' Trims the pending redo snapshots, so the clone lands exactly at mint. For example,
-            ' 3 entries and mint 2 become mint 3 with the clone at index 3.
-            While mint < mlistProjects.Count
+            ' Trims the pending redo snapshots, so the clone lands exactly at mintHistoryIndex. For
+            ' example, 3 entries and index 2 become index 3 with the clone at index 3.
+            While mintHistoryIndex < mlistProjects.Count
                 mlistProjects.Remove(mlistProjects.Last)
             End While
         End If
@@ -1806,7 +1806,7 @@ Partial Public Class FormDesigner
                         If StopAtFirstField Then
                             If TypeOf item.Key Is FieldType Then
                                 Dim fieldZ = CType(item.Key, FieldType)
-                                If fieldZ.TabStop AndAlso Not ReadOnlyResults(fieldZ) Then
+                                If fieldZ.TabStop AndAlso Not IsReadOnlyValue(fieldZ) Then
                                     Return CType(item.Key, FieldType)
                                 End If
                             End If
@@ -1863,7 +1863,7 @@ Partial Public Class FormDesigner
 
         If mblnControlPressed Then
             mpsngCurrentZoom += delta / 1000
-            mpsngCurrentZoom = Math.Max(CDbl(mdblZoom), mpsngCurrentZoom)
+            mpsngCurrentZoom = Math.Max(mdblMinZoom, mpsngCurrentZoom)
             Invalidate()
         Else
             If VerticalScrollBar.Enabled Then
