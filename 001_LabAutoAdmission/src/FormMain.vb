@@ -398,17 +398,17 @@ Public Class FormMain
     folderAction = FolderActions.Unknown
     Log(LogEntryTypes.INFO, "Parsing CSV Files")
 
-    Dim fi As FileInfo() = Nothing
+    Dim csvFiles As FileInfo() = Nothing
     Try
       folderAction = FolderActions.ListCSVFiles
       Dim di As New IO.DirectoryInfo(settings.MonitoringFolder)
-      fi = di.GetFiles("*.csv")
+      csvFiles = di.GetFiles("*.csv")
     Catch ex As Exception
       Log(LogEntryTypes.ERRN, "Error getting list of files: " & ex.Message)
       Exit Sub
     End Try
 
-    If fi.Count = 0 Then
+    If csvFiles.Count = 0 Then
       Exit Sub
     End If
 
@@ -421,35 +421,35 @@ Public Class FormMain
       Exit Sub
     End Try
 
-    For Each txt In fi
+    For Each csvFile In csvFiles
 
       If abortAllThreads Then
         Log(LogEntryTypes.WARN, "Aborting...")
         Exit For
       End If
 
-      Log(LogEntryTypes.INFO, "Parsing: " & txt.Name)
-      If Not txt.Exists Then
+      Log(LogEntryTypes.INFO, "Parsing: " & csvFile.Name)
+      If Not csvFile.Exists Then
         Log(LogEntryTypes.ERRN, "File unexpectedly deleted")
         Continue For
       End If
-      Dim logEntries As String()
+      Dim lines As String()
       Try
         folderAction = FolderActions.ReadCSVFile
-        logEntries = IO.File.ReadAllLines(txt.FullName)
+        lines = IO.File.ReadAllLines(csvFile.FullName)
       Catch ex As Exception
-        Log(LogEntryTypes.ERRN, "Unable to Parse '" & txt.Name & "': " & ex.Message)
+        Log(LogEntryTypes.ERRN, "Unable to Parse '" & csvFile.Name & "': " & ex.Message)
         Continue For
       End Try
 
-      For Each logEntry In logEntries
+      For Each line In lines
 
         ' Change detection is off while entities are added and on again just before SaveChanges,
         ' so the save picks them up. Each line is committed on its own; a line left with Continue
         ' For skips this save, and whatever it already added goes out with the next saved line.
         db.Data.Configuration.AutoDetectChangesEnabled = False
 
-        fields = ParseLine(logEntry)
+        fields = ParseLine(line)
         ' Only the first two fields are read; extra fields are ignored.
         If fields.Count >= 3 Then
 
@@ -502,14 +502,14 @@ Public Class FormMain
           End Try
 
         Else
-          Log(LogEntryTypes.ERRN, "Invalid parameter count at line: '" & logEntry & "'")
+          Log(LogEntryTypes.ERRN, "Invalid parameter count at line: '" & line & "'")
         End If
 
         db.Data.Configuration.AutoDetectChangesEnabled = True
         Try
           db.Data.SaveChanges()
         Catch ex As Exception
-          Log(LogEntryTypes.ERRN, "Error saving line: '" & logEntry & "': " & ex.Message)
+          Log(LogEntryTypes.ERRN, "Error saving line: '" & line & "': " & ex.Message)
         End Try
 
       Next
@@ -518,9 +518,9 @@ Public Class FormMain
         folderAction = FolderActions.DeleteCSVFile
         ' The file is deleted once all its lines are tried, even if some were rejected; those
         ' survive only in the log.
-        IO.File.Delete(txt.FullName)
+        IO.File.Delete(csvFile.FullName)
       Catch ex As Exception
-        Log(LogEntryTypes.ERRN, "Error deleting file: '" & txt.Name & "'")
+        Log(LogEntryTypes.ERRN, "Error deleting file: '" & csvFile.Name & "'")
       End Try
       Thread.Sleep(10)
 
