@@ -253,7 +253,7 @@ Public Class FormMain
                         Sub()
                             If Not exists Then
                                 Dim control = New UserControlClientUI(message, loggedInOperator.id)
-                                AddHandler control.ClientCalled, AddressOf CallClientUI_Click
+                                AddHandler control.ClientCalled, AddressOf ClientUI_ClientCalled
 
                                 Me.FlowLayoutPanelContainer.Controls.Add(control)
                                 Me.FlowLayoutPanelContainer.Controls.SetChildIndex(control, i)
@@ -321,7 +321,7 @@ Public Class FormMain
         Loop
     End Sub
 
-    Private Sub ButtonCall_Click(sender As Object, e As EventArgs) Handles ButtonCallNext.Click
+    Private Sub ButtonCallNext_Click(sender As Object, e As EventArgs) Handles ButtonCallNext.Click
         Me.ButtonCallNext.Enabled = False
         Me.ButtonCallNext.Tag = False
 
@@ -350,7 +350,7 @@ Public Class FormMain
         Return False
     End Function
 
-    Private Sub CallClientUI_Click(sender As Object, e As EventArgs)
+    Private Sub ClientUI_ClientCalled(sender As Object, e As EventArgs)
         Dim callControl = DirectCast(sender, UserControlClientUI)
 
         For Each child As UserControlClientUI In Me.FlowLayoutPanelContainer.Controls
