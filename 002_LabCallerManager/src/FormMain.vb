@@ -177,8 +177,6 @@ Public Class FormMain
             messages.AddRange(operatorCalls)
             messages.AddRange(waitingMessages)
 
-            Dim controlsCount As Integer = Me.FlowLayoutPanelContainer.Controls.Count
-
             ' A control stays only while its message is in either list; all others are closed and
             ' removed below.
             For Each child In Me.FlowLayoutPanelContainer.Controls
