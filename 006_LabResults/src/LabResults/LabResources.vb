@@ -221,7 +221,7 @@ Partial Friend NotInheritable Class MySettings
         ' Values changed during the session reach disk only when SaveMySettingsOnExit is set;
         ' otherwise they are lost at shutdown unless saved elsewhere.
         If My.Application.SaveMySettingsOnExit Then
-            Global.LabResults.SettingsAccessor.Settings.Save()
+            My.Settings.Save()
         End If
     End Sub
 #End If
@@ -294,10 +294,10 @@ Partial Friend NotInheritable Class MySettings
 End Class
 End Namespace
 
-Namespace LabResults
+Namespace My
 <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
  Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
-Friend Module SettingsAccessor
+Friend Module MySettingsProperty
 
     <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")> _
     Friend ReadOnly Property Settings() As Global.My.MySettings
