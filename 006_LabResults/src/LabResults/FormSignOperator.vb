@@ -45,7 +45,7 @@ Public Class FormSignOperator
         End Get
     End Property
 
-    Private Sub ButtonCancel_Click(sender As Object, e As EventArgs) Handles CancelActionButton.Click
+    Private Sub CancelActionButton_Click(sender As Object, e As EventArgs) Handles CancelActionButton.Click
         DialogResult = DialogResult.Cancel
         Close()
     End Sub
