@@ -81,7 +81,7 @@ Partial Public Class FormMain
             .Tag = StringDecoder.GetString(1956)
         End With
 
-        Dim X As ListViewItem = AdvancedListViewTaxes.Items.Add(Item)
+        AdvancedListViewTaxes.Items.Add(Item)
         Item.Selected = True
         Item.EnsureVisible()
 
@@ -126,7 +126,7 @@ Partial Public Class FormMain
             sqlConnection = New MySqlConnection(String.Format(StringDecoder.GetString(4349), TbHost.Text, TbUserName.Text, TbPassword.Text, TbDatabase.Text))
             sqlConnection.Open()
         Catch ex As Exception
-            Dim x = MsgBox(StringDecoder.GetString(4452) & ex.Message, MsgBoxStyle.Exclamation)
+            MsgBox(StringDecoder.GetString(4452) & ex.Message, MsgBoxStyle.Exclamation)
             ' A failed connection is disposed and cleared here, so the Finally block shows the
             ' success message only when Open succeeded.
             If sqlConnection IsNot Nothing Then
@@ -135,7 +135,7 @@ Partial Public Class FormMain
             sqlConnection = Nothing
         Finally
             If sqlConnection IsNot Nothing Then
-                Dim x = MsgBox(StringDecoder.GetString(4505), MsgBoxStyle.Information)
+                MsgBox(StringDecoder.GetString(4505), MsgBoxStyle.Information)
                 sqlConnection.Dispose()
             End If
         End Try
@@ -165,7 +165,7 @@ Partial Public Class FormMain
             _speechSynthesizer.Rate = TrackBarVoiceRate.Value - 10
             _speechSynthesizer.Speak(TextBoxTestVoicePrompt.Text)
         Catch ex As Exception
-            Dim x = MsgBox(ex.Message, MsgBoxStyle.Information, StringDecoder.GetString(4560))
+            MsgBox(ex.Message, MsgBoxStyle.Information, StringDecoder.GetString(4560))
         End Try
     End Sub
 
@@ -180,7 +180,7 @@ Partial Public Class FormMain
             ' 2 + 1 = 3.
             .SelectionStart = .Text.IndexOf(txt, BK) + txt.Length
             .SelectionLength = 0
-            Dim x = .Focus()
+            .Focus()
         End With
     End Sub
 
@@ -276,7 +276,7 @@ Partial Public Class FormMain
             Try
                 .Start()
             Catch ex As Exception
-                Dim yn = MsgBox(StringDecoder.GetString(5117) & ex.Message, MsgBoxStyle.Critical)
+                MsgBox(StringDecoder.GetString(5117) & ex.Message, MsgBoxStyle.Critical)
                 ' If the process fails to start, the application stays open. It exits only after a
                 ' successful start.
                 Exit Sub

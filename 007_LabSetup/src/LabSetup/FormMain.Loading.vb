@@ -51,10 +51,10 @@ Partial Public Class FormMain
         '' Get available printers
         Dim sPrinter As String
         For Each sPrinter In Printing.PrinterSettings.InstalledPrinters
-            Dim iReceipt As Integer = Me.ComboBoxReceiptsPrinter.Items.Add(sPrinter)
-            Dim iReports As Integer = Me.ComboBoxReportsPrinter.Items.Add(sPrinter)
-            Dim iForms As Integer = Me.ComboBoxFormsPrinter.Items.Add(sPrinter)
-            Dim iLabels As Integer = Me.ComboBoxLabelsPrinter.Items.Add(sPrinter)
+            Me.ComboBoxReceiptsPrinter.Items.Add(sPrinter)
+            Me.ComboBoxReportsPrinter.Items.Add(sPrinter)
+            Me.ComboBoxFormsPrinter.Items.Add(sPrinter)
+            Me.ComboBoxLabelsPrinter.Items.Add(sPrinter)
         Next
 
         AddHandler Me.ButtonClientName.Click, AddressOf Me.OnClientNameClick
@@ -310,7 +310,7 @@ Partial Public Class FormMain
             ' CallerScreen is zero-based but shown from 1. For example, 2 shows as "3". Values
             ' outside 0-9 fall back to the first entry.
             For i As Integer = 0 To 9
-                Dim index = Me.ComboBoxCallerScreen.Items.Add(i + 1)
+                Me.ComboBoxCallerScreen.Items.Add(i + 1)
                 If i = Me._mainSettings.CallerScreen Then
                     Me.ComboBoxCallerScreen.SelectedIndex = i
                 End If
@@ -348,7 +348,7 @@ Partial Public Class FormMain
 
             ' get index of voice
             Dim sInfo As String = String.Format(StringDecoder.GetString(4308), voice.VoiceInfo.Name, voice.VoiceInfo.Culture.DisplayName)
-            Dim index = Me.ComboBoxTTSVoice.Items.Add(sInfo)
+            Me.ComboBoxTTSVoice.Items.Add(sInfo)
             If sInfo = Me._mainSettings.TTSVoiceName Then
                 ' Count - 1 is the index of the item just added.
                 Me.ComboBoxTTSVoice.SelectedIndex = Me.ComboBoxTTSVoice.Items.Count - 1
