@@ -83,7 +83,7 @@ Partial Public Class FormMain
 
         '' Set everything
         Me.SaveDocuments()
-        ' The XML tax files are written before the main settings. Close then raises FormClosing,
+        ' The XML documents are written before the main settings. Close then raises FormClosing,
         ' which saves the window state.
         Me.SaveMainSettings()
 
@@ -101,7 +101,6 @@ Partial Public Class FormMain
         Dim xConfigs As XName = xNS.GetName("configs")
         Dim xConfig As XName = xNS.GetName("config")
         Dim xSetting As XName = xNS.GetName(StringDecoder.GetString(3778))
-        Dim xTaxes As XName = xNS.GetName("taxes")
         Dim xValue As XName = xNS.GetName("value")
 
         Try
@@ -117,8 +116,6 @@ Partial Public Class FormMain
                 ' later files are not read.
                 Dim xdoc As XDocument = XDocument.Load(file.FullName)
 
-                '' Lets check
-                '' If there is a "taxes" in any of the nodes
                 Dim xElements = From el In xdoc.Elements(xConfigs).Elements(xConfig).Elements(xSetting) Where el.HasElements Select el
                 If xElements.Any Then
 
@@ -184,8 +181,6 @@ Partial Public Class FormMain
 
 
     Private Sub SaveDocuments()
-
-        '' Update the taxes before saving
 
         Dim xNS As XNamespace = XNamespace.Get("")
 
