@@ -51,10 +51,10 @@ Partial Public Class FormMain
         '' Get available printers
         Dim sPrinter As String
         For Each sPrinter In Printing.PrinterSettings.InstalledPrinters
-            Dim iReceipt As Integer = Me.ComboBoxReceiptsPrinter.Items.Add(sPrinter)
-            Dim iReports As Integer = Me.ComboBoxReportsPrinter.Items.Add(sPrinter)
-            Dim iForms As Integer = Me.ComboBoxFormsPrinter.Items.Add(sPrinter)
-            Dim iLabels As Integer = Me.ComboBoxLabelsPrinter.Items.Add(sPrinter)
+            Me.ComboBoxReceiptsPrinter.Items.Add(sPrinter)
+            Me.ComboBoxReportsPrinter.Items.Add(sPrinter)
+            Me.ComboBoxFormsPrinter.Items.Add(sPrinter)
+            Me.ComboBoxLabelsPrinter.Items.Add(sPrinter)
         Next
 
         AddHandler Me.ButtonClientName.Click, AddressOf Me.OnClientNameClick
@@ -83,7 +83,7 @@ Partial Public Class FormMain
 
         '' Set everything
         Me.SaveDocuments()
-        ' The XML tax files are written before the main settings. Close then raises FormClosing,
+        ' The XML documents are written before the main settings. Close then raises FormClosing,
         ' which saves the window state.
         Me.SaveMainSettings()
 
@@ -101,7 +101,6 @@ Partial Public Class FormMain
         Dim xConfigs As XName = xNS.GetName("configs")
         Dim xConfig As XName = xNS.GetName("config")
         Dim xSetting As XName = xNS.GetName(StringDecoder.GetString(3778))
-        Dim xTaxes As XName = xNS.GetName("taxes")
         Dim xValue As XName = xNS.GetName("value")
 
         Try
@@ -117,8 +116,6 @@ Partial Public Class FormMain
                 ' later files are not read.
                 Dim xdoc As XDocument = XDocument.Load(file.FullName)
 
-                '' Lets check
-                '' If there is a "taxes" in any of the nodes
                 Dim xElements = From el In xdoc.Elements(xConfigs).Elements(xConfig).Elements(xSetting) Where el.HasElements Select el
                 If xElements.Any Then
 
@@ -184,8 +181,6 @@ Partial Public Class FormMain
 
 
     Private Sub SaveDocuments()
-
-        '' Update the taxes before saving
 
         Dim xNS As XNamespace = XNamespace.Get("")
 
@@ -310,7 +305,7 @@ Partial Public Class FormMain
             ' CallerScreen is zero-based but shown from 1. For example, 2 shows as "3". Values
             ' outside 0-9 fall back to the first entry.
             For i As Integer = 0 To 9
-                Dim index = Me.ComboBoxCallerScreen.Items.Add(i + 1)
+                Me.ComboBoxCallerScreen.Items.Add(i + 1)
                 If i = Me._mainSettings.CallerScreen Then
                     Me.ComboBoxCallerScreen.SelectedIndex = i
                 End If
@@ -348,7 +343,7 @@ Partial Public Class FormMain
 
             ' get index of voice
             Dim sInfo As String = String.Format(StringDecoder.GetString(4308), voice.VoiceInfo.Name, voice.VoiceInfo.Culture.DisplayName)
-            Dim index = Me.ComboBoxTTSVoice.Items.Add(sInfo)
+            Me.ComboBoxTTSVoice.Items.Add(sInfo)
             If sInfo = Me._mainSettings.TTSVoiceName Then
                 ' Count - 1 is the index of the item just added.
                 Me.ComboBoxTTSVoice.SelectedIndex = Me.ComboBoxTTSVoice.Items.Count - 1
