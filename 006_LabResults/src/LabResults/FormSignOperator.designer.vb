@@ -27,14 +27,14 @@ Partial Class FormSignOperator
         Me.LabelUserName = New System.Windows.Forms.Label()
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
         Me.LabelPassword = New System.Windows.Forms.Label()
-        Me.UserNameTextBox = New System.Windows.Forms.TextBox()
-        Me.PasswordTextBox = New System.Windows.Forms.TextBox()
+        Me.TextBoxUserName = New System.Windows.Forms.TextBox()
+        Me.TextBoxPassword = New System.Windows.Forms.TextBox()
         Me.LabelError = New System.Windows.Forms.Label()
-        Me.OkButton = New System.Windows.Forms.Button()
-        Me.CancelActionButton = New System.Windows.Forms.Button()
-        Me.LogoImage = New System.Windows.Forms.PictureBox()
+        Me.ButtonOK = New System.Windows.Forms.Button()
+        Me.ButtonCancel = New System.Windows.Forms.Button()
+        Me.PictureBox1 = New System.Windows.Forms.PictureBox()
         Me.TableLayoutPanel1.SuspendLayout()
-        CType(Me.LogoImage, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'LabelUserName
@@ -47,8 +47,8 @@ Partial Class FormSignOperator
         resources.ApplyResources(Me.TableLayoutPanel1, "TableLayoutPanel1")
         Me.TableLayoutPanel1.Controls.Add(Me.LabelUserName, 0, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.LabelPassword, 0, 1)
-        Me.TableLayoutPanel1.Controls.Add(Me.UserNameTextBox, 1, 0)
-        Me.TableLayoutPanel1.Controls.Add(Me.PasswordTextBox, 1, 1)
+        Me.TableLayoutPanel1.Controls.Add(Me.TextBoxUserName, 1, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.TextBoxPassword, 1, 1)
         Me.TableLayoutPanel1.Controls.Add(Me.LabelError, 1, 2)
         Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
         '
@@ -57,16 +57,16 @@ Partial Class FormSignOperator
         resources.ApplyResources(Me.LabelPassword, "LabelPassword")
         Me.LabelPassword.Name = "LabelPassword"
         '
-        'UserNameTextBox
+        'TextBoxUserName
         '
-        resources.ApplyResources(Me.UserNameTextBox, "TextBoxUserName")
-        Me.UserNameTextBox.Name = "TextBoxUserName"
+        resources.ApplyResources(Me.TextBoxUserName, "TextBoxUserName")
+        Me.TextBoxUserName.Name = "TextBoxUserName"
         '
-        'PasswordTextBox
+        'TextBoxPassword
         '
-        resources.ApplyResources(Me.PasswordTextBox, "TextBoxPassword")
-        Me.PasswordTextBox.Name = "TextBoxPassword"
-        Me.PasswordTextBox.UseSystemPasswordChar = True
+        resources.ApplyResources(Me.TextBoxPassword, "TextBoxPassword")
+        Me.TextBoxPassword.Name = "TextBoxPassword"
+        Me.TextBoxPassword.UseSystemPasswordChar = True
         '
         'LabelError
         '
@@ -75,40 +75,40 @@ Partial Class FormSignOperator
         Me.LabelError.ForeColor = System.Drawing.Color.DarkRed
         Me.LabelError.Name = "LabelError"
         '
-        'OkButton
+        'ButtonOK
         '
-        resources.ApplyResources(Me.OkButton, "ButtonOK")
-        Me.OkButton.Name = "ButtonOK"
-        Me.OkButton.UseVisualStyleBackColor = True
+        resources.ApplyResources(Me.ButtonOK, "ButtonOK")
+        Me.ButtonOK.Name = "ButtonOK"
+        Me.ButtonOK.UseVisualStyleBackColor = True
         '
-        'CancelActionButton
+        'ButtonCancel
         '
-        resources.ApplyResources(Me.CancelActionButton, "ButtonCancel")
-        Me.CancelActionButton.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.CancelActionButton.Name = "ButtonCancel"
-        Me.CancelActionButton.UseVisualStyleBackColor = True
+        resources.ApplyResources(Me.ButtonCancel, "ButtonCancel")
+        Me.ButtonCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.ButtonCancel.Name = "ButtonCancel"
+        Me.ButtonCancel.UseVisualStyleBackColor = True
         '
-        'LogoImage
+        'PictureBox1
         '
-        Me.LogoImage.Image = Global.LabResults.LabResources.Login_6031
-        resources.ApplyResources(Me.LogoImage, "PictureBox1")
-        Me.LogoImage.Name = "PictureBox1"
-        Me.LogoImage.TabStop = False
+        Me.PictureBox1.Image = Global.LabResults.LabResources.Login_6031
+        resources.ApplyResources(Me.PictureBox1, "PictureBox1")
+        Me.PictureBox1.Name = "PictureBox1"
+        Me.PictureBox1.TabStop = False
         '
         'FormSignOperator
         '
         resources.ApplyResources(Me, "$this")
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.CancelButton = Me.CancelActionButton
+        Me.CancelButton = Me.ButtonCancel
         Me.ControlBox = False
-        Me.Controls.Add(Me.LogoImage)
+        Me.Controls.Add(Me.PictureBox1)
         Me.Controls.Add(Me.TableLayoutPanel1)
-        Me.Controls.Add(Me.OkButton)
-        Me.Controls.Add(Me.CancelActionButton)
+        Me.Controls.Add(Me.ButtonOK)
+        Me.Controls.Add(Me.ButtonCancel)
         Me.Name = "FormSignOperator"
         Me.TableLayoutPanel1.ResumeLayout(False)
         Me.TableLayoutPanel1.PerformLayout()
-        CType(Me.LogoImage, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
@@ -116,11 +116,11 @@ Partial Class FormSignOperator
     Friend WithEvents LabelUserName As System.Windows.Forms.Label
     Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents LabelPassword As System.Windows.Forms.Label
-    Friend WithEvents UserNameTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents PasswordTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents TextBoxUserName As System.Windows.Forms.TextBox
+    Friend WithEvents TextBoxPassword As System.Windows.Forms.TextBox
     Friend WithEvents LabelError As System.Windows.Forms.Label
-    Friend WithEvents OkButton As System.Windows.Forms.Button
-    Friend WithEvents CancelActionButton As System.Windows.Forms.Button
-    Friend WithEvents LogoImage As System.Windows.Forms.PictureBox
+    Friend WithEvents ButtonOK As System.Windows.Forms.Button
+    Friend WithEvents ButtonCancel As System.Windows.Forms.Button
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
 End Class
 End Namespace

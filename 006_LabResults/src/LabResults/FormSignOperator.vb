@@ -40,25 +40,25 @@ Public Class FormSignOperator
 
     Public ReadOnly Property SelectedOperator As [operator]
         Get
-            Dim w = DB.Data.operators_labels.Where(Function(ol) ol.labelId = _operatorNameLabel.id AndAlso ol.value = Me.UserNameTextBox.Text)
+            Dim w = DB.Data.operators_labels.Where(Function(ol) ol.labelId = _operatorNameLabel.id AndAlso ol.value = Me.TextBoxUserName.Text)
             Return w.Select(Function(ol) ol.operator).Single
         End Get
     End Property
 
-    Private Sub CancelActionButton_Click(sender As Object, e As EventArgs) Handles CancelActionButton.Click
+    Private Sub ButtonCancel_Click(sender As Object, e As EventArgs) Handles ButtonCancel.Click
         DialogResult = DialogResult.Cancel
         Close()
     End Sub
 
     Private Sub CheckCredentials()
-        Dim operatorIndex = allOperators.IndexOf(UserNameTextBox.Text)
+        Dim operatorIndex = allOperators.IndexOf(TextBoxUserName.Text)
         LabelError.Text = LabResources.StdStrInvalidPassword
         If operatorIndex <> -1 Then
-            Dim all = DB.GetOperatorsLabelsByLabelType(LabData.PredefinedFieldTypes.NAME).Where(Function(l) l.value = UserNameTextBox.Text)
+            Dim all = DB.GetOperatorsLabelsByLabelType(LabData.PredefinedFieldTypes.NAME).Where(Function(l) l.value = TextBoxUserName.Text)
             If all.Any Then
                 Dim sel = all.First.operator
                 Dim password = DB.GetOperatorsLabelsByLabelType(LabData.PredefinedFieldTypes.PASSWORD).Where(Function(l) l.operatorId = sel.id).Single
-                If LabData.VerifyPassword(PasswordTextBox.Text, password.value) Then
+                If LabData.VerifyPassword(TextBoxPassword.Text, password.value) Then
                     If DB.OperatorCanSignForm(sel, Form) Then
                         DialogResult = DialogResult.OK
                         Me.Close()
@@ -78,25 +78,25 @@ Public Class FormSignOperator
     End Sub
 
     Private Sub SetDbParameters()
-        AddHandler UserNameTextBox.TextChanged,
+        AddHandler TextBoxUserName.TextChanged,
             Sub()
                 LabelError.Visible = False
             End Sub
-        AddHandler PasswordTextBox.TextChanged,
+        AddHandler TextBoxPassword.TextChanged,
             Sub()
                 LabelError.Visible = False
             End Sub
 
-        AddHandler OkButton.Click,
+        AddHandler ButtonOK.Click,
             Sub()
                 CheckCredentials()
             End Sub
-        AddHandler UserNameTextBox.KeyUp, Sub(sender As Object, e As KeyEventArgs)
+        AddHandler TextBoxUserName.KeyUp, Sub(sender As Object, e As KeyEventArgs)
             If e.KeyCode = Keys.Enter Then
-                PasswordTextBox.Focus()
+                TextBoxPassword.Focus()
             End If
         End Sub
-        AddHandler PasswordTextBox.KeyUp, Sub(sender As Object, e As KeyEventArgs)
+        AddHandler TextBoxPassword.KeyUp, Sub(sender As Object, e As KeyEventArgs)
             If e.KeyCode = Keys.Enter Then
                 CheckCredentials()
             End If
@@ -109,11 +109,11 @@ Public Class FormSignOperator
         LabelUserName.Focus()
         LabelPassword.Text = _passwordLabel.name
 
-        UserNameTextBox.AutoCompleteMode = AutoCompleteMode.SuggestAppend
+        TextBoxUserName.AutoCompleteMode = AutoCompleteMode.SuggestAppend
         Dim allowedInputs As AutoCompleteStringCollection = New AutoCompleteStringCollection()
         allowedInputs.AddRange((From ol In DB.Data.operators_labels Where ol.labelId = _operatorNameLabel.id Select ol.value).ToArray)
-        UserNameTextBox.AutoCompleteCustomSource = allowedInputs
-        UserNameTextBox.AutoCompleteSource = AutoCompleteSource.CustomSource
+        TextBoxUserName.AutoCompleteCustomSource = allowedInputs
+        TextBoxUserName.AutoCompleteSource = AutoCompleteSource.CustomSource
 
         allOperators = (From ol In DB.Data.operators_labels Where ol.labelId = _operatorNameLabel.id Select ol.value).ToList
 
