@@ -26,7 +26,7 @@ Public Class ColorWheel
 
     Private _CurrentLocation As Point = Point.Empty
 
-    Private _Brightness As Single = 0.5
+    Private _Lightness As Single = 0.5
 
     ''' <summary>
     ''' Starts opaque, so until the alpha bar is dragged every colour picked on the field carries
@@ -58,8 +58,8 @@ Public Class ColorWheel
         Set(ByVal value As System.Drawing.Color)
             _ColorHLSRGB = New ColorSpace.HLSRGB(value)
             _Alpha = value.A
-            _Brightness = _ColorHLSRGB.HLS.Luminance
-            _CurrentLocation = New Point(LocationByHue(_ColorHLSRGB.Hue), LocationByBrightness(_ColorHLSRGB.HLS.Saturation))
+            _Lightness = _ColorHLSRGB.HLS.Luminance
+            _CurrentLocation = New Point(LocationByHue(_ColorHLSRGB.Hue), LocationBySaturation(_ColorHLSRGB.HLS.Saturation))
             UpdateSlidersFromRGB()
             CalculateAreas()
         End Set
@@ -97,7 +97,7 @@ Public Class ColorWheel
 
         Dim cellColor As New ColorSpace.HLSRGB
         Dim x, y As Integer
-        Dim barColor As New ColorSpace.HLSRGB(HueByLocation(_CurrentLocation.X), 0.5, BrightnessByLocation(_CurrentLocation.Y))
+        Dim barColor As New ColorSpace.HLSRGB(HueByLocation(_CurrentLocation.X), 0.5, SaturationByLocation(_CurrentLocation.Y))
         Dim currentHue As Single = barColor.Hue
         Dim r As Rectangle
 
@@ -106,7 +106,7 @@ Public Class ColorWheel
         For y = 0 To _WheelRectangle.Height - 1 Step _ColorStep
             For x = 0 To _WheelRectangle.Width - 1 Step _ColorStep
 
-                cellColor.HLS = New ColorSpace.HLSRGB.HueLumSat(HueByLocation(x), _Brightness, BrightnessByLocation(y))
+                cellColor.HLS = New ColorSpace.HLSRGB.HueLumSat(HueByLocation(x), _Lightness, SaturationByLocation(y))
 
                 Using brush As SolidBrush = New SolidBrush(cellColor.Color)
                     r = New Rectangle(x + _WheelRectangle.X, y + _WheelRectangle.Y, _ColorStep, _ColorStep)
@@ -116,8 +116,8 @@ Public Class ColorWheel
                 End Using
             Next
             ' The side bar runs from 1 at the top to 0 at the bottom, the same scale LightnessBar
-            ' drags write into _Brightness.
-            barColor.HLS = New ColorSpace.HLSRGB.HueLumSat(currentHue, SaturationByLocation(y), 1)
+            ' drags write into _Lightness.
+            barColor.HLS = New ColorSpace.HLSRGB.HueLumSat(currentHue, LightnessByLocation(y), 1)
 
             Using br As SolidBrush = New SolidBrush(barColor.Color)
                 r = New Rectangle(_LightnessBarRectangle.X, y + _LightnessBarRectangle.Y, _LightnessBarRectangle.Width, _ColorStep)
@@ -130,7 +130,7 @@ Public Class ColorWheel
         ' The checkerboard goes first so the fade shows it. The opaque left end and the
         ' transparent right end match AlphaByLocation.
         DrawTransparency(g, _AlphaBarRectangle, False)
-        Dim alphaBarColor As New ColorSpace.HLSRGB(HueByLocation(_CurrentLocation.X), 0.5, BrightnessByLocation(_CurrentLocation.Y))
+        Dim alphaBarColor As New ColorSpace.HLSRGB(HueByLocation(_CurrentLocation.X), 0.5, SaturationByLocation(_CurrentLocation.Y))
         Using bbrush = New System.Drawing.Drawing2D.LinearGradientBrush(_AlphaBarRectangle, alphaBarColor.Color, Color.FromArgb(0, Color.White), System.Drawing.Drawing2D.LinearGradientMode.Horizontal)
             g.FillRectangle(bbrush, _AlphaBarRectangle)
         End Using
@@ -159,27 +159,27 @@ Public Class ColorWheel
     ''' <summary>
     ''' The top row gives 1 and the bottom row 0; with height 200, y = 50 gives 0.75.
     ''' </summary>
-    Private Function BrightnessByLocation(ByVal y As Integer) As Single
+    Private Function SaturationByLocation(ByVal y As Integer) As Single
 
         Return CSng(1 - (y / _WheelRectangle.Height))
 
     End Function
 
-    Private Function LocationByBrightness(ByVal brightness As Single) As Integer
+    Private Function LocationBySaturation(ByVal saturation As Single) As Integer
 
-        Return CInt(((1 - brightness) * _WheelRectangle.Height))
+        Return CInt(((1 - saturation) * _WheelRectangle.Height))
 
     End Function
 
-    Private Function SaturationByLocation(ByVal y As Integer) As Single
+    Private Function LightnessByLocation(ByVal y As Integer) As Single
 
         Return CSng(1 - (y / _LightnessBarRectangle.Height))
 
     End Function
 
-    Private Function LocationBySaturation(ByVal saturation As Single) As Integer
+    Private Function LocationByLightness(ByVal lightness As Single) As Integer
 
-        Return CInt(((1 - saturation) * _LightnessBarRectangle.Height))
+        Return CInt(((1 - lightness) * _LightnessBarRectangle.Height))
 
     End Function
 
@@ -237,9 +237,9 @@ Public Class ColorWheel
 
     Private Sub ComputeColorFromLocation()
 
-        ' Rebuilds the colour from the field position and _Brightness, discarding any RGB typed or
+        ' Rebuilds the colour from the field position and _Lightness, discarding any RGB typed or
         ' slid since.
-        _ColorHLSRGB = New ColorSpace.HLSRGB(HueByLocation(_CurrentLocation.X), _Brightness, BrightnessByLocation(_CurrentLocation.Y))
+        _ColorHLSRGB = New ColorSpace.HLSRGB(HueByLocation(_CurrentLocation.X), _Lightness, SaturationByLocation(_CurrentLocation.Y))
 
         _ColorHLSRGB.Alpha = CByte(_Alpha)
 
@@ -301,7 +301,7 @@ Public Class ColorWheel
                     _CurrentLocation = location
 
                 Case DragTarget.LightnessBar
-                    _Brightness = SaturationByLocation(Min(Max(location.Y - _LightnessBarRectangle.Y, 0), _LightnessBarRectangle.Height - 2))
+                    _Lightness = LightnessByLocation(Min(Max(location.Y - _LightnessBarRectangle.Y, 0), _LightnessBarRectangle.Height - 2))
 
                 Case DragTarget.AlphaBar
                     _Alpha = AlphaByLocation(Min(Max(location.X - _AlphaBarRectangle.X, 0), _AlphaBarRectangle.Width - 2))
@@ -367,7 +367,7 @@ Public Class ColorWheel
 
         g.DrawEllipse(Pens.Black, rr)
 
-        Dim dotColor As New ColorSpace.HLSRGB(HueByLocation(_CurrentLocation.X), 0.5, BrightnessByLocation(_CurrentLocation.Y))
+        Dim dotColor As New ColorSpace.HLSRGB(HueByLocation(_CurrentLocation.X), 0.5, SaturationByLocation(_CurrentLocation.Y))
 
         ' The inner dot is 15 \ 4 + 1 = 4 pixels in and 15 \ 2 = 7 wide, roughly centred, and
         ' shows the hue at lightness 0.5.
@@ -391,7 +391,7 @@ Public Class ColorWheel
         Dim halfSize As Integer = size
 
         poly(1).X = _LightnessBarRectangle.Left - 1
-        poly(1).Y = _LightnessBarRectangle.Y + LocationBySaturation(_Brightness) + 1
+        poly(1).Y = _LightnessBarRectangle.Y + LocationByLightness(_Lightness) + 1
 
 
         poly(0).X = poly(1).X - size
