@@ -36,7 +36,7 @@ Public Class LabSetupTests
             Assert.Equal(1, list.Items.Count)
             Dim value = list.Items(0).SubItems(1)
             value.Text = "12.50"
-            Run(f, "OnTaxSubItemChanged", list, New AdvancedListView.SubItemChangedEventArts(value, "0", "12.50"))
+            Run(f, "OnTaxSubItemChanged", list, New AdvancedListView.SubItemChangedEventArgs(value, "0", "12.50"))
             Assert.Equal(12.5.ToString(), value.Text)
         End Using
     End Sub

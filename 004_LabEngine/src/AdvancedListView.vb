@@ -49,7 +49,7 @@ Public Class AdvancedListView
                 ' Losing focus any other way, such as a click elsewhere, confirms the edit with
                 ' the current text.
                 If Not _isSaving Then
-                    RaiseEvent SubItemChanged(Me, New SubItemChangedEventArts(_editedSubItem, _oldSubItemValue, textBox.Text))
+                    RaiseEvent SubItemChanged(Me, New SubItemChangedEventArgs(_editedSubItem, _oldSubItemValue, textBox.Text))
                     textBox.Visible = False
                 End If
             End Sub
@@ -57,7 +57,7 @@ Public Class AdvancedListView
         AddHandler comboBox.LostFocus,
             Sub(s As Object, e As EventArgs)
                 If Not _isSaving Then
-                    RaiseEvent SubItemChanged(Me, New SubItemChangedEventArts(_editedSubItem, _oldSubItemValue, comboBox.Text))
+                    RaiseEvent SubItemChanged(Me, New SubItemChangedEventArgs(_editedSubItem, _oldSubItemValue, comboBox.Text))
                     comboBox.Visible = False
                 End If
             End Sub
@@ -70,7 +70,7 @@ Public Class AdvancedListView
                 If textBox.Visible Then
                     _editedSubItem.Text = textBox.Text
 
-                    RaiseEvent SubItemChanging(Me, New SubItemChangedEventArts(_editedSubItem, _oldSubItemValue, textBox.Text))
+                    RaiseEvent SubItemChanging(Me, New SubItemChangedEventArgs(_editedSubItem, _oldSubItemValue, textBox.Text))
                 End If
             End Sub
 
@@ -81,7 +81,7 @@ Public Class AdvancedListView
                 If comboBox.Visible Then
                     _editedSubItem.Text = comboBox.Text
 
-                    RaiseEvent SubItemChanging(Me, New SubItemChangedEventArts(_editedSubItem, _oldSubItemValue, comboBox.Text))
+                    RaiseEvent SubItemChanging(Me, New SubItemChangedEventArgs(_editedSubItem, _oldSubItemValue, comboBox.Text))
                 End If
             End Sub
 
@@ -95,7 +95,7 @@ Public Class AdvancedListView
                     Case Keys.Escape
                         ' Undoes the live updates written by TextChanged.
                         _editedSubItem.Text = _oldSubItemValue
-                        RaiseEvent SubItemChangeCancelled(Me, New SubItemChangedEventArts(_editedSubItem, _oldSubItemValue, _oldSubItemValue))
+                        RaiseEvent SubItemChangeCancelled(Me, New SubItemChangedEventArgs(_editedSubItem, _oldSubItemValue, _oldSubItemValue))
 
                         textBox.Visible = False
                         e.Handled = True
@@ -103,7 +103,7 @@ Public Class AdvancedListView
                         e.SuppressKeyPress = True
 
                     Case Keys.Enter
-                        RaiseEvent SubItemChanged(Me, New SubItemChangedEventArts(_editedSubItem, _oldSubItemValue, textBox.Text))
+                        RaiseEvent SubItemChanged(Me, New SubItemChangedEventArgs(_editedSubItem, _oldSubItemValue, textBox.Text))
 
                         textBox.Visible = False
                         ' Moves to the next editable cell, on this row or a later one.
@@ -112,7 +112,7 @@ Public Class AdvancedListView
                         e.SuppressKeyPress = True
 
                     Case Keys.Down
-                        RaiseEvent SubItemChanged(Me, New SubItemChangedEventArts(_editedSubItem, _oldSubItemValue, textBox.Text))
+                        RaiseEvent SubItemChanged(Me, New SubItemChangedEventArgs(_editedSubItem, _oldSubItemValue, textBox.Text))
 
                         textBox.Visible = False
                         ' Moves to the same column on a following row.
@@ -134,14 +134,14 @@ Public Class AdvancedListView
                 Select Case e.KeyCode
                     Case Keys.Escape
                         _editedSubItem.Text = _oldSubItemValue
-                        RaiseEvent SubItemChangeCancelled(Me, New SubItemChangedEventArts(_editedSubItem, _oldSubItemValue, _oldSubItemValue))
+                        RaiseEvent SubItemChangeCancelled(Me, New SubItemChangedEventArgs(_editedSubItem, _oldSubItemValue, _oldSubItemValue))
 
                         comboBox.Visible = False
                         e.Handled = True
                         e.SuppressKeyPress = True
 
                     Case Keys.Enter
-                        RaiseEvent SubItemChanged(Me, New SubItemChangedEventArts(_editedSubItem, _oldSubItemValue, comboBox.Text))
+                        RaiseEvent SubItemChanged(Me, New SubItemChangedEventArgs(_editedSubItem, _oldSubItemValue, comboBox.Text))
 
                         comboBox.Visible = False
                         StartEditing_Move(False)
@@ -568,15 +568,15 @@ Public Class AdvancedListView
 
 #Region " Event Arts "
 
-    Public Delegate Sub SubItemChangedEventHandler(ByVal sender As Object, ByVal e As SubItemChangedEventArts)
-    Public Delegate Sub SubItemChangingEventHandler(ByVal sender As Object, ByVal e As SubItemChangedEventArts)
-    Public Delegate Sub SubItemChangeCancelledEventHandler(ByVal sender As Object, ByVal e As SubItemChangedEventArts)
+    Public Delegate Sub SubItemChangedEventHandler(ByVal sender As Object, ByVal e As SubItemChangedEventArgs)
+    Public Delegate Sub SubItemChangingEventHandler(ByVal sender As Object, ByVal e As SubItemChangedEventArgs)
+    Public Delegate Sub SubItemChangeCancelledEventHandler(ByVal sender As Object, ByVal e As SubItemChangedEventArgs)
 
     ''' <summary>
     ''' OldText is the text when editing began. For SubItemChanging, NewText is the text so far. For
     ''' SubItemChangeCancelled, it equals OldText.
     ''' </summary>
-    Public Class SubItemChangedEventArts
+    Public Class SubItemChangedEventArgs
         Inherits EventArgs
 
         Private _listitem As ListViewItem.ListViewSubItem

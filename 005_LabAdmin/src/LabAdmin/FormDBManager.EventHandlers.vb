@@ -205,7 +205,7 @@ Partial Class FormDBManager
         UpdateOperatorButtons()
     End Sub
 
-    Private Sub HandleSubItemChanged(sender As Object, e As LabEngine.AdvancedListView.SubItemChangedEventArts)
+    Private Sub HandleSubItemChanged(sender As Object, e As LabEngine.AdvancedListView.SubItemChangedEventArgs)
         Dim operatorLabel As LabEngine.operators_labels = DirectCast(e.SubItem.Tag, LabEngine.operators_labels)
         ' Saves and reloads only when the text actually changed, so ending an edit without changes
         ' costs nothing.
@@ -298,7 +298,7 @@ Partial Class FormDBManager
         End If
     End Sub
 
-    Private Sub SyncEditorsFromList(sender As Object, e As LabEngine.AdvancedListView.SubItemChangedEventArts)
+    Private Sub SyncEditorsFromList(sender As Object, e As LabEngine.AdvancedListView.SubItemChangedEventArgs)
         ' Only a single selection is copied into the editors; zero or several selected leave them
         ' untouched.
         If LabelList.SelectedItems.Count = 1 Then

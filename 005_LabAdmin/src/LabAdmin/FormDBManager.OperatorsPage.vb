@@ -9,7 +9,7 @@ Partial Class FormDBManager
         UpdateClientButtons()
     End Sub
 
-    Private Sub HandleSubItemEdited(sender As Object, e As AdvancedListView.SubItemChangedEventArts)
+    Private Sub HandleSubItemEdited(sender As Object, e As AdvancedListView.SubItemChangedEventArgs)
         Dim clientLabel As clients_labels = DirectCast(e.SubItem.Tag, clients_labels)
         If clientLabel.value <> e.NewText Then
             clientLabel.value = e.NewText
@@ -49,7 +49,7 @@ Partial Class FormDBManager
         End If
     End Sub
 
-    Private Sub SyncFieldsFromSelection(sender As Object, e As AdvancedListView.SubItemChangedEventArts)
+    Private Sub SyncFieldsFromSelection(sender As Object, e As AdvancedListView.SubItemChangedEventArgs)
         If LabelList2.SelectedItems.Count = 1 Then
             Dim item As ListViewItem = LabelList2.SelectedItems(0)
             If NameTextBox.Text <> item.Text OrElse ValueTextBox.Text <> item.SubItems(1).Text Then

@@ -101,7 +101,7 @@ Partial Public Class FormFormDesigner
     ''' Rewrites every row, not only the changed cell. Columns 0 and 1 hold key and value, and each
     ''' row's text is copied to every extra in that row's list.
     ''' </summary>
-    Private Sub SyncSubItemValues(sender As Object, e As AdvancedListView.SubItemChangedEventArts)
+    Private Sub SyncSubItemValues(sender As Object, e As AdvancedListView.SubItemChangedEventArgs)
         For Each item As ListViewItem In ItemList.Items
             ' Every row's Tag must be a List(Of BaseItemExtra), or DirectCast throws.
             For Each itemExtra As BaseItemExtra In DirectCast(item.Tag, List(Of BaseItemExtra))

@@ -105,7 +105,7 @@ Partial Public Class FormMain
         End If
     End Sub
 
-    Private Sub OnTaxSubItemChanged(ByVal sender As Object, ByVal e As LabEngine.AdvancedListView.SubItemChangedEventArts) Handles AdvancedListViewTaxes.SubItemChanged
+    Private Sub OnTaxSubItemChanged(ByVal sender As Object, ByVal e As LabEngine.AdvancedListView.SubItemChangedEventArgs) Handles AdvancedListViewTaxes.SubItemChanged
         If e.SubItem.Tag IsNot Nothing Then
             If e.SubItem.Tag.ToString = StringDecoder.GetString(1956) Then
                 Dim taxValue As Double
