@@ -67,8 +67,8 @@ Public Class CallMessage
         End Get
     End Property
 
-    Public Sub Play(ss As SpeechSynthesizer, Optional ayncSpeech As Boolean = False)
-        ' With ayncSpeech the loop only queues speech, so IsPlaying is cleared before that speech
+    Public Sub Play(ss As SpeechSynthesizer, Optional asyncSpeech As Boolean = False)
+        ' With asyncSpeech the loop only queues speech, so IsPlaying is cleared before that speech
         ' has finished.
         Playing = True
         For Each item In MessageList
@@ -80,14 +80,14 @@ Public Class CallMessage
                     ' Items with silence markup must go through SpeakSsml, wrapped in a speak root
                     ' element in the current voice's culture and a voice element naming that voice.
                     item = "<speak version=""1.0"" xmlns=""http://www.w3.org/2001/10/synthesis"" xml:lang=""" & ss.Voice.Culture.ToString & """><voice name=""" & ss.Voice.Name & """>" & item & "</voice></speak>"
-                    If ayncSpeech Then
+                    If asyncSpeech Then
                         ss.SpeakSsmlAsync(item)
                     Else
                         ss.SpeakSsml(item)
                     End If
                 Else
                     item = item.Replace("&lt;", "<").Replace("&amp;", "&")
-                    If ayncSpeech Then
+                    If asyncSpeech Then
                         ss.SpeakAsync(item)
                     Else
                         ss.Speak(item)
