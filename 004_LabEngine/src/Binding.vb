@@ -298,17 +298,17 @@ Public Class Binding
 
 #Region "export/import"
     Public Function ToXML() As System.Xml.Linq.XElement
-        Dim names_L As XNamespace = XNamespace.Get("")
-        Dim xElementName As XName = names_L.GetName(sElementName)
-        Dim xElementSource As XName = names_L.GetName("Source")
-        Dim xElementField As XName = names_L.GetName("Field")
-        Dim xElementCaptionBindTarget As XName = names_L.GetName("CaptionBindTarget")
-        Dim xElementSourceID As XName = names_L.GetName("SourceID")
+        Dim ns As XNamespace = XNamespace.Get("")
+        Dim xElementName As XName = ns.GetName(sElementName)
+        Dim xElementSource As XName = ns.GetName("Source")
+        Dim xElementField As XName = ns.GetName("Field")
+        Dim xElementCaptionBindTarget As XName = ns.GetName("CaptionBindTarget")
+        Dim xElementSourceID As XName = ns.GetName("SourceID")
         ' An unbound setting writes an empty element. Reading it back leaves every property
         ' unchanged.
         If _Source <> BindSource.None Then
-            Dim obj As New XElement(xElementName)
-            obj.Add(
+            Dim xml As New XElement(xElementName)
+            xml.Add(
                 New XElement(xElementSource,
                              _Source.ToString),
                              New XElement(xElementField,
@@ -318,7 +318,7 @@ Public Class Binding
                       New XElement(xElementSourceID,
                              _sourceID.ToString)
             )
-            Return obj
+            Return xml
         Else
             Return New XElement(xElementName)
         End If
@@ -326,11 +326,11 @@ Public Class Binding
 
     Public Sub [SetFromXML](xml As XElement)
         If xml IsNot Nothing Then
-            Dim names_L As XNamespace = XNamespace.Get("")
-            Dim xElementSource As XName = names_L.GetName("Source")
-            Dim xElementField As XName = names_L.GetName("Field")
-            Dim xElementCaptionBindTarget As XName = names_L.GetName("CaptionBindTarget")
-            Dim xElementSourceID As XName = names_L.GetName("SourceID")
+            Dim ns As XNamespace = XNamespace.Get("")
+            Dim xElementSource As XName = ns.GetName("Source")
+            Dim xElementField As XName = ns.GetName("Field")
+            Dim xElementCaptionBindTarget As XName = ns.GetName("CaptionBindTarget")
+            Dim xElementSourceID As XName = ns.GetName("SourceID")
 
             ' Order matters. Source loads a record's fields before Field is matched against them,
             ' and SourceID runs last so the stored record's fields reload and the field is matched
