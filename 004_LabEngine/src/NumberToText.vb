@@ -75,7 +75,7 @@ Public Class NumberToText
             Dim EW As String = ""
             Dim HaveThousand As Boolean
             Dim GrupoCount As Integer
-            Dim strBuilder As String
+            Dim scaleName As String
 
             ' Pads on the left with spaces so the length becomes a multiple of three. A length
             ' already divisible by three still gains three spaces: "5" becomes "  5", "1234"
@@ -106,36 +106,36 @@ Public Class NumberToText
                             If CInt(NumbersGroup.Substring(NumbersGroup.Length - (GrupoCount * 3) - 3, 3)) <> 0 Then EW = My.Resources.thousand & EW
                             HaveThousand = True
                         Case 2, 4, 6, 8, 10, 12, 14, 16, 18
-                            strBuilder = My.Resources.millions
+                            scaleName = My.Resources.millions
                             Select Case GrupoCount
                                 Case 2
-                                    strBuilder = My.Resources.volrillones & strBuilder
+                                    scaleName = My.Resources.volrillones & scaleName
                                 Case 4
-                                    strBuilder = My.Resources.Billones & strBuilder
+                                    scaleName = My.Resources.Billones & scaleName
                                 Case 6
-                                    strBuilder = My.Resources.trillones & strBuilder
+                                    scaleName = My.Resources.trillones & scaleName
                                 Case 8
-                                    strBuilder = My.Resources.cuatrillones & strBuilder
+                                    scaleName = My.Resources.cuatrillones & scaleName
                                 Case 10
-                                    strBuilder = My.Resources.quintillones & strBuilder
+                                    scaleName = My.Resources.quintillones & scaleName
                                 Case 12
-                                    strBuilder = My.Resources.sextillones & strBuilder
+                                    scaleName = My.Resources.sextillones & scaleName
                                 Case 14
-                                    strBuilder = My.Resources.septillones & strBuilder
+                                    scaleName = My.Resources.septillones & scaleName
                                 Case 16
-                                    strBuilder = My.Resources.octillones & strBuilder
+                                    scaleName = My.Resources.octillones & scaleName
                                 Case 18
-                                    strBuilder = My.Resources.nonillones & strBuilder
+                                    scaleName = My.Resources.nonillones & scaleName
                             End Select
                             ' These six characters cover this group and the next higher one. The
                             ' scale name is made plural when that combined count is over one, and
                             ' dropped when both groups are zero.
                             If CInt(NumbersGroup.Substring(NumbersGroup.Length - (GrupoCount * 3) - 5 - 1, 6)) > 1 Then
-                                strBuilder &= My.Resources.plural
+                                scaleName &= My.Resources.plural
                             ElseIf CInt(NumbersGroup.Substring(NumbersGroup.Length - (GrupoCount * 3) - 5 - 1, 6)) = 0 Then
-                                strBuilder = ""
+                                scaleName = ""
                             End If
-                            EW = strBuilder & My.Resources.space & EW
+                            EW = scaleName & My.Resources.space & EW
                     End Select
                     ' A thousands group equal to one gets no digit words, so 1000 yields only the
                     ' thousand word.
@@ -264,7 +264,7 @@ Public Class NumberToText
             Dim EW As String = ""
             Dim HaveThousand As Boolean
             Dim GrupoCount As Integer
-            Dim strBuilder As String
+            Dim scaleName As String
 
             NumbersGroup = NumbersGroup.PadLeft(3 - number.Length Mod 3) & number
             If NumbersGroup.Length < 4 Then
@@ -286,33 +286,33 @@ Public Class NumberToText
                             HaveThousand = True
 
                         Case 2, 4, 6, 8, 10, 12, 14, 16, 18
-                            strBuilder = My.Resources.millions
+                            scaleName = My.Resources.millions
                             Select Case GrupoCount
                                 Case 2
-                                    strBuilder = My.Resources.volrillones & strBuilder
+                                    scaleName = My.Resources.volrillones & scaleName
                                 Case 4
-                                    strBuilder = My.Resources.Billones & strBuilder
+                                    scaleName = My.Resources.Billones & scaleName
                                 Case 6
-                                    strBuilder = My.Resources.trillones & strBuilder
+                                    scaleName = My.Resources.trillones & scaleName
                                 Case 8
-                                    strBuilder = My.Resources.cuatrillones & strBuilder
+                                    scaleName = My.Resources.cuatrillones & scaleName
                                 Case 10
-                                    strBuilder = My.Resources.quintillones & strBuilder
+                                    scaleName = My.Resources.quintillones & scaleName
                                 Case 12
-                                    strBuilder = My.Resources.sextillones & strBuilder
+                                    scaleName = My.Resources.sextillones & scaleName
                                 Case 14
-                                    strBuilder = My.Resources.septillones & strBuilder
+                                    scaleName = My.Resources.septillones & scaleName
                                 Case 16
-                                    strBuilder = My.Resources.octillones & strBuilder
+                                    scaleName = My.Resources.octillones & scaleName
                                 Case 18
-                                    strBuilder = My.Resources.nonillones & strBuilder
+                                    scaleName = My.Resources.nonillones & scaleName
                             End Select
                             If CInt(NumbersGroup.Substring(NumbersGroup.Length - (GrupoCount * 3) - 5 - 1, 6)) > 1 Then
-                                strBuilder &= My.Resources.plural1
+                                scaleName &= My.Resources.plural1
                             ElseIf CInt(NumbersGroup.Substring(NumbersGroup.Length - (GrupoCount * 3) - 5 - 1, 6)) = 0 Then
-                                strBuilder = ""
+                                scaleName = ""
                             End If
-                            EW = strBuilder & My.Resources.space & EW
+                            EW = scaleName & My.Resources.space & EW
                     End Select
 
                     ' Unlike the Spanish path, a thousands group of one is still spelled. The
