@@ -1816,7 +1816,7 @@ exitproc:
         Public Overrides Function ToXML() As System.Xml.Linq.XElement
             Dim ns As XNamespace = ""
             Dim xproperties As XName = ns.GetName("Properties")
-            Dim xpbsize As XName = ns.GetName("PolygonSides")
+            Dim xpolygonsides As XName = ns.GetName("PolygonSides")
             Dim xstype As XName = ns.GetName("ShapeType")
             ' The XML name LineShapeType differs from the property LineType; saved files
             ' depend on it.
@@ -1824,7 +1824,7 @@ exitproc:
 
             Dim xml = MyBase.ToXML()
             Dim xproperties_e = New XElement(xproperties)
-            xproperties_e.Add(New XElement(xpbsize, _polygon_sides_value))
+            xproperties_e.Add(New XElement(xpolygonsides, _polygon_sides_value))
             xproperties_e.Add(New XElement(xstype, _st_value.ToString))
             xproperties_e.Add(New XElement(xlst, _lt_value.ToString))
             xproperties_e.Add(ShapeBorder.ToXML)
@@ -1835,14 +1835,14 @@ exitproc:
         Public Overrides Sub SetFromXML(xml As System.Xml.Linq.XElement)
             Dim ns As XNamespace = ""
             Dim xproperties As XName = ns.GetName("Properties")
-            Dim xpbsize As XName = ns.GetName("PolygonSides")
+            Dim xpolygonsides As XName = ns.GetName("PolygonSides")
             Dim xstype As XName = ns.GetName("ShapeType")
             Dim xlst As XName = ns.GetName("LineShapeType")
             Dim xshapeborder As XName = ns.GetName("Border")
             MyBase.SetFromXML(xml)
             ' Read straight into the field, so the setter's minimum of 3 is not applied, and a
             ' failed parse writes 0.
-            Integer.TryParse(xml.Elements(xproperties)(0).Elements(xpbsize).Value, _polygon_sides_value)
+            Integer.TryParse(xml.Elements(xproperties)(0).Elements(xpolygonsides).Value, _polygon_sides_value)
             Dim _st As ShapeTypes = ShapeTypes.Line
             If [Enum].TryParse(xml.Elements(xproperties)(0).Elements(xstype).Value, _st) Then
                 _st_value = _st
