@@ -1239,7 +1239,7 @@ Partial Public Class FieldTypes
                             ' Items are spaced over the content height. With 20 px rows and 3
                             ' items, GetContentsSize gives 80, so each step is 26.67, rounded
                             ' to 27 when added to the Integer Y.
-                            r2.Y += (CDbl(s.Height) / CDbl(_items_value.Count()))
+                            r2.Y += (s.Height / _items_value.Count())
                         Next
                 End Select
             End Using
