@@ -2169,12 +2169,8 @@ exitproc:
             End Select
         End Sub
 
-        Private Function GetUpdatedLP() As Point
-            Dim p = New Point(Bounds.Left + _padding.Left, Bounds.Top + _padding.Top)
-            Dim s = Me.Bounds.Size
-            s.Width -= _padding.Horizontal
-            s.Height -= _padding.Vertical
-            Return p
+        Private Function GetInnerLocation() As Point
+            Return New Point(Bounds.Left + _padding.Left, Bounds.Top + _padding.Top)
         End Function
 
         ''' <summary>

@@ -42,7 +42,7 @@ Partial Public Class FieldTypes
         ''' The bounds less the padding.
         ''' </summary>
         Private Sub UpdateInnerBounds()
-            _innerbounds = New Rectangle(GetUpdatedLP(), New Size(Bounds.Width - _padding.Horizontal, Bounds.Height - _padding.Vertical))
+            _innerbounds = New Rectangle(GetInnerLocation(), New Size(Bounds.Width - _padding.Horizontal, Bounds.Height - _padding.Vertical))
         End Sub
     End Class
 
