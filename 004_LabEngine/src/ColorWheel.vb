@@ -509,9 +509,9 @@ Public Class ColorWheel
 
         Dim r As Integer, g As Integer, b As Integer
 
-        Dim sucessR As Boolean = Integer.TryParse(RedTextBox.Text, r)
-        Dim sucessG As Boolean = Integer.TryParse(GreenTextBox.Text, g)
-        Dim sucessB As Boolean = Integer.TryParse(BlueTextBox.Text, b)
+        Integer.TryParse(RedTextBox.Text, r)
+        Integer.TryParse(GreenTextBox.Text, g)
+        Integer.TryParse(BlueTextBox.Text, b)
 
         _UpdatingDisplay = True
 
