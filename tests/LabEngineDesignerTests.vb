@@ -157,7 +157,7 @@ Public Class LabEngineDesignerTests
         d.Drop(New FieldTypes.Text(p), 303, 257)
         Dim text = p.GetAllFieldTypes(False).OfType(Of FieldTypes.Text).Last
         text.Binding.Value = "7" : text.Binding.Source = Binding.BindSource.Clients
-        Assert.Equal("7", text.ValueFormated)
+        Assert.Equal("7", text.ValueFormatted)
         Close()
     End Sub
 

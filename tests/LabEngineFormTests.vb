@@ -149,7 +149,7 @@ Public Class LabEngineFormTests
             p.Fields.Add(f)
             Dim run = Project.FromByteArray(db, p.ToByteArray(True), True, True)
             run.InitBindingsValues(True)
-            Assert.Equal({"Jane", "Ana"}, From t In run.GetAllFieldTypes(True) Select DirectCast(t, Text).ValueFormated)
+            Assert.Equal({"Jane", "Ana"}, From t In run.GetAllFieldTypes(True) Select DirectCast(t, Text).ValueFormatted)
         End Using
     End Sub
 
@@ -157,14 +157,14 @@ Public Class LabEngineFormTests
     Public Sub WrittenNumberShowsTheNumberInWords()
         Dim t As New Text(New Project(Nothing, False)) With {.ValueFormatType = TypeValueBase.FormatTypes.WrittenNumber, .Value = "1234"}
         t.ValueWrittenLanguage = NumberToText.Languages.English
-        Assert.Equal("One Thousand, Two Hundred, Thirty Four", t.ValueFormated)
+        Assert.Equal("One Thousand, Two Hundred, Thirty Four", t.ValueFormatted)
         t.ValueWrittenLanguage = NumberToText.Languages.Spanish
-        Assert.Equal("Mil Doscientos Treinta y Cuatro", t.ValueFormated)
+        Assert.Equal("Mil Doscientos Treinta y Cuatro", t.ValueFormatted)
         t.Value = "21000"
-        Assert.Equal("Veintiuno Mil", t.ValueFormated)
+        Assert.Equal("Veintiuno Mil", t.ValueFormatted)
         t.ValueWrittenLanguage = NumberToText.Languages.English
         t.Value = "300"
-        Assert.Equal("Three Hundred", t.ValueFormated)
+        Assert.Equal("Three Hundred", t.ValueFormatted)
         ' The decimals keep their leading zero, whatever the machine's decimal separator.
         Assert.Equal("Twelve point Zero Five ", NumberToText.Convert(12.05, NumberToText.Languages.English))
         Dim culture = Threading.Thread.CurrentThread.CurrentCulture

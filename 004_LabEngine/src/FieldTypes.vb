@@ -234,7 +234,7 @@ Partial Public Class FieldTypes
         End Sub
 
 
-        Protected Sub RenderFormatedValue(g As Graphics, b As SolidBrush, r As Rectangle)
+        Protected Sub RenderFormattedValue(g As Graphics, b As SolidBrush, r As Rectangle)
             ' A hidden value skips only the text. Render still fills the value area, draws its
             ' underline and adds the invalid-format hatch.
             If Not _vvisible_value Then Exit Sub
@@ -301,7 +301,7 @@ Partial Public Class FieldTypes
 
         Private _vfvalue As String
         <Browsable(False)> _
-        Public ReadOnly Property ValueFormated As String
+        Public ReadOnly Property ValueFormatted As String
             Get
                 Return _vfvalue
             End Get
@@ -548,7 +548,7 @@ Partial Public Class FieldTypes
                 g.DrawLine(p2, ValueBounds.Left, ValueBounds.Bottom, ValueBounds.Right, ValueBounds.Bottom)
             End Using
             Using bx = New SolidBrush(ValueForeColor)
-                RenderFormatedValue(g, bx, ValueBounds)
+                RenderFormattedValue(g, bx, ValueBounds)
             End Using
 
             ' Drawn last so the translucent red cross-hatch lies over the value text.
@@ -1207,7 +1207,7 @@ Partial Public Class FieldTypes
 
                 Select Case _mode_value
                     Case SelectionMode.Single
-                        g.DrawString(ValueFormated, ValueFont, b3, r2, sf)
+                        g.DrawString(ValueFormatted, ValueFont, b3, r2, sf)
                     Case SelectionMode.Multiple
                         ' ValueAlignment stores only Top variants, so the list normally starts
                         ' at the top padding.
