@@ -22,7 +22,7 @@ Public Class Field
     Sub Render(g As Graphics)
         Dim clip_old = g.Clip
         ' Parts are drawn in ascending ZOrder, so higher values paint over lower ones.
-        For Each ft In From atIt In _types Order By atIt.ZOrder Ascending
+        For Each ft In From t In _types Order By t.ZOrder Ascending
             ' Each part is clipped to its own bounds, within the caller's clip, so it cannot draw
             ' outside either.
             Dim clip As New Region(ft.Bounds)
@@ -99,11 +99,11 @@ Public Class Field
         ' Example: parts (0,0,10,10) and (5,20,10,5) give (0,0,15,25). With no parts, X and Y stay
         ' Integer.MaxValue and the size is negative.
         Dim left = Integer.MaxValue, top = Integer.MaxValue, right = If(_types.Any, Integer.MinValue, 0), bottom = If(_types.Any, Integer.MinValue, 0)
-        For Each etIt In _types
-            left = Math.Min(left, etIt.Bounds.X)
-            top = Math.Min(top, etIt.Bounds.Y)
-            right = Math.Max(right, etIt.Bounds.Right)
-            bottom = Math.Max(bottom, etIt.Bounds.Bottom)
+        For Each ft In _types
+            left = Math.Min(left, ft.Bounds.X)
+            top = Math.Min(top, ft.Bounds.Y)
+            right = Math.Max(right, ft.Bounds.Right)
+            bottom = Math.Max(bottom, ft.Bounds.Bottom)
         Next
         MyBase.Bounds = New Rectangle(left, top, right - left, bottom - top)
     End Sub
@@ -170,11 +170,11 @@ Public Class Field
 
         If fieldTypes Is Nothing Then fieldTypes = LabEngine.Project.GetAvailableFieldTypes(p.DB, True)
         For Each xField In xml.<Field>.<Types>.<FieldType>
-            For Each ftIt In fieldTypes
+            For Each available In fieldTypes
                 ' Types with no matching Type attribute are skipped. A clone is used so the
                 ' available instances are never shared.
-                If ftIt.Type.ToString = xField.@Type Then
-                    Dim ft = DirectCast(DirectCast(ftIt, FieldTypes.FieldType).Clone, FieldTypes.FieldType)
+                If available.Type.ToString = xField.@Type Then
+                    Dim ft = DirectCast(DirectCast(available, FieldTypes.FieldType).Clone, FieldTypes.FieldType)
                     ' The part is added before loading so that the loaded location replaces the
                     ' stacking position set on Add.
                     t.Types.Add(ft)
