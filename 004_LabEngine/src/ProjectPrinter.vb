@@ -58,8 +58,7 @@ Public Class ProjectPrinter
         Dim p As New Point(pageSize.Width, pageSize.Height)
         Dim PointInInches As PointF = targetProject.ConvertUnits(p, LabEngine.Project.DesignerSettings.Units.Pixels, LabEngine.Project.DesignerSettings.Units.Inches, 100, 100)
         Dim PointInPixels As PointF = targetProject.ConvertUnits(PointInInches, LabEngine.Project.DesignerSettings.Units.Inches, LabEngine.Project.DesignerSettings.Units.Pixels)
-        Dim sizeInPixels As New Size(CInt(PointInPixels.X), CInt(PointInPixels.Y))
-        Return sizeInPixels
+        Return New Size(CInt(PointInPixels.X), CInt(PointInPixels.Y))
 
     End Function
 
