@@ -9,7 +9,7 @@ Public Class NumberToText
     ''' added after the words are built. A language value outside the enum returns "".
     ''' </summary>
     Public Shared Function Convert(ByVal number As Double, ByVal language As Languages, Optional ByVal decimalPointName As String = "") As String
-        Dim EW As String = ""
+        Dim words As String = ""
         Dim DecimalPart As String
         Dim IntegerPart As String
         Dim IsNegative As Boolean = False
@@ -28,25 +28,25 @@ Public Class NumberToText
 
         Select Case language
             Case Languages.Spanish
-                EW = Spanish.Num2Txt(IntegerPart)
+                words = Spanish.Num2Txt(IntegerPart)
                 ' "0" is what _GetDecimalPart returns when fd is not found, so no decimal text is
                 ' added then.
                 If DecimalPart <> "0" Then
-                    EW = EW & My.Resources.space & _
+                    words = words & My.Resources.space & _
                         If(decimalPointName = "", My.Resources.decimalPoint, decimalPointName) & _
                         String.Concat(Enumerable.Repeat(Spanish.Num2Txt("0") & My.Resources.space, LeadingZeros)) & Spanish.Num2Txt(DecimalPart) & My.Resources.space
                 End If
-                If IsNegative Then EW = My.Resources.negative & EW
+                If IsNegative Then words = My.Resources.negative & words
             Case Languages.English
-                EW = English.Num2Txt(IntegerPart)
+                words = English.Num2Txt(IntegerPart)
                 If DecimalPart <> "0" Then
-                    EW = EW & My.Resources.space & _
+                    words = words & My.Resources.space & _
                         If(decimalPointName = "", My.Resources.decimalPoint1, decimalPointName) & _
                         String.Concat(Enumerable.Repeat(English.Num2Txt("0") & My.Resources.space, LeadingZeros)) & English.Num2Txt(DecimalPart) & My.Resources.space
                 End If
-                If IsNegative Then EW = My.Resources.negative1 & EW
+                If IsNegative Then words = My.Resources.negative1 & words
         End Select
-        Return EW
+        Return words
     End Function
 
     ''' <summary>
@@ -72,7 +72,7 @@ Public Class NumberToText
     Public Class Spanish
         Public Shared Function Num2Txt(ByVal number As String) As String
             Dim NumbersGroup As String = ""
-            Dim EW As String = ""
+            Dim words As String = ""
             Dim HaveThousand As Boolean
             Dim GrupoCount As Integer
             Dim scaleName As String
@@ -88,7 +88,7 @@ Public Class NumberToText
                 Integer.TryParse(NumbersGroup, n)
                 ' Zero gets a word only on this path. ThreeDigitsToText(0) returns an empty
                 ' string, because its rightmost digit is passed with isLastDigit True.
-                If n < 10 Then EW = (UnitsToText(n, False)) Else EW = (ThreeDigitsToText(n))
+                If n < 10 Then words = (UnitsToText(n, False)) Else words = (ThreeDigitsToText(n))
             Else
                 GrupoCount = 0
                 ' The extra spaces let the six-character reads below reach one group past the
@@ -103,7 +103,7 @@ Public Class NumberToText
                             ' Scale words are prepended before the group's digit text, so the
                             ' digits end up in front of their scale word. The thousand word is
                             ' skipped when its group is zero.
-                            If CInt(NumbersGroup.Substring(NumbersGroup.Length - (GrupoCount * 3) - 3, 3)) <> 0 Then EW = My.Resources.thousand & EW
+                            If CInt(NumbersGroup.Substring(NumbersGroup.Length - (GrupoCount * 3) - 3, 3)) <> 0 Then words = My.Resources.thousand & words
                             HaveThousand = True
                         Case 2, 4, 6, 8, 10, 12, 14, 16, 18
                             scaleName = My.Resources.millions
@@ -135,37 +135,37 @@ Public Class NumberToText
                             ElseIf CInt(NumbersGroup.Substring(NumbersGroup.Length - (GrupoCount * 3) - 5 - 1, 6)) = 0 Then
                                 scaleName = ""
                             End If
-                            EW = scaleName & My.Resources.space & EW
+                            words = scaleName & My.Resources.space & words
                     End Select
                     ' A thousands group equal to one gets no digit words, so 1000 yields only the
                     ' thousand word.
-                    If HaveThousand And CInt(NumbersGroup.Substring(i - 3, 3)) = 1 Then Else EW = (ThreeDigitsToText(CInt(NumbersGroup.Substring(i - 3, 3)))) & My.Resources.space & EW
+                    If HaveThousand And CInt(NumbersGroup.Substring(i - 3, 3)) = 1 Then Else words = (ThreeDigitsToText(CInt(NumbersGroup.Substring(i - 3, 3)))) & My.Resources.space & words
                     GrupoCount += 1
                 Next
             End If
 
-            EW = EW.Trim
+            words = words.Trim
             ' Loops until no occurrence is left, because one Replace pass can leave new ones
             ' behind.
-            While EW.IndexOf(My.Resources.space1) <> -1
-                EW = EW.Replace(My.Resources.space1, My.Resources.space)
+            While words.IndexOf(My.Resources.space1) <> -1
+                words = words.Replace(My.Resources.space1, My.Resources.space)
             End While
 
-            EW = EW.Replace(My.Resources.ciento1, My.Resources.cien)
+            words = words.Replace(My.Resources.ciento1, My.Resources.cien)
 
             ' These three replaces depend on their order: the last one also rewrites any
             ' finalFix1Result text that the second one produced.
-            EW = EW.Replace(My.Resources.finalFix1, My.Resources.finalFix1Result).Replace(My.Resources.finalFix2, _
+            words = words.Replace(My.Resources.finalFix1, My.Resources.finalFix1Result).Replace(My.Resources.finalFix2, _
                         My.Resources.finalFix2Result).Replace(My.Resources.finalFix1Result, My.Resources.finalFix1)
 
-            If EW.Contains(My.Resources.unMarker) OrElse EW.EndsWith(My.Resources.millions) Then
-                EW = EW.Replace(My.Resources.millions, My.Resources.nominales)
+            If words.Contains(My.Resources.unMarker) OrElse words.EndsWith(My.Resources.millions) Then
+                words = words.Replace(My.Resources.millions, My.Resources.nominales)
             End If
 
-            EW = StrConv(EW, VbStrConv.ProperCase)
+            words = StrConv(words, VbStrConv.ProperCase)
 
             ' Runs after ProperCase, so nominales1 has to match the capitalised spelling.
-            Return EW.Replace(My.Resources.nominales1, My.Resources.und)
+            Return words.Replace(My.Resources.nominales1, My.Resources.und)
         End Function
 
         Private Shared Function ThreeDigitsToText(ByVal number As Integer) As String
@@ -261,7 +261,7 @@ Public Class NumberToText
     Public Class English
         Public Shared Function Num2Txt(ByVal number As String) As String
             Dim NumbersGroup As String = ""
-            Dim EW As String = ""
+            Dim words As String = ""
             Dim HaveThousand As Boolean
             Dim GrupoCount As Integer
             Dim scaleName As String
@@ -270,7 +270,7 @@ Public Class NumberToText
             If NumbersGroup.Length < 4 Then
                 Dim n As Integer
                 Integer.TryParse(NumbersGroup, n)
-                EW = If(n < 10, (UnitsToText(n, False)), (ThreeDigitsToText(n)))
+                words = If(n < 10, (UnitsToText(n, False)), (ThreeDigitsToText(n)))
             Else
                 GrupoCount = 0
                 NumbersGroup = Space(30) & NumbersGroup
@@ -282,7 +282,7 @@ Public Class NumberToText
                         Case 1, 3, 5, 7, 9, 11, 13, 15, 17, 19
                             ' The thousand word is followed by a comma when lower groups already
                             ' produced text, and by a space otherwise.
-                            If CInt(NumbersGroup.Substring(NumbersGroup.Length - (GrupoCount * 3) - 3, 3)) <> 0 Then EW = My.Resources.thousand1 & If(EW <> "", My.Resources.comma, My.Resources.space) & EW
+                            If CInt(NumbersGroup.Substring(NumbersGroup.Length - (GrupoCount * 3) - 3, 3)) <> 0 Then words = My.Resources.thousand1 & If(words <> "", My.Resources.comma, My.Resources.space) & words
                             HaveThousand = True
 
                         Case 2, 4, 6, 8, 10, 12, 14, 16, 18
@@ -312,26 +312,26 @@ Public Class NumberToText
                             ElseIf CInt(NumbersGroup.Substring(NumbersGroup.Length - (GrupoCount * 3) - 5 - 1, 6)) = 0 Then
                                 scaleName = ""
                             End If
-                            EW = scaleName & My.Resources.space & EW
+                            words = scaleName & My.Resources.space & words
                     End Select
 
                     ' Unlike the Spanish path, a thousands group of one is still spelled. The
                     ' space is added only when text already follows.
-                    EW = ((ThreeDigitsToText(CInt(NumbersGroup.Substring(i - 3, 3)))) + If(EW <> "", My.Resources.space & EW, ""))
+                    words = ((ThreeDigitsToText(CInt(NumbersGroup.Substring(i - 3, 3)))) + If(words <> "", My.Resources.space & words, ""))
                     GrupoCount += 1
                 Next
             End If
-            EW = EW.Trim
+            words = words.Trim
 
-            While EW.IndexOf(My.Resources.space1) <> -1
-                EW = EW.Replace(My.Resources.space1, My.Resources.space)
+            While words.IndexOf(My.Resources.space1) <> -1
+                words = words.Replace(My.Resources.space1, My.Resources.space)
             End While
 
             ' Runs before ProperCase, so milNominal is matched in its original case.
-            EW = EW.Replace(My.Resources.milNominal, My.Resources.NMil)
-            EW = StrConv(EW, VbStrConv.ProperCase)
+            words = words.Replace(My.Resources.milNominal, My.Resources.NMil)
+            words = StrConv(words, VbStrConv.ProperCase)
 
-            Return EW
+            Return words
         End Function
 
         Private Shared Function HundredsToText(ByVal digit As Integer) As String
