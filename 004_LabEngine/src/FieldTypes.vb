@@ -1946,7 +1946,7 @@ exitproc:
 
         Private _alignment As ContentAlignment
 
-        Private _tformt As StringFormat
+        Private _textFormat As StringFormat
 
         Public MustOverride Sub Render(g As Graphics) Implements IFieldType.Render
 
@@ -2135,7 +2135,7 @@ exitproc:
         <Browsable(False)> _
         Public ReadOnly Property TextFormat As StringFormat
             Get
-                Return _tformt
+                Return _textFormat
             End Get
         End Property
 
@@ -2144,28 +2144,28 @@ exitproc:
                 ' MeasureTrailingSpaces is always set so trailing spaces count in the measured
                 ' caption width, which places the value area after the caption. NoWrap is
                 ' added only when WordWrap is off.
-                _tformt.FormatFlags = StringFormatFlags.MeasureTrailingSpaces
+                _textFormat.FormatFlags = StringFormatFlags.MeasureTrailingSpaces
             Else
-                _tformt.FormatFlags = StringFormatFlags.MeasureTrailingSpaces Or StringFormatFlags.NoWrap
+                _textFormat.FormatFlags = StringFormatFlags.MeasureTrailingSpaces Or StringFormatFlags.NoWrap
             End If
             Select Case _alignment
                 Case ContentAlignment.BottomLeft, ContentAlignment.MiddleLeft, ContentAlignment.TopLeft
-                    _tformt.Alignment = StringAlignment.Near
+                    _textFormat.Alignment = StringAlignment.Near
                 Case ContentAlignment.BottomCenter, ContentAlignment.MiddleCenter, ContentAlignment.TopCenter
-                    _tformt.Alignment = StringAlignment.Center
+                    _textFormat.Alignment = StringAlignment.Center
                 ' Any alignment that is not Left or Center, an undefined value included, is
                 ' drawn right-aligned.
                 Case Else
-                    _tformt.Alignment = StringAlignment.Far
+                    _textFormat.Alignment = StringAlignment.Far
             End Select
 
             Select Case _alignment
                 Case ContentAlignment.TopLeft, ContentAlignment.TopCenter, ContentAlignment.TopRight
-                    _tformt.LineAlignment = StringAlignment.Near
+                    _textFormat.LineAlignment = StringAlignment.Near
                 Case ContentAlignment.MiddleLeft, ContentAlignment.MiddleCenter, ContentAlignment.MiddleRight
-                    _tformt.LineAlignment = StringAlignment.Center
+                    _textFormat.LineAlignment = StringAlignment.Center
                 Case ContentAlignment.BottomLeft, ContentAlignment.BottomCenter, ContentAlignment.BottomRight
-                    _tformt.LineAlignment = StringAlignment.Far
+                    _textFormat.LineAlignment = StringAlignment.Far
             End Select
         End Sub
 

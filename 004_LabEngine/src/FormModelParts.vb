@@ -24,7 +24,7 @@ Partial Public Class FieldTypes
         Public Sub New(p As Project)
             MyBase.New(p)
             _border_value = New Border
-            _tformt = New StringFormat
+            _textFormat = New StringFormat
             _font_value = New Font("Tahoma", 9)
             _padding = New Padding(2)
             _fcolor_value = Color.Black
