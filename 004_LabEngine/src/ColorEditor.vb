@@ -30,7 +30,7 @@ Public Class ColorEditor
         Dim g As Graphics = e.Graphics
         Dim bounds As Rectangle = e.Bounds
         ' A 20x14 cell gives a 12-pixel square inset by one pixel.
-        Dim diameter As Integer = Math.Min(bounds.Width, bounds.Height) - 2
+        Dim side As Integer = Math.Min(bounds.Width, bounds.Height) - 2
         ' For any other value type this stays the default color with alpha 0, so only the
         ' transparency pattern shows.
         Dim current As Color
