@@ -46,7 +46,7 @@ Public Class ColorEditor
             If brush.Color.A < 255 Then
                 ColorWheel.DrawTransparency(g, e.Bounds, False)
             End If
-            g.FillRectangle(brush, bounds.X + 1, bounds.Y + 1, diameter, diameter)
+            g.FillRectangle(brush, bounds.X + 1, bounds.Y + 1, side, side)
         End Using
         MyBase.PaintValue(e)
     End Sub
@@ -59,7 +59,7 @@ Public Class ColorConverter
     ''' Records the kind of value last passed to ConvertTo, so ConvertFrom rebuilds the same kind;
     ''' if none is recorded, the base conversion handles the text.
     ''' </summary>
-    Private _conversiveType As Type
+    Private _convertedType As Type
 
     Public Sub New()
     End Sub
@@ -77,13 +77,13 @@ Public Class ColorConverter
             Dim c As Color
             If TypeOf (value) Is Pen Then
                 c = DirectCast(value, Pen).Color
-                _conversiveType = GetType(Pen)
+                _convertedType = GetType(Pen)
             ElseIf TypeOf (value) Is Brush Then
                 c = DirectCast(value, SolidBrush).Color
-                _conversiveType = GetType(SolidBrush)
+                _convertedType = GetType(SolidBrush)
             ElseIf TypeOf (value) Is Color Then
                 c = CType(value, Color)
-                _conversiveType = GetType(Color)
+                _convertedType = GetType(Color)
             End If
             If (c.IsNamedColor) Then
                 Return c.Name
@@ -118,11 +118,11 @@ Public Class ColorConverter
             End If
 
             ' Pen and SolidBrush results are new objects built from the parsed color.
-            If Me._conversiveType Is GetType(Pen) Then
+            If Me._convertedType Is GetType(Pen) Then
                 Return New Pen(c)
-            ElseIf Me._conversiveType Is GetType(SolidBrush) Then
+            ElseIf Me._convertedType Is GetType(SolidBrush) Then
                 Return New SolidBrush(c)
-            ElseIf Me._conversiveType Is GetType(Color) Then
+            ElseIf Me._convertedType Is GetType(Color) Then
                 Return c
             End If
         End If
