@@ -234,7 +234,7 @@ Partial Public Class FieldTypes
         End Sub
 
 
-        Protected Sub RenderFormatedValue(g As Graphics, b As SolidBrush, r As Rectangle)
+        Protected Sub RenderFormattedValue(g As Graphics, b As SolidBrush, r As Rectangle)
             ' A hidden value skips only the text. Render still fills the value area, draws its
             ' underline and adds the invalid-format hatch.
             If Not _vvisible_value Then Exit Sub
@@ -301,7 +301,7 @@ Partial Public Class FieldTypes
 
         Private _vfvalue As String
         <Browsable(False)> _
-        Public ReadOnly Property ValueFormated As String
+        Public ReadOnly Property ValueFormatted As String
             Get
                 Return _vfvalue
             End Get
@@ -548,7 +548,7 @@ Partial Public Class FieldTypes
                 g.DrawLine(p2, ValueBounds.Left, ValueBounds.Bottom, ValueBounds.Right, ValueBounds.Bottom)
             End Using
             Using bx = New SolidBrush(ValueForeColor)
-                RenderFormatedValue(g, bx, ValueBounds)
+                RenderFormattedValue(g, bx, ValueBounds)
             End Using
 
             ' Drawn last so the translucent red cross-hatch lies over the value text.
@@ -1207,7 +1207,7 @@ Partial Public Class FieldTypes
 
                 Select Case _mode_value
                     Case SelectionMode.Single
-                        g.DrawString(ValueFormated, ValueFont, b3, r2, sf)
+                        g.DrawString(ValueFormatted, ValueFont, b3, r2, sf)
                     Case SelectionMode.Multiple
                         ' ValueAlignment stores only Top variants, so the list normally starts
                         ' at the top padding.
@@ -1239,7 +1239,7 @@ Partial Public Class FieldTypes
                             ' Items are spaced over the content height. With 20 px rows and 3
                             ' items, GetContentsSize gives 80, so each step is 26.67, rounded
                             ' to 27 when added to the Integer Y.
-                            r2.Y += (CDbl(s.Height) / CDbl(_items_value.Count()))
+                            r2.Y += (s.Height / _items_value.Count())
                         Next
                 End Select
             End Using
@@ -1816,7 +1816,7 @@ exitproc:
         Public Overrides Function ToXML() As System.Xml.Linq.XElement
             Dim ns As XNamespace = ""
             Dim xproperties As XName = ns.GetName("Properties")
-            Dim xpbsize As XName = ns.GetName("PolygonSides")
+            Dim xpolygonsides As XName = ns.GetName("PolygonSides")
             Dim xstype As XName = ns.GetName("ShapeType")
             ' The XML name LineShapeType differs from the property LineType; saved files
             ' depend on it.
@@ -1824,7 +1824,7 @@ exitproc:
 
             Dim xml = MyBase.ToXML()
             Dim xproperties_e = New XElement(xproperties)
-            xproperties_e.Add(New XElement(xpbsize, _polygon_sides_value))
+            xproperties_e.Add(New XElement(xpolygonsides, _polygon_sides_value))
             xproperties_e.Add(New XElement(xstype, _st_value.ToString))
             xproperties_e.Add(New XElement(xlst, _lt_value.ToString))
             xproperties_e.Add(ShapeBorder.ToXML)
@@ -1835,14 +1835,14 @@ exitproc:
         Public Overrides Sub SetFromXML(xml As System.Xml.Linq.XElement)
             Dim ns As XNamespace = ""
             Dim xproperties As XName = ns.GetName("Properties")
-            Dim xpbsize As XName = ns.GetName("PolygonSides")
+            Dim xpolygonsides As XName = ns.GetName("PolygonSides")
             Dim xstype As XName = ns.GetName("ShapeType")
             Dim xlst As XName = ns.GetName("LineShapeType")
             Dim xshapeborder As XName = ns.GetName("Border")
             MyBase.SetFromXML(xml)
             ' Read straight into the field, so the setter's minimum of 3 is not applied, and a
             ' failed parse writes 0.
-            Integer.TryParse(xml.Elements(xproperties)(0).Elements(xpbsize).Value, _polygon_sides_value)
+            Integer.TryParse(xml.Elements(xproperties)(0).Elements(xpolygonsides).Value, _polygon_sides_value)
             Dim _st As ShapeTypes = ShapeTypes.Line
             If [Enum].TryParse(xml.Elements(xproperties)(0).Elements(xstype).Value, _st) Then
                 _st_value = _st
@@ -1946,7 +1946,7 @@ exitproc:
 
         Private _alignment As ContentAlignment
 
-        Private _tformt As StringFormat
+        Private _textFormat As StringFormat
 
         Public MustOverride Sub Render(g As Graphics) Implements IFieldType.Render
 
@@ -2135,7 +2135,7 @@ exitproc:
         <Browsable(False)> _
         Public ReadOnly Property TextFormat As StringFormat
             Get
-                Return _tformt
+                Return _textFormat
             End Get
         End Property
 
@@ -2144,37 +2144,33 @@ exitproc:
                 ' MeasureTrailingSpaces is always set so trailing spaces count in the measured
                 ' caption width, which places the value area after the caption. NoWrap is
                 ' added only when WordWrap is off.
-                _tformt.FormatFlags = StringFormatFlags.MeasureTrailingSpaces
+                _textFormat.FormatFlags = StringFormatFlags.MeasureTrailingSpaces
             Else
-                _tformt.FormatFlags = StringFormatFlags.MeasureTrailingSpaces Or StringFormatFlags.NoWrap
+                _textFormat.FormatFlags = StringFormatFlags.MeasureTrailingSpaces Or StringFormatFlags.NoWrap
             End If
             Select Case _alignment
                 Case ContentAlignment.BottomLeft, ContentAlignment.MiddleLeft, ContentAlignment.TopLeft
-                    _tformt.Alignment = StringAlignment.Near
+                    _textFormat.Alignment = StringAlignment.Near
                 Case ContentAlignment.BottomCenter, ContentAlignment.MiddleCenter, ContentAlignment.TopCenter
-                    _tformt.Alignment = StringAlignment.Center
+                    _textFormat.Alignment = StringAlignment.Center
                 ' Any alignment that is not Left or Center, an undefined value included, is
                 ' drawn right-aligned.
                 Case Else
-                    _tformt.Alignment = StringAlignment.Far
+                    _textFormat.Alignment = StringAlignment.Far
             End Select
 
             Select Case _alignment
                 Case ContentAlignment.TopLeft, ContentAlignment.TopCenter, ContentAlignment.TopRight
-                    _tformt.LineAlignment = StringAlignment.Near
+                    _textFormat.LineAlignment = StringAlignment.Near
                 Case ContentAlignment.MiddleLeft, ContentAlignment.MiddleCenter, ContentAlignment.MiddleRight
-                    _tformt.LineAlignment = StringAlignment.Center
+                    _textFormat.LineAlignment = StringAlignment.Center
                 Case ContentAlignment.BottomLeft, ContentAlignment.BottomCenter, ContentAlignment.BottomRight
-                    _tformt.LineAlignment = StringAlignment.Far
+                    _textFormat.LineAlignment = StringAlignment.Far
             End Select
         End Sub
 
-        Private Function GetUpdatedLP() As Point
-            Dim p = New Point(Bounds.Left + _padding.Left, Bounds.Top + _padding.Top)
-            Dim s = Me.Bounds.Size
-            s.Width -= _padding.Horizontal
-            s.Height -= _padding.Vertical
-            Return p
+        Private Function GetInnerLocation() As Point
+            Return New Point(Bounds.Left + _padding.Left, Bounds.Top + _padding.Top)
         End Function
 
         ''' <summary>
