@@ -22,7 +22,7 @@ Partial Public Class FormDBManager
         If adjustColumns Then AdjustListColumns(ClientList)
     End Sub
 
-    Private Sub AddClient(ByVal sender As Object, ByVal e As EventArgs) Handles TenthActionButton.Click
+    Private Sub AddClient(ByVal sender As Object, ByVal e As EventArgs) Handles AddClientButton.Click
         _selectedClientItem = Nothing
 
         ' create new client
@@ -58,7 +58,7 @@ Partial Public Class FormDBManager
         LoadClients(newClient.id)
     End Sub
 
-    Private Sub DeleteClient(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonClientCopy.Click
+    Private Sub DeleteClient(ByVal sender As Object, ByVal e As EventArgs) Handles DeleteClientButton.Click
         ' remove client item
         If MsgBox(EncodedStrings.ReadString(621), MsgBoxStyle.Question Or MsgBoxStyle.YesNo) <> vbYes Then Exit Sub
 

@@ -6,7 +6,7 @@ Partial Class FormDBManager
     Friend WithEvents PrimaryTabPage As TabPage
     Friend WithEvents SecondaryTabPage As TabPage
     Friend WithEvents DeleteOperatorButton As Button
-    Friend WithEvents EditOperatorButton As Button
+    Friend WithEvents AddOperatorButton As Button
     Friend WithEvents OperatorsListView As LabEngine.AdvancedListView
     Friend WithEvents OperatorDetailsGroup As GroupBox
     Friend WithEvents EditGroup2 As GroupBox
@@ -40,8 +40,8 @@ Partial Class FormDBManager
     Friend WithEvents LabelList2 As LabEngine.AdvancedListView
     Friend WithEvents QuaternaryColumnHeader As ColumnHeader
     Friend WithEvents FifthColumnHeader As ColumnHeader
-    Friend WithEvents ButtonClientCopy As Button
-    Friend WithEvents TenthActionButton As Button
+    Friend WithEvents DeleteClientButton As Button
+    Friend WithEvents AddClientButton As Button
     Friend WithEvents ClientList As LabEngine.AdvancedListView
     Friend WithEvents DeleteFormButton As Button
     Friend WithEvents TwelfthActionButton As Button

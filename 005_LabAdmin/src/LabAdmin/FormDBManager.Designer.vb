@@ -22,8 +22,8 @@ Partial Class FormDBManager
         Me.LabelList2 = New LabEngine.AdvancedListView()
         Me.QuaternaryColumnHeader = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.FifthColumnHeader = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
-        Me.ButtonClientCopy = New System.Windows.Forms.Button()
-        Me.TenthActionButton = New System.Windows.Forms.Button()
+        Me.DeleteClientButton = New System.Windows.Forms.Button()
+        Me.AddClientButton = New System.Windows.Forms.Button()
         Me.ClientList = New LabEngine.AdvancedListView()
         Me.PrimaryTabPage = New System.Windows.Forms.TabPage()
         Me.OperatorLabelsGroup = New System.Windows.Forms.GroupBox()
@@ -49,7 +49,7 @@ Partial Class FormDBManager
         Me.PrimaryColumnHeader = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ValueColumn = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.DeleteOperatorButton = New System.Windows.Forms.Button()
-        Me.EditOperatorButton = New System.Windows.Forms.Button()
+        Me.AddOperatorButton = New System.Windows.Forms.Button()
         Me.OperatorsListView = New LabEngine.AdvancedListView()
         Me.TertiaryTabPage = New System.Windows.Forms.TabPage()
         Me.EighthGroupBox = New System.Windows.Forms.GroupBox()
@@ -145,8 +145,8 @@ Partial Class FormDBManager
         '
         Me.SecondaryTabPage.Controls.Add(Me.ClientsFilterTextBox)
         Me.SecondaryTabPage.Controls.Add(Me.FifthGroupBox)
-        Me.SecondaryTabPage.Controls.Add(Me.ButtonClientCopy)
-        Me.SecondaryTabPage.Controls.Add(Me.TenthActionButton)
+        Me.SecondaryTabPage.Controls.Add(Me.DeleteClientButton)
+        Me.SecondaryTabPage.Controls.Add(Me.AddClientButton)
         Me.SecondaryTabPage.Controls.Add(Me.ClientList)
         Me.SecondaryTabPage.Location = New System.Drawing.Point(4, 24)
         Me.SecondaryTabPage.Name = "SecondaryTabPage"
@@ -315,25 +315,25 @@ Partial Class FormDBManager
         '
         Me.FifthColumnHeader.Text = "Assay"
         '
-        'ButtonClientCopy
+        'DeleteClientButton
         '
-        Me.ButtonClientCopy.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.ButtonClientCopy.Location = New System.Drawing.Point(87, 469)
-        Me.ButtonClientCopy.Name = "ButtonClientCopy"
-        Me.ButtonClientCopy.Size = New System.Drawing.Size(75, 23)
-        Me.ButtonClientCopy.TabIndex = 5
-        Me.ButtonClientCopy.Text = "Remove"
-        Me.ButtonClientCopy.UseVisualStyleBackColor = True
+        Me.DeleteClientButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.DeleteClientButton.Location = New System.Drawing.Point(87, 469)
+        Me.DeleteClientButton.Name = "DeleteClientButton"
+        Me.DeleteClientButton.Size = New System.Drawing.Size(75, 23)
+        Me.DeleteClientButton.TabIndex = 5
+        Me.DeleteClientButton.Text = "Remove"
+        Me.DeleteClientButton.UseVisualStyleBackColor = True
         '
-        'TenthActionButton
+        'AddClientButton
         '
-        Me.TenthActionButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.TenthActionButton.Location = New System.Drawing.Point(6, 469)
-        Me.TenthActionButton.Name = "TenthActionButton"
-        Me.TenthActionButton.Size = New System.Drawing.Size(75, 23)
-        Me.TenthActionButton.TabIndex = 4
-        Me.TenthActionButton.Text = "Add"
-        Me.TenthActionButton.UseVisualStyleBackColor = True
+        Me.AddClientButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.AddClientButton.Location = New System.Drawing.Point(6, 469)
+        Me.AddClientButton.Name = "AddClientButton"
+        Me.AddClientButton.Size = New System.Drawing.Size(75, 23)
+        Me.AddClientButton.TabIndex = 4
+        Me.AddClientButton.Text = "Add"
+        Me.AddClientButton.UseVisualStyleBackColor = True
         '
         'ClientList
         '
@@ -356,7 +356,7 @@ Partial Class FormDBManager
         Me.PrimaryTabPage.Controls.Add(Me.OperatorLabelsGroup)
         Me.PrimaryTabPage.Controls.Add(Me.OperatorDetailsGroup)
         Me.PrimaryTabPage.Controls.Add(Me.DeleteOperatorButton)
-        Me.PrimaryTabPage.Controls.Add(Me.EditOperatorButton)
+        Me.PrimaryTabPage.Controls.Add(Me.AddOperatorButton)
         Me.PrimaryTabPage.Controls.Add(Me.OperatorsListView)
         Me.PrimaryTabPage.Location = New System.Drawing.Point(4, 24)
         Me.PrimaryTabPage.Name = "PrimaryTabPage"
@@ -614,15 +614,15 @@ Partial Class FormDBManager
         Me.DeleteOperatorButton.Text = "Remove"
         Me.DeleteOperatorButton.UseVisualStyleBackColor = True
         '
-        'EditOperatorButton
+        'AddOperatorButton
         '
-        Me.EditOperatorButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.EditOperatorButton.Location = New System.Drawing.Point(6, 469)
-        Me.EditOperatorButton.Name = "EditOperatorButton"
-        Me.EditOperatorButton.Size = New System.Drawing.Size(75, 23)
-        Me.EditOperatorButton.TabIndex = 1
-        Me.EditOperatorButton.Text = "Add"
-        Me.EditOperatorButton.UseVisualStyleBackColor = True
+        Me.AddOperatorButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.AddOperatorButton.Location = New System.Drawing.Point(6, 469)
+        Me.AddOperatorButton.Name = "AddOperatorButton"
+        Me.AddOperatorButton.Size = New System.Drawing.Size(75, 23)
+        Me.AddOperatorButton.TabIndex = 1
+        Me.AddOperatorButton.Text = "Add"
+        Me.AddOperatorButton.UseVisualStyleBackColor = True
         '
         'OperatorsListView
         '

@@ -135,7 +135,7 @@ Partial Class FormDBManager
         AddHandler OperatorsListView.SelectedIndexChanged, AddressOf HandleOperatorSelected
         AddHandler OperatorsListView.SubItemChanged, AddressOf HandleSubItemChanged
         AddHandler OperatorsListView.ItemChecked, AddressOf HandleOperatorChecked
-        AddHandler EditOperatorButton.Click, AddressOf HandleAddOperatorClick
+        AddHandler AddOperatorButton.Click, AddressOf HandleAddOperatorClick
         AddHandler DeleteOperatorButton.Click, AddressOf HandleDeleteOperatorClick
         OperatorsListView.EnableSubItemEdit(True, AdvancedListView.SubItemEditMode.Text) = True
     End Sub

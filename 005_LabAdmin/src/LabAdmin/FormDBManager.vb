@@ -173,7 +173,7 @@ Partial Public Class FormDBManager
     ''' call, so this should run only once per form.
     ''' </summary>
     Private Sub ConfigureClientsList()
-        ButtonClientCopy.Enabled = False
+        DeleteClientButton.Enabled = False
         FifthGroupBox.Enabled = False
         AddHandler ClientList.SelectedIndexChanged, AddressOf HandleRefreshClick
         AddHandler ClientList.SubItemChanged, AddressOf HandleSubItemEdited
@@ -240,19 +240,19 @@ Partial Public Class FormDBManager
     End Sub
 
     ''' <summary>
-    ''' With nothing selected, the label group and copy button are disabled and the tracked client
+    ''' With nothing selected, the label group and delete button are disabled and the tracked client
     ''' is cleared.
     ''' </summary>
     Private Sub UpdateClientButtons()
         If ClientList.SelectedItems.Count = 0 Then
             FifthGroupBox.Enabled = False
-            ButtonClientCopy.Enabled = False
+            DeleteClientButton.Enabled = False
             _selectedClientItem = Nothing
         Else
             FifthGroupBox.Enabled = True
-            ' Copy stays disabled when the list has a single client, for example one row gives
+            ' Delete stays disabled when the list has a single client, for example one row gives
             ' False and two give True.
-            ButtonClientCopy.Enabled = ClientList.Items.Count > 1
+            DeleteClientButton.Enabled = ClientList.Items.Count > 1
             ' Only the first selected row is tracked when several are selected.
             _selectedClientItem = ClientList.SelectedItems(0)
             ' LoadLabels2 runs on every call that finds a selection, including each selection
