@@ -85,7 +85,7 @@ Public Class LabAdminTests
                 Assert.NotEqual(IntPtr.Zero, labels.Handle)
                 GetType(LabAdmin.FormDBManager).GetMethod("LoadOperators", flags).Invoke(f, {op.id})
                 labels.Items.Cast(Of Windows.Forms.ListViewItem).Single(Function(i) i.Text = "Password").Selected = True
-                f.Controls.Find("EditorTextBox1", True)(0).Text = "new"
+                f.Controls.Find("OperatorLabelValueTextBox", True)(0).Text = "new"
             End Using
             Dim stored = db.GetOperatorsLabelsByLabelType(LabData.PredefinedFieldTypes.Password).Single.value
             Assert.NotEqual("new", stored)

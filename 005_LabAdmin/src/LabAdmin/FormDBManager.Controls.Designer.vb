@@ -10,7 +10,7 @@ Partial Class FormDBManager
     Friend WithEvents OperatorsListView As LabEngine.AdvancedListView
     Friend WithEvents OperatorDetailsGroup As GroupBox
     Friend WithEvents EditGroup2 As GroupBox
-    Friend WithEvents EditorTextBox1 As TextBox
+    Friend WithEvents OperatorLabelValueTextBox As TextBox
     Friend WithEvents DescriptionTextBox As TextBox
     Friend WithEvents PrimaryLabel As Label
     Friend WithEvents SecondaryLabel As Label
@@ -26,7 +26,7 @@ Partial Class FormDBManager
     Friend WithEvents SixthActionButton As Button
     Friend WithEvents TertiaryTabPage As TabPage
     Friend WithEvents QuaternaryGroupBox As GroupBox
-    Friend WithEvents EditorTextBox3 As TextBox
+    Friend WithEvents OperatorTypeTitleTextBox As TextBox
     Friend WithEvents TertiaryLabel As Label
     Friend WithEvents QuaternaryTabPage As TabPage
     Friend WithEvents FifthGroupBox As GroupBox
@@ -50,8 +50,8 @@ Partial Class FormDBManager
     Friend WithEvents CategoryColumnHeader As ColumnHeader
     Friend WithEvents EighthColumnHeader As ColumnHeader
     Friend WithEvents FormDesignGroup As GroupBox
-    Friend WithEvents EditorTextBox6 As TextBox
-    Friend WithEvents CodeTextBox As TextBox
+    Friend WithEvents FormDescriptionTextBox As TextBox
+    Friend WithEvents FormNameTextBox As TextBox
     Friend WithEvents SixthLabel As Label
     Friend WithEvents SeventhLabel As Label
     Friend WithEvents FormDesignerView As LabEngine.FormDesigner

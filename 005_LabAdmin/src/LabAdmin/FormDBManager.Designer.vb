@@ -28,7 +28,7 @@ Partial Class FormDBManager
         Me.PrimaryTabPage = New System.Windows.Forms.TabPage()
         Me.OperatorLabelsGroup = New System.Windows.Forms.GroupBox()
         Me.QuaternaryGroupBox = New System.Windows.Forms.GroupBox()
-        Me.EditorTextBox3 = New System.Windows.Forms.TextBox()
+        Me.OperatorTypeTitleTextBox = New System.Windows.Forms.TextBox()
         Me.TertiaryLabel = New System.Windows.Forms.Label()
         Me.DeleteTypeButton = New System.Windows.Forms.Button()
         Me.SixthActionButton = New System.Windows.Forms.Button()
@@ -39,7 +39,7 @@ Partial Class FormDBManager
         Me.LabelTypeComboBox = New System.Windows.Forms.ComboBox()
         Me.AddButton = New System.Windows.Forms.Button()
         Me.OperatorLabelTypeLabel = New System.Windows.Forms.Label()
-        Me.EditorTextBox1 = New System.Windows.Forms.TextBox()
+        Me.OperatorLabelValueTextBox = New System.Windows.Forms.TextBox()
         Me.DescriptionTextBox = New System.Windows.Forms.TextBox()
         Me.PrimaryLabel = New System.Windows.Forms.Label()
         Me.SecondaryLabel = New System.Windows.Forms.Label()
@@ -61,8 +61,8 @@ Partial Class FormDBManager
         Me.CategoriesListView = New LabEngine.AdvancedListView()
         Me.NinthColumnHeader = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.FormDesignGroup = New System.Windows.Forms.GroupBox()
-        Me.EditorTextBox6 = New System.Windows.Forms.TextBox()
-        Me.CodeTextBox = New System.Windows.Forms.TextBox()
+        Me.FormDescriptionTextBox = New System.Windows.Forms.TextBox()
+        Me.FormNameTextBox = New System.Windows.Forms.TextBox()
         Me.SixthLabel = New System.Windows.Forms.Label()
         Me.SeventhLabel = New System.Windows.Forms.Label()
         Me.ButtonFormEdit = New System.Windows.Forms.Button()
@@ -383,7 +383,7 @@ Partial Class FormDBManager
         'QuaternaryGroupBox
         '
         Me.QuaternaryGroupBox.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.QuaternaryGroupBox.Controls.Add(Me.EditorTextBox3)
+        Me.QuaternaryGroupBox.Controls.Add(Me.OperatorTypeTitleTextBox)
         Me.QuaternaryGroupBox.Controls.Add(Me.TertiaryLabel)
         Me.QuaternaryGroupBox.Location = New System.Drawing.Point(270, 22)
         Me.QuaternaryGroupBox.Name = "QuaternaryGroupBox"
@@ -393,14 +393,14 @@ Partial Class FormDBManager
         Me.QuaternaryGroupBox.TabStop = False
         Me.QuaternaryGroupBox.Text = "Dettaglio "
         '
-        'EditorTextBox3
+        'OperatorTypeTitleTextBox
         '
-        Me.EditorTextBox3.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+        Me.OperatorTypeTitleTextBox.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.EditorTextBox3.Location = New System.Drawing.Point(9, 43)
-        Me.EditorTextBox3.Name = "EditorTextBox3"
-        Me.EditorTextBox3.Size = New System.Drawing.Size(195, 23)
-        Me.EditorTextBox3.TabIndex = 1
+        Me.OperatorTypeTitleTextBox.Location = New System.Drawing.Point(9, 43)
+        Me.OperatorTypeTitleTextBox.Name = "OperatorTypeTitleTextBox"
+        Me.OperatorTypeTitleTextBox.Size = New System.Drawing.Size(195, 23)
+        Me.OperatorTypeTitleTextBox.TabIndex = 1
         '
         'TertiaryLabel
         '
@@ -475,7 +475,7 @@ Partial Class FormDBManager
         Me.EditGroup2.Controls.Add(Me.LabelTypeComboBox)
         Me.EditGroup2.Controls.Add(Me.AddButton)
         Me.EditGroup2.Controls.Add(Me.OperatorLabelTypeLabel)
-        Me.EditGroup2.Controls.Add(Me.EditorTextBox1)
+        Me.EditGroup2.Controls.Add(Me.OperatorLabelValueTextBox)
         Me.EditGroup2.Controls.Add(Me.DescriptionTextBox)
         Me.EditGroup2.Controls.Add(Me.PrimaryLabel)
         Me.EditGroup2.Controls.Add(Me.SecondaryLabel)
@@ -521,14 +521,14 @@ Partial Class FormDBManager
         Me.OperatorLabelTypeLabel.TabIndex = 21
         Me.OperatorLabelTypeLabel.Text = "Note"
         '
-        'EditorTextBox1
+        'OperatorLabelValueTextBox
         '
-        Me.EditorTextBox1.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+        Me.OperatorLabelValueTextBox.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.EditorTextBox1.Location = New System.Drawing.Point(9, 96)
-        Me.EditorTextBox1.Name = "EditorTextBox1"
-        Me.EditorTextBox1.Size = New System.Drawing.Size(195, 23)
-        Me.EditorTextBox1.TabIndex = 1
+        Me.OperatorLabelValueTextBox.Location = New System.Drawing.Point(9, 96)
+        Me.OperatorLabelValueTextBox.Name = "OperatorLabelValueTextBox"
+        Me.OperatorLabelValueTextBox.Size = New System.Drawing.Size(195, 23)
+        Me.OperatorLabelValueTextBox.TabIndex = 1
         '
         'DescriptionTextBox
         '
@@ -747,8 +747,8 @@ Partial Class FormDBManager
         'FormDesignGroup
         '
         Me.FormDesignGroup.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.FormDesignGroup.Controls.Add(Me.EditorTextBox6)
-        Me.FormDesignGroup.Controls.Add(Me.CodeTextBox)
+        Me.FormDesignGroup.Controls.Add(Me.FormDescriptionTextBox)
+        Me.FormDesignGroup.Controls.Add(Me.FormNameTextBox)
         Me.FormDesignGroup.Controls.Add(Me.SixthLabel)
         Me.FormDesignGroup.Controls.Add(Me.SeventhLabel)
         Me.FormDesignGroup.Location = New System.Drawing.Point(249, 6)
@@ -759,25 +759,25 @@ Partial Class FormDBManager
         Me.FormDesignGroup.TabStop = False
         Me.FormDesignGroup.Text = "Dettaglio "
         '
-        'EditorTextBox6
+        'FormDescriptionTextBox
         '
-        Me.EditorTextBox6.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+        Me.FormDescriptionTextBox.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.EditorTextBox6.Location = New System.Drawing.Point(9, 90)
-        Me.EditorTextBox6.Multiline = True
-        Me.EditorTextBox6.Name = "EditorTextBox6"
-        Me.EditorTextBox6.Size = New System.Drawing.Size(229, 118)
-        Me.EditorTextBox6.TabIndex = 1
+        Me.FormDescriptionTextBox.Location = New System.Drawing.Point(9, 90)
+        Me.FormDescriptionTextBox.Multiline = True
+        Me.FormDescriptionTextBox.Name = "FormDescriptionTextBox"
+        Me.FormDescriptionTextBox.Size = New System.Drawing.Size(229, 118)
+        Me.FormDescriptionTextBox.TabIndex = 1
         '
-        'CodeTextBox
+        'FormNameTextBox
         '
-        Me.CodeTextBox.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+        Me.FormNameTextBox.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.CodeTextBox.Location = New System.Drawing.Point(9, 43)
-        Me.CodeTextBox.Name = "CodeTextBox"
-        Me.CodeTextBox.Size = New System.Drawing.Size(229, 23)
-        Me.CodeTextBox.TabIndex = 1
+        Me.FormNameTextBox.Location = New System.Drawing.Point(9, 43)
+        Me.FormNameTextBox.Name = "FormNameTextBox"
+        Me.FormNameTextBox.Size = New System.Drawing.Size(229, 23)
+        Me.FormNameTextBox.TabIndex = 1
         '
         'SixthLabel
         '

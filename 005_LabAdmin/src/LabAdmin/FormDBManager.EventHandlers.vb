@@ -305,9 +305,9 @@ Partial Class FormDBManager
             Dim item As ListViewItem = LabelList.SelectedItems(0)
             ' SubItems(1) is the second column; the label is saved only when either editor differs
             ' from the list.
-            If DescriptionTextBox.Text <> item.Text OrElse EditorTextBox1.Text <> item.SubItems(1).Text Then
+            If DescriptionTextBox.Text <> item.Text OrElse OperatorLabelValueTextBox.Text <> item.SubItems(1).Text Then
                 DescriptionTextBox.Text = item.Text
-                EditorTextBox1.Text = item.SubItems(1).Text
+                OperatorLabelValueTextBox.Text = item.SubItems(1).Text
                 SaveLabel()
             End If
         End If

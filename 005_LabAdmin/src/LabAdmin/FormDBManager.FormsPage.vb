@@ -56,8 +56,8 @@ Partial Public Class FormDBManager
             FormDesignerView.Project = Nothing
         Else
             Dim f = CType(FormsListView.SelectedItems.Item(0).Tag, LabEngine.form)
-            Me.CodeTextBox.Text = f.name
-            Me.EditorTextBox6.Text = f.description
+            Me.FormNameTextBox.Text = f.name
+            Me.FormDescriptionTextBox.Text = f.description
 
             _checkedItem = FormsListView.SelectedItems(0)
             UpdateFormButtons(_checkedItem)
@@ -106,8 +106,8 @@ Partial Public Class FormDBManager
     Private Sub SaveFormDetails()
         If _checkedItem IsNot Nothing Then
             Dim f = CType(_checkedItem.Tag, LabEngine.form)
-            f.name = Me.CodeTextBox.Text
-            f.description = Me.EditorTextBox6.Text
+            f.name = Me.FormNameTextBox.Text
+            f.description = Me.FormDescriptionTextBox.Text
             FillFormItem(_checkedItem, f, False)
             TextHelpers.CurrentLabData.Data.SaveChanges()
         End If

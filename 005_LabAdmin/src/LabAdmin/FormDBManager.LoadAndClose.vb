@@ -81,11 +81,11 @@ Partial Class FormDBManager
         AddHandler NameTextBox.Click, AddressOf HandleNameFocus
         AddHandler ValueTextBox.Click, AddressOf HandleValueFocus
         AddHandler CategoryNameBox.Click, AddressOf HandleNotesFocus
-        AddHandler EditorTextBox6.Click, AddressOf HandleSearchFocus
-        AddHandler CodeTextBox.Click, AddressOf HandleCodeFocus
+        AddHandler FormDescriptionTextBox.Click, AddressOf HandleSearchFocus
+        AddHandler FormNameTextBox.Click, AddressOf HandleCodeFocus
         AddHandler DescriptionTextBox.Click, AddressOf HandleDescriptionFocus
-        AddHandler EditorTextBox1.Click, AddressOf HandleKeyFocus
-        AddHandler EditorTextBox3.Click, AddressOf HandlePathFocus
+        AddHandler OperatorLabelValueTextBox.Click, AddressOf HandleKeyFocus
+        AddHandler OperatorTypeTitleTextBox.Click, AddressOf HandlePathFocus
         AddHandler PrivilegeNameTextBox.Click, AddressOf HandleCommentFocus
         AddHandler ExitMenuItem.Click, AddressOf HandleCloseClick
         AddHandler AboutMenuItem.Click, AddressOf HandleHelpClick

@@ -76,11 +76,11 @@ Partial Class FormDBManager
     End Sub
 
     Private Sub HandleSearchFocus(sender As Object, e As EventArgs)
-        EditorTextBox6.SelectAll()
+        FormDescriptionTextBox.SelectAll()
     End Sub
 
     Private Sub HandleCodeFocus(sender As Object, e As EventArgs)
-        CodeTextBox.SelectAll()
+        FormNameTextBox.SelectAll()
     End Sub
 
     Private Sub HandleDescriptionFocus(sender As Object, e As EventArgs)
@@ -88,11 +88,11 @@ Partial Class FormDBManager
     End Sub
 
     Private Sub HandleKeyFocus(sender As Object, e As EventArgs)
-        EditorTextBox1.SelectAll()
+        OperatorLabelValueTextBox.SelectAll()
     End Sub
 
     Private Sub HandlePathFocus(sender As Object, e As EventArgs)
-        EditorTextBox3.SelectAll()
+        OperatorTypeTitleTextBox.SelectAll()
     End Sub
 
     Private Sub HandleCommentFocus(sender As Object, e As EventArgs)
@@ -144,7 +144,7 @@ Partial Class FormDBManager
         DeleteButton2.Enabled = False
         EditGroup2.Enabled = False
         AddHandler DescriptionTextBox.TextChanged, AddressOf HandleLabelTypeClick
-        AddHandler EditorTextBox1.TextChanged, AddressOf HandleLabelTypeMenuClick
+        AddHandler OperatorLabelValueTextBox.TextChanged, AddressOf HandleLabelTypeMenuClick
         AddHandler LabelList.SelectedIndexChanged, AddressOf HandleClientsClick
         AddHandler AddButton.Click, AddressOf HandleLabelTypeSelected
         AddHandler LabelTypeComboBox.SelectedIndexChanged, AddressOf HandleLabelTypeComboChanged
@@ -156,7 +156,7 @@ Partial Class FormDBManager
         DeleteTypeButton.Enabled = False
         QuaternaryGroupBox.Enabled = False
         AddHandler OperatorTypesListView2.SelectedIndexChanged, AddressOf HandleAddLabelClick
-        AddHandler EditorTextBox3.TextChanged, AddressOf HandleRemoveLabelClick
+        AddHandler OperatorTypeTitleTextBox.TextChanged, AddressOf HandleRemoveLabelClick
         AddHandler SixthActionButton.Click, AddressOf HandleAddTypeClick
         AddHandler DeleteTypeButton.Click, AddressOf HandleDeleteTypeClick
     End Sub
@@ -295,7 +295,7 @@ Partial Class FormDBManager
         Dim label As LabEngine.label = LabelList.SelectedItems(0).Tag
         _isClosing = True
         DescriptionTextBox.Text = label.name
-        EditorTextBox1.Text = (From lbl In currentOperator.operators_labels Where lbl.labelId = label.id).Single.value
+        OperatorLabelValueTextBox.Text = (From lbl In currentOperator.operators_labels Where lbl.labelId = label.id).Single.value
         _isClosing = False
         _selectedLabelItem = LabelList.SelectedItems(0)
         LabelTypeComboBox.SelectedItem = label.label_types
@@ -311,7 +311,7 @@ Partial Class FormDBManager
         Dim operatorLabel = (From lbl In currentOperator.operators_labels Where lbl.labelId = label.id).First
         label.name = DescriptionTextBox.Text
         ' A password typed in the value box is stored as its hash; the stored hash left there is kept.
-        operatorLabel.value = If(operatorLabel.value <> EditorTextBox1.Text AndAlso label.label_types.guid = LabData.DefaultLabelTypes(LabData.PredefinedFieldTypes.Password, 1), LabData.HashPassword(EditorTextBox1.Text), EditorTextBox1.Text)
+        operatorLabel.value = If(operatorLabel.value <> OperatorLabelValueTextBox.Text AndAlso label.label_types.guid = LabData.DefaultLabelTypes(LabData.PredefinedFieldTypes.Password, 1), LabData.HashPassword(OperatorLabelValueTextBox.Text), OperatorLabelValueTextBox.Text)
         TextHelpers.CurrentLabData.Data.SaveChanges()
         _selectedLabelItem.Text = label.name
         _selectedLabelItem.SubItems(1).Text = operatorLabel.value
@@ -353,7 +353,7 @@ Partial Class FormDBManager
             QuaternaryGroupBox.Enabled = True
             ' The last type and a type that operators have stay.
             DeleteTypeButton.Enabled = OperatorTypesListView2.Items.Count > 1 AndAlso Not operatorType.operators.Any
-            EditorTextBox3.Text = operatorType.title
+            OperatorTypeTitleTextBox.Text = operatorType.title
             _selectedOperatorTypeItem = OperatorTypesListView2.SelectedItems(0)
         End If
     End Sub
@@ -361,7 +361,7 @@ Partial Class FormDBManager
     Private Sub SaveTypeTitle()
         If _selectedOperatorTypeItem Is Nothing Then Exit Sub
         Dim operatorType As operators_types = _selectedOperatorTypeItem.Tag
-        operatorType.title = EditorTextBox3.Text
+        operatorType.title = OperatorTypeTitleTextBox.Text
         TextHelpers.CurrentLabData.Data.SaveChanges()
         SetTypeItemText(_selectedOperatorTypeItem, operatorType, True)
     End Sub

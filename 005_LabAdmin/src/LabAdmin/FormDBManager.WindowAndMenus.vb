@@ -430,8 +430,8 @@ Partial Public Class FormDBManager
 		AddHandler FormsListView.SelectedIndexChanged, AddressOf HandleSaveClick2
 		AddHandler FormsListView.DoubleClick, AddressOf HandleCheckToggleClick
 		AddHandler FormsListView.ItemChecked, AddressOf HandleItemChecked
-		AddHandler CodeTextBox.TextChanged, AddressOf HandleReloadClick2
-		AddHandler EditorTextBox6.TextChanged, AddressOf HandleReloadMenuClick
+		AddHandler FormNameTextBox.TextChanged, AddressOf HandleReloadClick2
+		AddHandler FormDescriptionTextBox.TextChanged, AddressOf HandleReloadMenuClick
 	End Sub
 
 #End Region
