@@ -80,13 +80,13 @@ Partial Class FormDBManager
         ' during seeding.
         AddHandler NameTextBox.Click, AddressOf HandleNameFocus
         AddHandler ValueTextBox.Click, AddressOf HandleValueFocus
-        AddHandler CategoryNameBox.Click, AddressOf HandleNotesFocus
-        AddHandler FormDescriptionTextBox.Click, AddressOf HandleSearchFocus
-        AddHandler FormNameTextBox.Click, AddressOf HandleCodeFocus
+        AddHandler CategoryNameBox.Click, AddressOf HandleCategoryNameFocus
+        AddHandler FormDescriptionTextBox.Click, AddressOf HandleFormDescriptionFocus
+        AddHandler FormNameTextBox.Click, AddressOf HandleFormNameFocus
         AddHandler DescriptionTextBox.Click, AddressOf HandleDescriptionFocus
-        AddHandler OperatorLabelValueTextBox.Click, AddressOf HandleKeyFocus
-        AddHandler OperatorTypeTitleTextBox.Click, AddressOf HandlePathFocus
-        AddHandler PrivilegeNameTextBox.Click, AddressOf HandleCommentFocus
+        AddHandler OperatorLabelValueTextBox.Click, AddressOf HandleOperatorLabelValueFocus
+        AddHandler OperatorTypeTitleTextBox.Click, AddressOf HandleOperatorTypeTitleFocus
+        AddHandler PrivilegeNameTextBox.Click, AddressOf HandlePrivilegeNameFocus
         AddHandler ExitMenuItem.Click, AddressOf HandleCloseClick
         AddHandler AboutMenuItem.Click, AddressOf HandleHelpClick
         AddHandler EditFormTemplateMenuItem.Click, AddressOf HandleReloadClick

@@ -71,15 +71,15 @@ Partial Class FormDBManager
         ValueTextBox.SelectAll()
     End Sub
 
-    Private Sub HandleNotesFocus(sender As Object, e As EventArgs)
+    Private Sub HandleCategoryNameFocus(sender As Object, e As EventArgs)
         CategoryNameBox.SelectAll()
     End Sub
 
-    Private Sub HandleSearchFocus(sender As Object, e As EventArgs)
+    Private Sub HandleFormDescriptionFocus(sender As Object, e As EventArgs)
         FormDescriptionTextBox.SelectAll()
     End Sub
 
-    Private Sub HandleCodeFocus(sender As Object, e As EventArgs)
+    Private Sub HandleFormNameFocus(sender As Object, e As EventArgs)
         FormNameTextBox.SelectAll()
     End Sub
 
@@ -87,15 +87,15 @@ Partial Class FormDBManager
         DescriptionTextBox.SelectAll()
     End Sub
 
-    Private Sub HandleKeyFocus(sender As Object, e As EventArgs)
+    Private Sub HandleOperatorLabelValueFocus(sender As Object, e As EventArgs)
         OperatorLabelValueTextBox.SelectAll()
     End Sub
 
-    Private Sub HandlePathFocus(sender As Object, e As EventArgs)
+    Private Sub HandleOperatorTypeTitleFocus(sender As Object, e As EventArgs)
         OperatorTypeTitleTextBox.SelectAll()
     End Sub
 
-    Private Sub HandleCommentFocus(sender As Object, e As EventArgs)
+    Private Sub HandlePrivilegeNameFocus(sender As Object, e As EventArgs)
         PrivilegeNameTextBox.SelectAll()
     End Sub
 
