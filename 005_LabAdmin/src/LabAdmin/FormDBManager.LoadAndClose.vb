@@ -89,10 +89,10 @@ Partial Class FormDBManager
         AddHandler PrivilegeNameTextBox.Click, AddressOf HandlePrivilegeNameFocus
         AddHandler ExitMenuItem.Click, AddressOf HandleCloseClick
         AddHandler AboutMenuItem.Click, AddressOf HandleHelpClick
-        AddHandler EditFormTemplateMenuItem.Click, AddressOf HandleReloadClick
+        AddHandler EditFormTemplateMenuItem.Click, AddressOf HandleEditFormTemplateClick
         AddHandler ExportFormsMenuItem.Click, AddressOf HandleExportClick
         AddHandler ImportFormsMenuItem.Click, AddressOf HandleImportClick
-        AddHandler MainTabControl.SelectedIndexChanged, AddressOf HandleStaticSave
+        AddHandler MainTabControl.SelectedIndexChanged, AddressOf HandleTabChangedSaveWindow
     End Sub
 End Class
 End Namespace

@@ -107,7 +107,7 @@ Partial Class FormDBManager
         Call New FormNag With {.CloseOnClick = True}.ShowDialog(Me)
     End Sub
 
-    Private Sub HandleReloadClick(sender As Object, e As EventArgs)
+    Private Sub HandleEditFormTemplateClick(sender As Object, e As EventArgs)
         OpenTemplateDesigner()
     End Sub
 
@@ -119,11 +119,11 @@ Partial Class FormDBManager
         ImportFormsFromFolder()
     End Sub
 
-    Private Sub HandleStaticSave(sender As Object, e As EventArgs)
+    Private Sub HandleTabChangedSaveWindow(sender As Object, e As EventArgs)
         SaveWindowState()
     End Sub
 
-    Private Sub HandleRebuildClick(sender As Object, e As EventArgs)
+    Private Sub HandleTabChangedRefresh(sender As Object, e As EventArgs)
         RefreshView()
     End Sub
 #End Region

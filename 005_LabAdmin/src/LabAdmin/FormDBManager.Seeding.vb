@@ -281,7 +281,7 @@ Partial Public Class FormDBManager
         ' The cache is refreshed only after the save, so it sees the new rows.
         TextHelpers.CurrentLabData.RefreshCacheData()
 
-        AddHandler MainTabControl.SelectedIndexChanged, AddressOf HandleRebuildClick
+        AddHandler MainTabControl.SelectedIndexChanged, AddressOf HandleTabChangedRefresh
         AddHandler FormDesignerView.ProjectChanged, AddressOf HandleProjectChanged
 
         _workerThread = New Thread(AddressOf Me.RunWatermarkFade)
