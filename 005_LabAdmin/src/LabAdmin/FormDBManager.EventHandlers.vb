@@ -22,11 +22,11 @@ Partial Class FormDBManager
         Me.Invoke(New MethodInvoker(AddressOf RestoreWindowState))
     End Sub
 
-    Private Sub HandleOpenCommandClick(sender As Object, e As EventArgs)
-        OpenCommand()
+    Private Sub HandleTemplateSaved(sender As Object, e As EventArgs)
+        TemplateSaved()
     End Sub
 
-    Private Sub OpenCommand()
+    Private Sub TemplateSaved()
         UpdateFormSelectionState()
     End Sub
 
@@ -42,11 +42,11 @@ Partial Class FormDBManager
         Return System.IO.Path.Combine(folder, name & suffix & EncodedStrings.ReadString(6762))
     End Function
 
-    Private Sub HandleSaveClick2(sender As Object, e As EventArgs)
-        SaveCommand()
+    Private Sub HandleFormSelected(sender As Object, e As EventArgs)
+        FormSelected()
     End Sub
 
-    Private Sub SaveCommand()
+    Private Sub FormSelected()
         UpdateFormSelectionState()
     End Sub
 
@@ -72,19 +72,19 @@ Partial Class FormDBManager
         TextHelpers.CurrentLabData.Data.SaveChanges()
     End Sub
 
-    Private Sub HandleReloadClick2(sender As Object, e As EventArgs)
-        ReloadLabels()
+    Private Sub HandleFormNameChanged(sender As Object, e As EventArgs)
+        FormNameChanged()
     End Sub
 
-    Private Sub ReloadLabels()
+    Private Sub FormNameChanged()
         SaveFormDetails()
     End Sub
 
-    Private Sub HandleReloadMenuClick(sender As Object, e As EventArgs)
-        ReloadLabelsFromMenu()
+    Private Sub HandleFormDescriptionChanged(sender As Object, e As EventArgs)
+        FormDescriptionChanged()
     End Sub
 
-    Private Sub ReloadLabelsFromMenu()
+    Private Sub FormDescriptionChanged()
         SaveFormDetails()
     End Sub
 
@@ -134,11 +134,11 @@ Partial Class FormDBManager
         Next
     End Sub
 
-    Private Sub HandleRefreshItemsClick(sender As Object, e As EventArgs)
-        RefreshItemsCommand()
+    Private Sub HandleCategorySelected(sender As Object, e As EventArgs)
+        CategorySelected()
     End Sub
 
-    Private Sub RefreshItemsCommand()
+    Private Sub CategorySelected()
         UpdateCategorySelectionState()
     End Sub
 

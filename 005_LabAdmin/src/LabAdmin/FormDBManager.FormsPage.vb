@@ -190,7 +190,7 @@ Partial Public Class FormDBManager
 
     Private Sub WireUpEvents2()
         DeleteCategoryButton.Enabled = False
-        AddHandler CategoriesListView.SelectedIndexChanged, AddressOf HandleRefreshItemsClick
+        AddHandler CategoriesListView.SelectedIndexChanged, AddressOf HandleCategorySelected
         AddHandler CategoriesListView.ItemChecked, AddressOf OnCategoryItemChecked
         AddHandler CategoryNameBox.TextChanged, AddressOf HandleCategoryNameChanged
     End Sub

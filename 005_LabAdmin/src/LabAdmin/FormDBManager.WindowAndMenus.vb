@@ -175,7 +175,7 @@ Partial Public Class FormDBManager
 	Private Sub OpenTemplateDesigner()
 		Dim fd As New FormFormDesigner()
 		Try
-			AddHandler fd.FormSaved, AddressOf HandleOpenCommandClick
+			AddHandler fd.FormSaved, AddressOf HandleTemplateSaved
 			fd.Project = Project.GetTemplateProject(TextHelpers.CurrentLabData)
 			fd.ProjectFileName = Project.GetTemplateProjectFileName()
 
@@ -427,11 +427,11 @@ Partial Public Class FormDBManager
 		EighthGroupBox.Enabled = False
 		FormDesignerView.Enabled = False
 
-		AddHandler FormsListView.SelectedIndexChanged, AddressOf HandleSaveClick2
+		AddHandler FormsListView.SelectedIndexChanged, AddressOf HandleFormSelected
 		AddHandler FormsListView.DoubleClick, AddressOf HandleCheckToggleClick
 		AddHandler FormsListView.ItemChecked, AddressOf HandleItemChecked
-		AddHandler FormNameTextBox.TextChanged, AddressOf HandleReloadClick2
-		AddHandler FormDescriptionTextBox.TextChanged, AddressOf HandleReloadMenuClick
+		AddHandler FormNameTextBox.TextChanged, AddressOf HandleFormNameChanged
+		AddHandler FormDescriptionTextBox.TextChanged, AddressOf HandleFormDescriptionChanged
 	End Sub
 
 #End Region
