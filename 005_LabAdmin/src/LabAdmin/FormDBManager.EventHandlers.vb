@@ -227,47 +227,47 @@ Partial Class FormDBManager
         Return operatorLabel.labelId
     End Function
 
-    Private Sub HandleAddLabelClick(sender As Object, e As EventArgs)
-        AddLabel()
+    Private Sub HandleOperatorTypeSelected(sender As Object, e As EventArgs)
+        OperatorTypeSelected()
     End Sub
 
-    Private Sub AddLabel()
+    Private Sub OperatorTypeSelected()
         UpdateTypeButtons()
     End Sub
 
-    Private Sub HandleRemoveLabelClick(sender As Object, e As EventArgs)
-        RemoveLabel()
+    Private Sub HandleOperatorTypeTitleChanged(sender As Object, e As EventArgs)
+        OperatorTypeTitleChanged()
     End Sub
 
-    Private Sub RemoveLabel()
+    Private Sub OperatorTypeTitleChanged()
         SaveTypeTitle()
     End Sub
 
-    Private Sub HandleLabelTypeClick(sender As Object, e As EventArgs)
-        ApplyLabelType()
+    Private Sub HandleOperatorLabelNameChanged(sender As Object, e As EventArgs)
+        OperatorLabelNameChanged()
     End Sub
 
-    Private Sub ApplyLabelType()
+    Private Sub OperatorLabelNameChanged()
         SaveLabelChanges()
     End Sub
 
-    Private Sub HandleLabelTypeMenuClick(sender As Object, e As EventArgs)
-        ApplyLabelTypeFromMenu()
+    Private Sub HandleOperatorLabelValueChanged(sender As Object, e As EventArgs)
+        OperatorLabelValueChanged()
     End Sub
 
-    Private Sub ApplyLabelTypeFromMenu()
+    Private Sub OperatorLabelValueChanged()
         SaveLabelChanges()
     End Sub
 
-    Private Sub HandleClientsClick(sender As Object, e As EventArgs)
-        ShowClients()
+    Private Sub HandleOperatorLabelSelected(sender As Object, e As EventArgs)
+        OperatorLabelSelected()
     End Sub
 
-    Private Sub ShowClients()
+    Private Sub OperatorLabelSelected()
         RefreshSelection()
     End Sub
 
-    Private Sub HandleLabelTypeSelected(sender As Object, e As EventArgs)
+    Private Sub HandleOperatorLabelTypeButtonClick(sender As Object, e As EventArgs)
         UpdateLabelMenuState()
     End Sub
 

@@ -143,10 +143,10 @@ Partial Class FormDBManager
     Private Sub WireUpEvents()
         DeleteButton2.Enabled = False
         EditGroup2.Enabled = False
-        AddHandler DescriptionTextBox.TextChanged, AddressOf HandleLabelTypeClick
-        AddHandler OperatorLabelValueTextBox.TextChanged, AddressOf HandleLabelTypeMenuClick
-        AddHandler LabelList.SelectedIndexChanged, AddressOf HandleClientsClick
-        AddHandler AddButton.Click, AddressOf HandleLabelTypeSelected
+        AddHandler DescriptionTextBox.TextChanged, AddressOf HandleOperatorLabelNameChanged
+        AddHandler OperatorLabelValueTextBox.TextChanged, AddressOf HandleOperatorLabelValueChanged
+        AddHandler LabelList.SelectedIndexChanged, AddressOf HandleOperatorLabelSelected
+        AddHandler AddButton.Click, AddressOf HandleOperatorLabelTypeButtonClick
         AddHandler LabelTypeComboBox.SelectedIndexChanged, AddressOf HandleLabelTypeComboChanged
         AddHandler LabelList.SubItemChanged, AddressOf SyncEditorsFromList
         LabelList.EnableSubItemEdit = True
@@ -155,8 +155,8 @@ Partial Class FormDBManager
     Private Sub InitializeTypesPage()
         DeleteTypeButton.Enabled = False
         QuaternaryGroupBox.Enabled = False
-        AddHandler OperatorTypesListView2.SelectedIndexChanged, AddressOf HandleAddLabelClick
-        AddHandler OperatorTypeTitleTextBox.TextChanged, AddressOf HandleRemoveLabelClick
+        AddHandler OperatorTypesListView2.SelectedIndexChanged, AddressOf HandleOperatorTypeSelected
+        AddHandler OperatorTypeTitleTextBox.TextChanged, AddressOf HandleOperatorTypeTitleChanged
         AddHandler SixthActionButton.Click, AddressOf HandleAddTypeClick
         AddHandler DeleteTypeButton.Click, AddressOf HandleDeleteTypeClick
     End Sub
