@@ -88,11 +88,11 @@ Partial Public Class FormDBManager
         DeleteButton.Enabled = False
         EditGroup.Enabled = False
 
-        AddHandler NameTextBox.TextChanged, AddressOf HandleTypesChanged
-        AddHandler ValueTextBox.TextChanged, AddressOf HandleTypesChanged
-        AddHandler LabelList2.SelectedIndexChanged, AddressOf HandleTypeFilter
-        AddHandler AddButton2.Click, AddressOf HandleTypeSelected
-        AddHandler ClientLabelTypeComboBox.SelectedIndexChanged, AddressOf HandleApplyClick
+        AddHandler NameTextBox.TextChanged, AddressOf HandleClientLabelTextChanged
+        AddHandler ValueTextBox.TextChanged, AddressOf HandleClientLabelTextChanged
+        AddHandler LabelList2.SelectedIndexChanged, AddressOf HandleClientLabelSelected
+        AddHandler AddButton2.Click, AddressOf HandleClientLabelTypeButtonClick
+        AddHandler ClientLabelTypeComboBox.SelectedIndexChanged, AddressOf HandleClientLabelTypeComboChanged
 
         AddHandler LabelList2.SubItemChanged, AddressOf SyncFieldsFromSelection
 

@@ -5,7 +5,7 @@ Partial Class FormDBManager
     Inherits System.Windows.Forms.Form
 
 #Region "Clients page"
-    Private Sub HandleRefreshClick(sender As Object, e As EventArgs)
+    Private Sub HandleClientSelected(sender As Object, e As EventArgs)
         UpdateClientButtons()
     End Sub
 
@@ -23,22 +23,22 @@ Partial Class FormDBManager
         Return clientLabel.labelId
     End Function
 
-    Private Sub HandleTypesChanged(sender As Object, e As EventArgs)
+    Private Sub HandleClientLabelTextChanged(sender As Object, e As EventArgs)
         SaveLabel()
     End Sub
 
-    Private Sub HandleTypeFilter(sender As Object, e As EventArgs)
+    Private Sub HandleClientLabelSelected(sender As Object, e As EventArgs)
         RefreshSelection2()
     End Sub
 
-    Private Sub HandleTypeSelected(sender As Object, e As EventArgs)
+    Private Sub HandleClientLabelTypeButtonClick(sender As Object, e As EventArgs)
         Dim labelType As label_types = DirectCast(ClientLabelTypeComboBox.SelectedItem, label_types)
         EditMenuItem.Enabled = Not labelType.isSystemType
         DeleteMenuItem.Enabled = Not labelType.isSystemType
         LabelTypesContextMenu.Show(AddButton2, AddButton2.Width - LabelTypesContextMenu.Width, AddButton2.Height)
     End Sub
 
-    Private Sub HandleApplyClick(sender As Object, e As EventArgs)
+    Private Sub HandleClientLabelTypeComboChanged(sender As Object, e As EventArgs)
         If _selectedLabelItem2 IsNot Nothing Then
             Dim selectedLabel As label = DirectCast(_selectedLabelItem2.Tag, label)
             Dim labelType As label_types = DirectCast(ClientLabelTypeComboBox.SelectedItem, label_types)

@@ -175,7 +175,7 @@ Partial Public Class FormDBManager
     Private Sub ConfigureClientsList()
         DeleteClientButton.Enabled = False
         FifthGroupBox.Enabled = False
-        AddHandler ClientList.SelectedIndexChanged, AddressOf HandleRefreshClick
+        AddHandler ClientList.SelectedIndexChanged, AddressOf HandleClientSelected
         AddHandler ClientList.SubItemChanged, AddressOf HandleSubItemEdited
         ' Edits made in the cells are reported through SubItemChanged, which was hooked up just
         ' above.
@@ -212,7 +212,7 @@ Partial Public Class FormDBManager
                     item.SubItems.Add(New AdvancedListView.AdvancedListViewSubItem(clientLabel.value, AdvancedListView.SubItemEditMode.Text, False)).Tag = clientLabel
                 End If
             Next
-            ' Selecting the row raises SelectedIndexChanged and so runs HandleRefreshClick.
+            ' Selecting the row raises SelectedIndexChanged and so runs HandleClientSelected.
             If selectedClientId = currentClient.id Then
                 item.EnsureVisible()
                 item.Selected = True
