@@ -99,7 +99,7 @@ Partial Public Class FormDBManager
         LabelList2.EnableSubItemEdit = True
     End Sub
 
-    Private Sub LoadLabels2(Optional ByVal selectLabelId As Integer = 0, Optional ByVal reloadClients As Boolean = False)
+    Private Sub LoadClientLabelList(Optional ByVal selectLabelId As Integer = 0, Optional ByVal reloadClients As Boolean = False)
         LabelList2.Items.Clear()
         ' Requires a selected client item. When reloadClients is set, the whole client list is
         ' rebuilt and this list is not filled.
@@ -129,10 +129,10 @@ Partial Public Class FormDBManager
         Next
         AdjustListColumns(LabelList2)
 
-        RefreshSelection2()
+        RefreshClientLabelSelection()
     End Sub
 
-    Private Sub RefreshSelection2()
+    Private Sub RefreshClientLabelSelection()
         _selectedLabelItem2 = Nothing
         If LabelList2.SelectedItems.Count = 0 Then
             EditGroup.Enabled = False

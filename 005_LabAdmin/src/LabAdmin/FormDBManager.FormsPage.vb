@@ -188,7 +188,7 @@ Partial Public Class FormDBManager
         ReloadForms()
     End Sub
 
-    Private Sub WireUpEvents2()
+    Private Sub InitializeCategoriesGroup()
         DeleteCategoryButton.Enabled = False
         AddHandler CategoriesListView.SelectedIndexChanged, AddressOf HandleCategorySelected
         AddHandler CategoriesListView.ItemChecked, AddressOf OnCategoryItemChecked

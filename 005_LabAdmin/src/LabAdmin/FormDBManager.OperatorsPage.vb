@@ -14,7 +14,7 @@ Partial Class FormDBManager
         If clientLabel.value <> e.NewText Then
             clientLabel.value = e.NewText
             TextHelpers.CurrentLabData.Data.SaveChanges()
-            LoadLabels2(0, False)
+            LoadClientLabelList(0, False)
             AdjustListColumns(ClientList)
         End If
     End Sub
@@ -28,7 +28,7 @@ Partial Class FormDBManager
     End Sub
 
     Private Sub HandleClientLabelSelected(sender As Object, e As EventArgs)
-        RefreshSelection2()
+        RefreshClientLabelSelection()
     End Sub
 
     Private Sub HandleClientLabelTypeButtonClick(sender As Object, e As EventArgs)

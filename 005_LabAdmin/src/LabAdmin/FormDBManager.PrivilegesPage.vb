@@ -50,7 +50,7 @@ Partial Public Class FormDBManager
     ''' Only the item whose id equals selectedOperatorTypeId is selected and scrolled into view; if
     ''' no id matches, nothing is selected.
     ''' </summary>
-    Private Sub LoadOperatorTypes2(Optional ByVal selectedOperatorTypeId As Integer = 0)
+    Private Sub LoadPrivilegesOperatorTypes(Optional ByVal selectedOperatorTypeId As Integer = 0)
 
         OperatorTypesListView.Items.Clear()
 

@@ -97,7 +97,7 @@ Partial Public Class FormDBManager
 					ReloadForms(0)
 					ReloadCategories(0)
 				Case QuaternaryTabPage.Name
-					LoadOperatorTypes2(0)
+					LoadPrivilegesOperatorTypes(0)
 					LoadCategories(0)
 					LoadOperatorPrivileges(0)
 					UpdateOperatorTypeSelection()
@@ -357,7 +357,7 @@ Partial Public Class FormDBManager
 		ReloadLabelTypeLists()
 		Select Case MainTabControl.SelectedTab.Name
 			Case SecondaryTabPage.Name
-				RefreshSelection2()
+				RefreshClientLabelSelection()
 			Case PrimaryTabPage.Name
 				RefreshSelection()
 		End Select
@@ -386,7 +386,7 @@ Partial Public Class FormDBManager
 			WireUpEvents()
 			InitializeTypesPage()
 			InitializeEventHandlers()
-			WireUpEvents2()
+			InitializeCategoriesGroup()
 			WireEventHandlers()
 			RefreshView()
 		End Using

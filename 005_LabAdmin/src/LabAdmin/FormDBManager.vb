@@ -255,9 +255,9 @@ Partial Public Class FormDBManager
             DeleteClientButton.Enabled = ClientList.Items.Count > 1
             ' Only the first selected row is tracked when several are selected.
             _selectedClientItem = ClientList.SelectedItems(0)
-            ' LoadLabels2 runs on every call that finds a selection, including each selection
+            ' LoadClientLabelList runs on every call that finds a selection, including each selection
             ' change.
-            LoadLabels2(0, False)
+            LoadClientLabelList(0, False)
         End If
     End Sub
 
