@@ -174,7 +174,7 @@ Partial Class FormDBManager
         UpdatePrivilegeSelection()
     End Sub
 
-    Private Sub HandleItemSelectionChanged(sender As Object, e As ItemCheckedEventArgs)
+    Private Sub HandlePrivilegeChecked(sender As Object, e As ItemCheckedEventArgs)
         ' Skips saving while privileges are being loaded, so filling the list does not write its
         ' own state back.
         If _isLoadingPrivileges Then
@@ -185,11 +185,11 @@ Partial Class FormDBManager
         SaveCategoryCheckState()
     End Sub
 
-    Private Sub HandleSelectionRefresh(sender As Object, e As EventArgs)
-        RefreshSelectionState()
+    Private Sub HandlePrivilegeNameChanged(sender As Object, e As EventArgs)
+        PrivilegeNameChanged()
     End Sub
 
-    Private Sub RefreshSelectionState()
+    Private Sub PrivilegeNameChanged()
         SaveCategoryCheckState()
     End Sub
 

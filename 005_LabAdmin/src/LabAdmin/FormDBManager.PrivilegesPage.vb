@@ -41,8 +41,8 @@ Partial Public Class FormDBManager
         AddHandler OperatorTypesListView.SelectedIndexChanged, AddressOf HandlePrivilegesTypeSelected
         AddHandler FormCategoriesListView.SelectedIndexChanged, AddressOf HandlePrivilegesCategorySelected
         AddHandler PrivilegesListView.SelectedIndexChanged, AddressOf HandlePrivilegeSelected
-        AddHandler PrivilegesListView.ItemChecked, AddressOf HandleItemSelectionChanged
-        AddHandler PrivilegeNameTextBox.TextChanged, AddressOf HandleSelectionRefresh
+        AddHandler PrivilegesListView.ItemChecked, AddressOf HandlePrivilegeChecked
+        AddHandler PrivilegeNameTextBox.TextChanged, AddressOf HandlePrivilegeNameChanged
 
     End Sub
 
