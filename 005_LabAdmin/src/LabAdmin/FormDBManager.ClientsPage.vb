@@ -22,7 +22,7 @@ Partial Public Class FormDBManager
         If adjustColumns Then AdjustListColumns(ClientList)
     End Sub
 
-    Private Sub AddClient(ByVal sender As Object, ByVal e As EventArgs) Handles TenthActionButton.Click
+    Private Sub AddClient(ByVal sender As Object, ByVal e As EventArgs) Handles AddClientButton.Click
         _selectedClientItem = Nothing
 
         ' create new client
@@ -58,7 +58,7 @@ Partial Public Class FormDBManager
         LoadClients(newClient.id)
     End Sub
 
-    Private Sub DeleteClient(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonClientCopy.Click
+    Private Sub DeleteClient(ByVal sender As Object, ByVal e As EventArgs) Handles DeleteClientButton.Click
         ' remove client item
         If MsgBox(EncodedStrings.ReadString(621), MsgBoxStyle.Question Or MsgBoxStyle.YesNo) <> vbYes Then Exit Sub
 
@@ -88,18 +88,18 @@ Partial Public Class FormDBManager
         DeleteButton.Enabled = False
         EditGroup.Enabled = False
 
-        AddHandler NameTextBox.TextChanged, AddressOf HandleTypesChanged
-        AddHandler ValueTextBox.TextChanged, AddressOf HandleTypesChanged
-        AddHandler LabelList2.SelectedIndexChanged, AddressOf HandleTypeFilter
-        AddHandler AddButton2.Click, AddressOf HandleTypeSelected
-        AddHandler ClientLabelTypeComboBox.SelectedIndexChanged, AddressOf HandleApplyClick
+        AddHandler NameTextBox.TextChanged, AddressOf HandleClientLabelTextChanged
+        AddHandler ValueTextBox.TextChanged, AddressOf HandleClientLabelTextChanged
+        AddHandler LabelList2.SelectedIndexChanged, AddressOf HandleClientLabelSelected
+        AddHandler AddButton2.Click, AddressOf HandleClientLabelTypeButtonClick
+        AddHandler ClientLabelTypeComboBox.SelectedIndexChanged, AddressOf HandleClientLabelTypeComboChanged
 
         AddHandler LabelList2.SubItemChanged, AddressOf SyncFieldsFromSelection
 
         LabelList2.EnableSubItemEdit = True
     End Sub
 
-    Private Sub LoadLabels2(Optional ByVal selectLabelId As Integer = 0, Optional ByVal reloadClients As Boolean = False)
+    Private Sub LoadClientLabelList(Optional ByVal selectLabelId As Integer = 0, Optional ByVal reloadClients As Boolean = False)
         LabelList2.Items.Clear()
         ' Requires a selected client item. When reloadClients is set, the whole client list is
         ' rebuilt and this list is not filled.
@@ -129,10 +129,10 @@ Partial Public Class FormDBManager
         Next
         AdjustListColumns(LabelList2)
 
-        RefreshSelection2()
+        RefreshClientLabelSelection()
     End Sub
 
-    Private Sub RefreshSelection2()
+    Private Sub RefreshClientLabelSelection()
         _selectedLabelItem2 = Nothing
         If LabelList2.SelectedItems.Count = 0 Then
             EditGroup.Enabled = False

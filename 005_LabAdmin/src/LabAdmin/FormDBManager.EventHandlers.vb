@@ -22,11 +22,11 @@ Partial Class FormDBManager
         Me.Invoke(New MethodInvoker(AddressOf RestoreWindowState))
     End Sub
 
-    Private Sub HandleOpenCommandClick(sender As Object, e As EventArgs)
-        OpenCommand()
+    Private Sub HandleTemplateSaved(sender As Object, e As EventArgs)
+        TemplateSaved()
     End Sub
 
-    Private Sub OpenCommand()
+    Private Sub TemplateSaved()
         UpdateFormSelectionState()
     End Sub
 
@@ -42,11 +42,11 @@ Partial Class FormDBManager
         Return System.IO.Path.Combine(folder, name & suffix & EncodedStrings.ReadString(6762))
     End Function
 
-    Private Sub HandleSaveClick2(sender As Object, e As EventArgs)
-        SaveCommand()
+    Private Sub HandleFormSelected(sender As Object, e As EventArgs)
+        FormSelected()
     End Sub
 
-    Private Sub SaveCommand()
+    Private Sub FormSelected()
         UpdateFormSelectionState()
     End Sub
 
@@ -72,19 +72,19 @@ Partial Class FormDBManager
         TextHelpers.CurrentLabData.Data.SaveChanges()
     End Sub
 
-    Private Sub HandleReloadClick2(sender As Object, e As EventArgs)
-        ReloadLabels()
+    Private Sub HandleFormNameChanged(sender As Object, e As EventArgs)
+        FormNameChanged()
     End Sub
 
-    Private Sub ReloadLabels()
+    Private Sub FormNameChanged()
         SaveFormDetails()
     End Sub
 
-    Private Sub HandleReloadMenuClick(sender As Object, e As EventArgs)
-        ReloadLabelsFromMenu()
+    Private Sub HandleFormDescriptionChanged(sender As Object, e As EventArgs)
+        FormDescriptionChanged()
     End Sub
 
-    Private Sub ReloadLabelsFromMenu()
+    Private Sub FormDescriptionChanged()
         SaveFormDetails()
     End Sub
 
@@ -134,11 +134,11 @@ Partial Class FormDBManager
         Next
     End Sub
 
-    Private Sub HandleRefreshItemsClick(sender As Object, e As EventArgs)
-        RefreshItemsCommand()
+    Private Sub HandleCategorySelected(sender As Object, e As EventArgs)
+        CategorySelected()
     End Sub
 
-    Private Sub RefreshItemsCommand()
+    Private Sub CategorySelected()
         UpdateCategorySelectionState()
     End Sub
 
@@ -174,7 +174,7 @@ Partial Class FormDBManager
         UpdatePrivilegeSelection()
     End Sub
 
-    Private Sub HandleItemSelectionChanged(sender As Object, e As ItemCheckedEventArgs)
+    Private Sub HandlePrivilegeChecked(sender As Object, e As ItemCheckedEventArgs)
         ' Skips saving while privileges are being loaded, so filling the list does not write its
         ' own state back.
         If _isLoadingPrivileges Then
@@ -185,11 +185,11 @@ Partial Class FormDBManager
         SaveCategoryCheckState()
     End Sub
 
-    Private Sub HandleSelectionRefresh(sender As Object, e As EventArgs)
-        RefreshSelectionState()
+    Private Sub HandlePrivilegeNameChanged(sender As Object, e As EventArgs)
+        PrivilegeNameChanged()
     End Sub
 
-    Private Sub RefreshSelectionState()
+    Private Sub PrivilegeNameChanged()
         SaveCategoryCheckState()
     End Sub
 
@@ -227,47 +227,47 @@ Partial Class FormDBManager
         Return operatorLabel.labelId
     End Function
 
-    Private Sub HandleAddLabelClick(sender As Object, e As EventArgs)
-        AddLabel()
+    Private Sub HandleOperatorTypeSelected(sender As Object, e As EventArgs)
+        OperatorTypeSelected()
     End Sub
 
-    Private Sub AddLabel()
+    Private Sub OperatorTypeSelected()
         UpdateTypeButtons()
     End Sub
 
-    Private Sub HandleRemoveLabelClick(sender As Object, e As EventArgs)
-        RemoveLabel()
+    Private Sub HandleOperatorTypeTitleChanged(sender As Object, e As EventArgs)
+        OperatorTypeTitleChanged()
     End Sub
 
-    Private Sub RemoveLabel()
+    Private Sub OperatorTypeTitleChanged()
         SaveTypeTitle()
     End Sub
 
-    Private Sub HandleLabelTypeClick(sender As Object, e As EventArgs)
-        ApplyLabelType()
+    Private Sub HandleOperatorLabelNameChanged(sender As Object, e As EventArgs)
+        OperatorLabelNameChanged()
     End Sub
 
-    Private Sub ApplyLabelType()
+    Private Sub OperatorLabelNameChanged()
         SaveLabelChanges()
     End Sub
 
-    Private Sub HandleLabelTypeMenuClick(sender As Object, e As EventArgs)
-        ApplyLabelTypeFromMenu()
+    Private Sub HandleOperatorLabelValueChanged(sender As Object, e As EventArgs)
+        OperatorLabelValueChanged()
     End Sub
 
-    Private Sub ApplyLabelTypeFromMenu()
+    Private Sub OperatorLabelValueChanged()
         SaveLabelChanges()
     End Sub
 
-    Private Sub HandleClientsClick(sender As Object, e As EventArgs)
-        ShowClients()
+    Private Sub HandleOperatorLabelSelected(sender As Object, e As EventArgs)
+        OperatorLabelSelected()
     End Sub
 
-    Private Sub ShowClients()
+    Private Sub OperatorLabelSelected()
         RefreshSelection()
     End Sub
 
-    Private Sub HandleLabelTypeSelected(sender As Object, e As EventArgs)
+    Private Sub HandleOperatorLabelTypeButtonClick(sender As Object, e As EventArgs)
         UpdateLabelMenuState()
     End Sub
 
@@ -305,9 +305,9 @@ Partial Class FormDBManager
             Dim item As ListViewItem = LabelList.SelectedItems(0)
             ' SubItems(1) is the second column; the label is saved only when either editor differs
             ' from the list.
-            If DescriptionTextBox.Text <> item.Text OrElse EditorTextBox1.Text <> item.SubItems(1).Text Then
+            If DescriptionTextBox.Text <> item.Text OrElse OperatorLabelValueTextBox.Text <> item.SubItems(1).Text Then
                 DescriptionTextBox.Text = item.Text
-                EditorTextBox1.Text = item.SubItems(1).Text
+                OperatorLabelValueTextBox.Text = item.SubItems(1).Text
                 SaveLabel()
             End If
         End If

@@ -80,19 +80,19 @@ Partial Class FormDBManager
         ' during seeding.
         AddHandler NameTextBox.Click, AddressOf HandleNameFocus
         AddHandler ValueTextBox.Click, AddressOf HandleValueFocus
-        AddHandler CategoryNameBox.Click, AddressOf HandleNotesFocus
-        AddHandler EditorTextBox6.Click, AddressOf HandleSearchFocus
-        AddHandler CodeTextBox.Click, AddressOf HandleCodeFocus
+        AddHandler CategoryNameBox.Click, AddressOf HandleCategoryNameFocus
+        AddHandler FormDescriptionTextBox.Click, AddressOf HandleFormDescriptionFocus
+        AddHandler FormNameTextBox.Click, AddressOf HandleFormNameFocus
         AddHandler DescriptionTextBox.Click, AddressOf HandleDescriptionFocus
-        AddHandler EditorTextBox1.Click, AddressOf HandleKeyFocus
-        AddHandler EditorTextBox3.Click, AddressOf HandlePathFocus
-        AddHandler PrivilegeNameTextBox.Click, AddressOf HandleCommentFocus
+        AddHandler OperatorLabelValueTextBox.Click, AddressOf HandleOperatorLabelValueFocus
+        AddHandler OperatorTypeTitleTextBox.Click, AddressOf HandleOperatorTypeTitleFocus
+        AddHandler PrivilegeNameTextBox.Click, AddressOf HandlePrivilegeNameFocus
         AddHandler ExitMenuItem.Click, AddressOf HandleCloseClick
         AddHandler AboutMenuItem.Click, AddressOf HandleHelpClick
-        AddHandler EditFormTemplateMenuItem.Click, AddressOf HandleReloadClick
+        AddHandler EditFormTemplateMenuItem.Click, AddressOf HandleEditFormTemplateClick
         AddHandler ExportFormsMenuItem.Click, AddressOf HandleExportClick
         AddHandler ImportFormsMenuItem.Click, AddressOf HandleImportClick
-        AddHandler MainTabControl.SelectedIndexChanged, AddressOf HandleStaticSave
+        AddHandler MainTabControl.SelectedIndexChanged, AddressOf HandleTabChangedSaveWindow
     End Sub
 End Class
 End Namespace

@@ -5,7 +5,7 @@ Partial Class FormDBManager
     Inherits System.Windows.Forms.Form
 
 #Region "Clients page"
-    Private Sub HandleRefreshClick(sender As Object, e As EventArgs)
+    Private Sub HandleClientSelected(sender As Object, e As EventArgs)
         UpdateClientButtons()
     End Sub
 
@@ -14,7 +14,7 @@ Partial Class FormDBManager
         If clientLabel.value <> e.NewText Then
             clientLabel.value = e.NewText
             TextHelpers.CurrentLabData.Data.SaveChanges()
-            LoadLabels2(0, False)
+            LoadClientLabelList(0, False)
             AdjustListColumns(ClientList)
         End If
     End Sub
@@ -23,22 +23,22 @@ Partial Class FormDBManager
         Return clientLabel.labelId
     End Function
 
-    Private Sub HandleTypesChanged(sender As Object, e As EventArgs)
+    Private Sub HandleClientLabelTextChanged(sender As Object, e As EventArgs)
         SaveLabel()
     End Sub
 
-    Private Sub HandleTypeFilter(sender As Object, e As EventArgs)
-        RefreshSelection2()
+    Private Sub HandleClientLabelSelected(sender As Object, e As EventArgs)
+        RefreshClientLabelSelection()
     End Sub
 
-    Private Sub HandleTypeSelected(sender As Object, e As EventArgs)
+    Private Sub HandleClientLabelTypeButtonClick(sender As Object, e As EventArgs)
         Dim labelType As label_types = DirectCast(ClientLabelTypeComboBox.SelectedItem, label_types)
         EditMenuItem.Enabled = Not labelType.isSystemType
         DeleteMenuItem.Enabled = Not labelType.isSystemType
         LabelTypesContextMenu.Show(AddButton2, AddButton2.Width - LabelTypesContextMenu.Width, AddButton2.Height)
     End Sub
 
-    Private Sub HandleApplyClick(sender As Object, e As EventArgs)
+    Private Sub HandleClientLabelTypeComboChanged(sender As Object, e As EventArgs)
         If _selectedLabelItem2 IsNot Nothing Then
             Dim selectedLabel As label = DirectCast(_selectedLabelItem2.Tag, label)
             Dim labelType As label_types = DirectCast(ClientLabelTypeComboBox.SelectedItem, label_types)
@@ -71,31 +71,31 @@ Partial Class FormDBManager
         ValueTextBox.SelectAll()
     End Sub
 
-    Private Sub HandleNotesFocus(sender As Object, e As EventArgs)
+    Private Sub HandleCategoryNameFocus(sender As Object, e As EventArgs)
         CategoryNameBox.SelectAll()
     End Sub
 
-    Private Sub HandleSearchFocus(sender As Object, e As EventArgs)
-        EditorTextBox6.SelectAll()
+    Private Sub HandleFormDescriptionFocus(sender As Object, e As EventArgs)
+        FormDescriptionTextBox.SelectAll()
     End Sub
 
-    Private Sub HandleCodeFocus(sender As Object, e As EventArgs)
-        CodeTextBox.SelectAll()
+    Private Sub HandleFormNameFocus(sender As Object, e As EventArgs)
+        FormNameTextBox.SelectAll()
     End Sub
 
     Private Sub HandleDescriptionFocus(sender As Object, e As EventArgs)
         DescriptionTextBox.SelectAll()
     End Sub
 
-    Private Sub HandleKeyFocus(sender As Object, e As EventArgs)
-        EditorTextBox1.SelectAll()
+    Private Sub HandleOperatorLabelValueFocus(sender As Object, e As EventArgs)
+        OperatorLabelValueTextBox.SelectAll()
     End Sub
 
-    Private Sub HandlePathFocus(sender As Object, e As EventArgs)
-        EditorTextBox3.SelectAll()
+    Private Sub HandleOperatorTypeTitleFocus(sender As Object, e As EventArgs)
+        OperatorTypeTitleTextBox.SelectAll()
     End Sub
 
-    Private Sub HandleCommentFocus(sender As Object, e As EventArgs)
+    Private Sub HandlePrivilegeNameFocus(sender As Object, e As EventArgs)
         PrivilegeNameTextBox.SelectAll()
     End Sub
 
@@ -107,7 +107,7 @@ Partial Class FormDBManager
         Call New FormNag With {.CloseOnClick = True}.ShowDialog(Me)
     End Sub
 
-    Private Sub HandleReloadClick(sender As Object, e As EventArgs)
+    Private Sub HandleEditFormTemplateClick(sender As Object, e As EventArgs)
         OpenTemplateDesigner()
     End Sub
 
@@ -119,11 +119,11 @@ Partial Class FormDBManager
         ImportFormsFromFolder()
     End Sub
 
-    Private Sub HandleStaticSave(sender As Object, e As EventArgs)
+    Private Sub HandleTabChangedSaveWindow(sender As Object, e As EventArgs)
         SaveWindowState()
     End Sub
 
-    Private Sub HandleRebuildClick(sender As Object, e As EventArgs)
+    Private Sub HandleTabChangedRefresh(sender As Object, e As EventArgs)
         RefreshView()
     End Sub
 #End Region
@@ -135,7 +135,7 @@ Partial Class FormDBManager
         AddHandler OperatorsListView.SelectedIndexChanged, AddressOf HandleOperatorSelected
         AddHandler OperatorsListView.SubItemChanged, AddressOf HandleSubItemChanged
         AddHandler OperatorsListView.ItemChecked, AddressOf HandleOperatorChecked
-        AddHandler EditOperatorButton.Click, AddressOf HandleAddOperatorClick
+        AddHandler AddOperatorButton.Click, AddressOf HandleAddOperatorClick
         AddHandler DeleteOperatorButton.Click, AddressOf HandleDeleteOperatorClick
         OperatorsListView.EnableSubItemEdit(True, AdvancedListView.SubItemEditMode.Text) = True
     End Sub
@@ -143,10 +143,10 @@ Partial Class FormDBManager
     Private Sub WireUpEvents()
         DeleteButton2.Enabled = False
         EditGroup2.Enabled = False
-        AddHandler DescriptionTextBox.TextChanged, AddressOf HandleLabelTypeClick
-        AddHandler EditorTextBox1.TextChanged, AddressOf HandleLabelTypeMenuClick
-        AddHandler LabelList.SelectedIndexChanged, AddressOf HandleClientsClick
-        AddHandler AddButton.Click, AddressOf HandleLabelTypeSelected
+        AddHandler DescriptionTextBox.TextChanged, AddressOf HandleOperatorLabelNameChanged
+        AddHandler OperatorLabelValueTextBox.TextChanged, AddressOf HandleOperatorLabelValueChanged
+        AddHandler LabelList.SelectedIndexChanged, AddressOf HandleOperatorLabelSelected
+        AddHandler AddButton.Click, AddressOf HandleOperatorLabelTypeButtonClick
         AddHandler LabelTypeComboBox.SelectedIndexChanged, AddressOf HandleLabelTypeComboChanged
         AddHandler LabelList.SubItemChanged, AddressOf SyncEditorsFromList
         LabelList.EnableSubItemEdit = True
@@ -155,8 +155,8 @@ Partial Class FormDBManager
     Private Sub InitializeTypesPage()
         DeleteTypeButton.Enabled = False
         QuaternaryGroupBox.Enabled = False
-        AddHandler OperatorTypesListView2.SelectedIndexChanged, AddressOf HandleAddLabelClick
-        AddHandler EditorTextBox3.TextChanged, AddressOf HandleRemoveLabelClick
+        AddHandler OperatorTypesListView2.SelectedIndexChanged, AddressOf HandleOperatorTypeSelected
+        AddHandler OperatorTypeTitleTextBox.TextChanged, AddressOf HandleOperatorTypeTitleChanged
         AddHandler SixthActionButton.Click, AddressOf HandleAddTypeClick
         AddHandler DeleteTypeButton.Click, AddressOf HandleDeleteTypeClick
     End Sub
@@ -295,7 +295,7 @@ Partial Class FormDBManager
         Dim label As LabEngine.label = LabelList.SelectedItems(0).Tag
         _isClosing = True
         DescriptionTextBox.Text = label.name
-        EditorTextBox1.Text = (From lbl In currentOperator.operators_labels Where lbl.labelId = label.id).Single.value
+        OperatorLabelValueTextBox.Text = (From lbl In currentOperator.operators_labels Where lbl.labelId = label.id).Single.value
         _isClosing = False
         _selectedLabelItem = LabelList.SelectedItems(0)
         LabelTypeComboBox.SelectedItem = label.label_types
@@ -311,7 +311,7 @@ Partial Class FormDBManager
         Dim operatorLabel = (From lbl In currentOperator.operators_labels Where lbl.labelId = label.id).First
         label.name = DescriptionTextBox.Text
         ' A password typed in the value box is stored as its hash; the stored hash left there is kept.
-        operatorLabel.value = If(operatorLabel.value <> EditorTextBox1.Text AndAlso label.label_types.guid = LabData.DefaultLabelTypes(LabData.PredefinedFieldTypes.Password, 1), LabData.HashPassword(EditorTextBox1.Text), EditorTextBox1.Text)
+        operatorLabel.value = If(operatorLabel.value <> OperatorLabelValueTextBox.Text AndAlso label.label_types.guid = LabData.DefaultLabelTypes(LabData.PredefinedFieldTypes.Password, 1), LabData.HashPassword(OperatorLabelValueTextBox.Text), OperatorLabelValueTextBox.Text)
         TextHelpers.CurrentLabData.Data.SaveChanges()
         _selectedLabelItem.Text = label.name
         _selectedLabelItem.SubItems(1).Text = operatorLabel.value
@@ -353,7 +353,7 @@ Partial Class FormDBManager
             QuaternaryGroupBox.Enabled = True
             ' The last type and a type that operators have stay.
             DeleteTypeButton.Enabled = OperatorTypesListView2.Items.Count > 1 AndAlso Not operatorType.operators.Any
-            EditorTextBox3.Text = operatorType.title
+            OperatorTypeTitleTextBox.Text = operatorType.title
             _selectedOperatorTypeItem = OperatorTypesListView2.SelectedItems(0)
         End If
     End Sub
@@ -361,7 +361,7 @@ Partial Class FormDBManager
     Private Sub SaveTypeTitle()
         If _selectedOperatorTypeItem Is Nothing Then Exit Sub
         Dim operatorType As operators_types = _selectedOperatorTypeItem.Tag
-        operatorType.title = EditorTextBox3.Text
+        operatorType.title = OperatorTypeTitleTextBox.Text
         TextHelpers.CurrentLabData.Data.SaveChanges()
         SetTypeItemText(_selectedOperatorTypeItem, operatorType, True)
     End Sub

@@ -41,8 +41,8 @@ Partial Public Class FormDBManager
         AddHandler OperatorTypesListView.SelectedIndexChanged, AddressOf HandlePrivilegesTypeSelected
         AddHandler FormCategoriesListView.SelectedIndexChanged, AddressOf HandlePrivilegesCategorySelected
         AddHandler PrivilegesListView.SelectedIndexChanged, AddressOf HandlePrivilegeSelected
-        AddHandler PrivilegesListView.ItemChecked, AddressOf HandleItemSelectionChanged
-        AddHandler PrivilegeNameTextBox.TextChanged, AddressOf HandleSelectionRefresh
+        AddHandler PrivilegesListView.ItemChecked, AddressOf HandlePrivilegeChecked
+        AddHandler PrivilegeNameTextBox.TextChanged, AddressOf HandlePrivilegeNameChanged
 
     End Sub
 
@@ -50,7 +50,7 @@ Partial Public Class FormDBManager
     ''' Only the item whose id equals selectedOperatorTypeId is selected and scrolled into view; if
     ''' no id matches, nothing is selected.
     ''' </summary>
-    Private Sub LoadOperatorTypes2(Optional ByVal selectedOperatorTypeId As Integer = 0)
+    Private Sub LoadPrivilegesOperatorTypes(Optional ByVal selectedOperatorTypeId As Integer = 0)
 
         OperatorTypesListView.Items.Clear()
 

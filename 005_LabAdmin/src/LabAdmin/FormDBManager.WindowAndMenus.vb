@@ -97,7 +97,7 @@ Partial Public Class FormDBManager
 					ReloadForms(0)
 					ReloadCategories(0)
 				Case QuaternaryTabPage.Name
-					LoadOperatorTypes2(0)
+					LoadPrivilegesOperatorTypes(0)
 					LoadCategories(0)
 					LoadOperatorPrivileges(0)
 					UpdateOperatorTypeSelection()
@@ -175,7 +175,7 @@ Partial Public Class FormDBManager
 	Private Sub OpenTemplateDesigner()
 		Dim fd As New FormFormDesigner()
 		Try
-			AddHandler fd.FormSaved, AddressOf HandleOpenCommandClick
+			AddHandler fd.FormSaved, AddressOf HandleTemplateSaved
 			fd.Project = Project.GetTemplateProject(TextHelpers.CurrentLabData)
 			fd.ProjectFileName = Project.GetTemplateProjectFileName()
 
@@ -357,7 +357,7 @@ Partial Public Class FormDBManager
 		ReloadLabelTypeLists()
 		Select Case MainTabControl.SelectedTab.Name
 			Case SecondaryTabPage.Name
-				RefreshSelection2()
+				RefreshClientLabelSelection()
 			Case PrimaryTabPage.Name
 				RefreshSelection()
 		End Select
@@ -386,7 +386,7 @@ Partial Public Class FormDBManager
 			WireUpEvents()
 			InitializeTypesPage()
 			InitializeEventHandlers()
-			WireUpEvents2()
+			InitializeCategoriesGroup()
 			WireEventHandlers()
 			RefreshView()
 		End Using
@@ -427,11 +427,11 @@ Partial Public Class FormDBManager
 		EighthGroupBox.Enabled = False
 		FormDesignerView.Enabled = False
 
-		AddHandler FormsListView.SelectedIndexChanged, AddressOf HandleSaveClick2
+		AddHandler FormsListView.SelectedIndexChanged, AddressOf HandleFormSelected
 		AddHandler FormsListView.DoubleClick, AddressOf HandleCheckToggleClick
 		AddHandler FormsListView.ItemChecked, AddressOf HandleItemChecked
-		AddHandler CodeTextBox.TextChanged, AddressOf HandleReloadClick2
-		AddHandler EditorTextBox6.TextChanged, AddressOf HandleReloadMenuClick
+		AddHandler FormNameTextBox.TextChanged, AddressOf HandleFormNameChanged
+		AddHandler FormDescriptionTextBox.TextChanged, AddressOf HandleFormDescriptionChanged
 	End Sub
 
 #End Region

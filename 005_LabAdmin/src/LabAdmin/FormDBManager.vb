@@ -173,9 +173,9 @@ Partial Public Class FormDBManager
     ''' call, so this should run only once per form.
     ''' </summary>
     Private Sub ConfigureClientsList()
-        ButtonClientCopy.Enabled = False
+        DeleteClientButton.Enabled = False
         FifthGroupBox.Enabled = False
-        AddHandler ClientList.SelectedIndexChanged, AddressOf HandleRefreshClick
+        AddHandler ClientList.SelectedIndexChanged, AddressOf HandleClientSelected
         AddHandler ClientList.SubItemChanged, AddressOf HandleSubItemEdited
         ' Edits made in the cells are reported through SubItemChanged, which was hooked up just
         ' above.
@@ -212,7 +212,7 @@ Partial Public Class FormDBManager
                     item.SubItems.Add(New AdvancedListView.AdvancedListViewSubItem(clientLabel.value, AdvancedListView.SubItemEditMode.Text, False)).Tag = clientLabel
                 End If
             Next
-            ' Selecting the row raises SelectedIndexChanged and so runs HandleRefreshClick.
+            ' Selecting the row raises SelectedIndexChanged and so runs HandleClientSelected.
             If selectedClientId = currentClient.id Then
                 item.EnsureVisible()
                 item.Selected = True
@@ -240,24 +240,24 @@ Partial Public Class FormDBManager
     End Sub
 
     ''' <summary>
-    ''' With nothing selected, the label group and copy button are disabled and the tracked client
+    ''' With nothing selected, the label group and delete button are disabled and the tracked client
     ''' is cleared.
     ''' </summary>
     Private Sub UpdateClientButtons()
         If ClientList.SelectedItems.Count = 0 Then
             FifthGroupBox.Enabled = False
-            ButtonClientCopy.Enabled = False
+            DeleteClientButton.Enabled = False
             _selectedClientItem = Nothing
         Else
             FifthGroupBox.Enabled = True
-            ' Copy stays disabled when the list has a single client, for example one row gives
+            ' Delete stays disabled when the list has a single client, for example one row gives
             ' False and two give True.
-            ButtonClientCopy.Enabled = ClientList.Items.Count > 1
+            DeleteClientButton.Enabled = ClientList.Items.Count > 1
             ' Only the first selected row is tracked when several are selected.
             _selectedClientItem = ClientList.SelectedItems(0)
-            ' LoadLabels2 runs on every call that finds a selection, including each selection
+            ' LoadClientLabelList runs on every call that finds a selection, including each selection
             ' change.
-            LoadLabels2(0, False)
+            LoadClientLabelList(0, False)
         End If
     End Sub
 
