@@ -40,8 +40,8 @@ Partial Class FormFormDesigner
         Me.UnlinkToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ListSeparator = New System.Windows.Forms.ToolStripSeparator()
         Me.InsertTemplateToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.DeleteMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.CopyMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ViewMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ZoomMenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.ZoomInToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ZoomOutToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ResetZoomToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -58,7 +58,7 @@ Partial Class FormFormDesigner
         Me.MenuItem33 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem34 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem35 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.FileMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.FieldTypesMenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.FieldsTypesAllToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.FieldsTypesNoneToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.FieldsTypesInvertToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -76,20 +76,20 @@ Partial Class FormFormDesigner
         Me.MenuItem26 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem27 = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolsSeparator = New System.Windows.Forms.ToolStripSeparator()
-        Me.ItemsMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ViewMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.HelpMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.AboutMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.SettingsMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ExtrasMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolsMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ExitMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.UndoMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.RedoMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.HorizontalSpacingMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.HorizontalMakeEqualMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.HorizontalIncreaseMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.HorizontalDecreaseMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.HorizontalRemoveMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.VerticalSpacingMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.VerticalMakeEqualMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.VerticalIncreaseMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.VerticalDecreaseMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.VerticalRemoveMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.EditSeparator = New System.Windows.Forms.ToolStripSeparator()
         Me.MenuItem29 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.EditMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ExportMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.HelpMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.AboutMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStrip01 = New System.Windows.Forms.ToolStrip()
         Me.Button01 = New System.Windows.Forms.ToolStripButton()
         Me.Button02 = New System.Windows.Forms.ToolStripButton()
@@ -156,7 +156,7 @@ Partial Class FormFormDesigner
         '
         Me.MainMenu.Dock = System.Windows.Forms.DockStyle.None
         Me.MainMenu.GripStyle = System.Windows.Forms.ToolStripGripStyle.Visible
-        Me.MainMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem01, Me.MenuItem07, Me.DeleteMenu, Me.MenuItem30, Me.MenuItem16, Me.EditMenu})
+        Me.MainMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem01, Me.MenuItem07, Me.ViewMenu, Me.MenuItem30, Me.MenuItem16, Me.HelpMenu})
         Me.MainMenu.Location = New System.Drawing.Point(0, 0)
         Me.MainMenu.Name = "MenuStrip"
         Me.MainMenu.Size = New System.Drawing.Size(1001, 24)
@@ -342,19 +342,19 @@ Partial Class FormFormDesigner
         Me.InsertTemplateToolStripMenuItem.Size = New System.Drawing.Size(214, 22)
         Me.InsertTemplateToolStripMenuItem.Text = EncodedStrings.ReadString(8160)
         '
-        'DeleteMenu
+        'ViewMenu
         '
-        Me.DeleteMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CopyMenu, Me.SelectSeparator, Me.GridToolStripMenuItem, Me.RulerToolStripMenuItem, Me.GuidesToolStripMenuItem, Me.BuildSeparator, Me.SnapToGridToolStripMenuItem, Me.PrintSeparator, Me.ShowLinksToolStripMenuItem})
-        Me.DeleteMenu.Name = "FormatToolStripMenuItem"
-        Me.DeleteMenu.Size = New System.Drawing.Size(46, 20)
-        Me.DeleteMenu.Text = EncodedStrings.ReadString(8234)
+        Me.ViewMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ZoomMenu, Me.SelectSeparator, Me.GridToolStripMenuItem, Me.RulerToolStripMenuItem, Me.GuidesToolStripMenuItem, Me.BuildSeparator, Me.SnapToGridToolStripMenuItem, Me.PrintSeparator, Me.ShowLinksToolStripMenuItem})
+        Me.ViewMenu.Name = "FormatToolStripMenuItem"
+        Me.ViewMenu.Size = New System.Drawing.Size(46, 20)
+        Me.ViewMenu.Text = EncodedStrings.ReadString(8234)
         '
-        'CopyMenu
+        'ZoomMenu
         '
-        Me.CopyMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ZoomInToolStripMenuItem, Me.ZoomOutToolStripMenuItem, Me.ResetZoomToolStripMenuItem})
-        Me.CopyMenu.Name = EncodedStrings.ReadString(8243)
-        Me.CopyMenu.Size = New System.Drawing.Size(141, 22)
-        Me.CopyMenu.Text = EncodedStrings.ReadString(8286)
+        Me.ZoomMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ZoomInToolStripMenuItem, Me.ZoomOutToolStripMenuItem, Me.ResetZoomToolStripMenuItem})
+        Me.ZoomMenu.Name = EncodedStrings.ReadString(8243)
+        Me.ZoomMenu.Size = New System.Drawing.Size(141, 22)
+        Me.ZoomMenu.Text = EncodedStrings.ReadString(8286)
         '
         'ZoomInToolStripMenuItem
         '
@@ -421,7 +421,7 @@ Partial Class FormFormDesigner
         '
         'MenuItem30
         '
-        Me.MenuItem30.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem32, Me.FileMenu, Me.MenuItem31})
+        Me.MenuItem30.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem32, Me.FieldTypesMenu, Me.MenuItem31})
         Me.MenuItem30.Name = "DocumentScreenToolStripMenuItem"
         Me.MenuItem30.Size = New System.Drawing.Size(54, 20)
         Me.MenuItem30.Text = "View"
@@ -452,12 +452,12 @@ Partial Class FormFormDesigner
         Me.MenuItem35.Size = New System.Drawing.Size(129, 22)
         Me.MenuItem35.Text = EncodedStrings.ReadString(9233)
         '
-        'FileMenu
+        'FieldTypesMenu
         '
-        Me.FileMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FieldsTypesAllToolStripMenuItem, Me.FieldsTypesNoneToolStripMenuItem, Me.FieldsTypesInvertToolStripMenuItem})
-        Me.FileMenu.Name = EncodedStrings.ReadString(9242)
-        Me.FileMenu.Size = New System.Drawing.Size(145, 22)
-        Me.FileMenu.Text = EncodedStrings.ReadString(9297)
+        Me.FieldTypesMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FieldsTypesAllToolStripMenuItem, Me.FieldsTypesNoneToolStripMenuItem, Me.FieldsTypesInvertToolStripMenuItem})
+        Me.FieldTypesMenu.Name = EncodedStrings.ReadString(9242)
+        Me.FieldTypesMenu.Size = New System.Drawing.Size(145, 22)
+        Me.FieldTypesMenu.Text = EncodedStrings.ReadString(9297)
         '
         'FieldsTypesAllToolStripMenuItem
         '
@@ -485,7 +485,7 @@ Partial Class FormFormDesigner
         '
         'MenuItem16
         '
-        Me.MenuItem16.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem17, Me.MenuItem24, Me.ToolsSeparator, Me.ItemsMenu, Me.ExtrasMenu, Me.EditSeparator, Me.MenuItem29})
+        Me.MenuItem16.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem17, Me.MenuItem24, Me.ToolsSeparator, Me.HorizontalSpacingMenu, Me.VerticalSpacingMenu, Me.EditSeparator, Me.MenuItem29})
         Me.MenuItem16.Name = EncodedStrings.ReadString(9601)
         Me.MenuItem16.Size = New System.Drawing.Size(56, 20)
         Me.MenuItem16.Text = EncodedStrings.ReadString(9648)
@@ -563,67 +563,67 @@ Partial Class FormFormDesigner
         Me.ToolsSeparator.Name = EncodedStrings.ReadString(10333)
         Me.ToolsSeparator.Size = New System.Drawing.Size(177, 6)
         '
-        'ItemsMenu
+        'HorizontalSpacingMenu
         '
-        Me.ItemsMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ViewMenu, Me.HelpMenu, Me.AboutMenu, Me.SettingsMenu})
-        Me.ItemsMenu.Name = EncodedStrings.ReadString(10372)
-        Me.ItemsMenu.Size = New System.Drawing.Size(180, 22)
-        Me.ItemsMenu.Text = EncodedStrings.ReadString(10441)
+        Me.HorizontalSpacingMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.HorizontalMakeEqualMenuItem, Me.HorizontalIncreaseMenuItem, Me.HorizontalDecreaseMenuItem, Me.HorizontalRemoveMenuItem})
+        Me.HorizontalSpacingMenu.Name = EncodedStrings.ReadString(10372)
+        Me.HorizontalSpacingMenu.Size = New System.Drawing.Size(180, 22)
+        Me.HorizontalSpacingMenu.Text = EncodedStrings.ReadString(10441)
         '
-        'ViewMenu
+        'HorizontalMakeEqualMenuItem
         '
-        Me.ViewMenu.Name = EncodedStrings.ReadString(10478)
-        Me.ViewMenu.Size = New System.Drawing.Size(136, 22)
-        Me.ViewMenu.Text = EncodedStrings.ReadString(10565)
+        Me.HorizontalMakeEqualMenuItem.Name = EncodedStrings.ReadString(10478)
+        Me.HorizontalMakeEqualMenuItem.Size = New System.Drawing.Size(136, 22)
+        Me.HorizontalMakeEqualMenuItem.Text = EncodedStrings.ReadString(10565)
         '
-        'HelpMenu
+        'HorizontalIncreaseMenuItem
         '
-        Me.HelpMenu.Name = EncodedStrings.ReadString(10586)
-        Me.HelpMenu.Size = New System.Drawing.Size(136, 22)
-        Me.HelpMenu.Text = EncodedStrings.ReadString(10671)
+        Me.HorizontalIncreaseMenuItem.Name = EncodedStrings.ReadString(10586)
+        Me.HorizontalIncreaseMenuItem.Size = New System.Drawing.Size(136, 22)
+        Me.HorizontalIncreaseMenuItem.Text = EncodedStrings.ReadString(10671)
         '
-        'AboutMenu
+        'HorizontalDecreaseMenuItem
         '
-        Me.AboutMenu.Name = EncodedStrings.ReadString(10688)
-        Me.AboutMenu.Size = New System.Drawing.Size(136, 22)
-        Me.AboutMenu.Text = EncodedStrings.ReadString(10773)
+        Me.HorizontalDecreaseMenuItem.Name = EncodedStrings.ReadString(10688)
+        Me.HorizontalDecreaseMenuItem.Size = New System.Drawing.Size(136, 22)
+        Me.HorizontalDecreaseMenuItem.Text = EncodedStrings.ReadString(10773)
         '
-        'SettingsMenu
+        'HorizontalRemoveMenuItem
         '
-        Me.SettingsMenu.Name = EncodedStrings.ReadString(10790)
-        Me.SettingsMenu.Size = New System.Drawing.Size(136, 22)
-        Me.SettingsMenu.Text = EncodedStrings.ReadString(10871)
+        Me.HorizontalRemoveMenuItem.Name = EncodedStrings.ReadString(10790)
+        Me.HorizontalRemoveMenuItem.Size = New System.Drawing.Size(136, 22)
+        Me.HorizontalRemoveMenuItem.Text = EncodedStrings.ReadString(10871)
         '
-        'ExtrasMenu
+        'VerticalSpacingMenu
         '
-        Me.ExtrasMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolsMenu, Me.ExitMenu, Me.UndoMenu, Me.RedoMenu})
-        Me.ExtrasMenu.Name = EncodedStrings.ReadString(10884)
-        Me.ExtrasMenu.Size = New System.Drawing.Size(180, 22)
-        Me.ExtrasMenu.Text = EncodedStrings.ReadString(10949)
+        Me.VerticalSpacingMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.VerticalMakeEqualMenuItem, Me.VerticalIncreaseMenuItem, Me.VerticalDecreaseMenuItem, Me.VerticalRemoveMenuItem})
+        Me.VerticalSpacingMenu.Name = EncodedStrings.ReadString(10884)
+        Me.VerticalSpacingMenu.Size = New System.Drawing.Size(180, 22)
+        Me.VerticalSpacingMenu.Text = EncodedStrings.ReadString(10949)
         '
-        'ToolsMenu
+        'VerticalMakeEqualMenuItem
         '
-        Me.ToolsMenu.Name = EncodedStrings.ReadString(10982)
-        Me.ToolsMenu.Size = New System.Drawing.Size(136, 22)
-        Me.ToolsMenu.Text = EncodedStrings.ReadString(10565)
+        Me.VerticalMakeEqualMenuItem.Name = EncodedStrings.ReadString(10982)
+        Me.VerticalMakeEqualMenuItem.Size = New System.Drawing.Size(136, 22)
+        Me.VerticalMakeEqualMenuItem.Text = EncodedStrings.ReadString(10565)
         '
-        'ExitMenu
+        'VerticalIncreaseMenuItem
         '
-        Me.ExitMenu.Name = EncodedStrings.ReadString(11065)
-        Me.ExitMenu.Size = New System.Drawing.Size(136, 22)
-        Me.ExitMenu.Text = EncodedStrings.ReadString(10671)
+        Me.VerticalIncreaseMenuItem.Name = EncodedStrings.ReadString(11065)
+        Me.VerticalIncreaseMenuItem.Size = New System.Drawing.Size(136, 22)
+        Me.VerticalIncreaseMenuItem.Text = EncodedStrings.ReadString(10671)
         '
-        'UndoMenu
+        'VerticalDecreaseMenuItem
         '
-        Me.UndoMenu.Name = EncodedStrings.ReadString(11146)
-        Me.UndoMenu.Size = New System.Drawing.Size(136, 22)
-        Me.UndoMenu.Text = EncodedStrings.ReadString(10773)
+        Me.VerticalDecreaseMenuItem.Name = EncodedStrings.ReadString(11146)
+        Me.VerticalDecreaseMenuItem.Size = New System.Drawing.Size(136, 22)
+        Me.VerticalDecreaseMenuItem.Text = EncodedStrings.ReadString(10773)
         '
-        'RedoMenu
+        'VerticalRemoveMenuItem
         '
-        Me.RedoMenu.Name = EncodedStrings.ReadString(11227)
-        Me.RedoMenu.Size = New System.Drawing.Size(136, 22)
-        Me.RedoMenu.Text = EncodedStrings.ReadString(10871)
+        Me.VerticalRemoveMenuItem.Name = EncodedStrings.ReadString(11227)
+        Me.VerticalRemoveMenuItem.Size = New System.Drawing.Size(136, 22)
+        Me.VerticalRemoveMenuItem.Text = EncodedStrings.ReadString(10871)
         '
         'EditSeparator
         '
@@ -636,18 +636,18 @@ Partial Class FormFormDesigner
         Me.MenuItem29.Size = New System.Drawing.Size(180, 22)
         Me.MenuItem29.Text = EncodedStrings.ReadString(11408)
         '
-        'EditMenu
+        'HelpMenu
         '
-        Me.EditMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ExportMenu})
-        Me.EditMenu.Name = EncodedStrings.ReadString(4969)
-        Me.EditMenu.Size = New System.Drawing.Size(45, 20)
-        Me.EditMenu.Text = EncodedStrings.ReadString(5012)
+        Me.HelpMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AboutMenuItem})
+        Me.HelpMenu.Name = EncodedStrings.ReadString(4969)
+        Me.HelpMenu.Size = New System.Drawing.Size(45, 20)
+        Me.HelpMenu.Text = EncodedStrings.ReadString(5012)
         '
-        'ExportMenu
+        'AboutMenuItem
         '
-        Me.ExportMenu.Name = EncodedStrings.ReadString(5021)
-        Me.ExportMenu.Size = New System.Drawing.Size(106, 22)
-        Me.ExportMenu.Text = EncodedStrings.ReadString(5066)
+        Me.AboutMenuItem.Name = EncodedStrings.ReadString(5021)
+        Me.AboutMenuItem.Size = New System.Drawing.Size(106, 22)
+        Me.AboutMenuItem.Text = EncodedStrings.ReadString(5066)
         '
         'ToolStrip01
         '

@@ -220,16 +220,16 @@ Partial Public Class FormFormDesigner
         AddHandler MenuItem25.Click, AddressOf AlignSelectedMode6Clicked
         AddHandler MenuItem26.Click, AddressOf AlignSelectedMode7Clicked
         AddHandler MenuItem27.Click, AddressOf AlignSelectedMode8Clicked
-        AddHandler ViewMenu.Click, AddressOf AlignSelectedMode9Clicked
-        AddHandler HelpMenu.Click, AddressOf AlignSelectedMode10Clicked
-        AddHandler AboutMenu.Click, AddressOf AlignSelectedMode11Clicked
-        AddHandler SettingsMenu.Click, AddressOf AlignSelectedMode12Clicked
-        AddHandler ToolsMenu.Click, AddressOf AlignSelectedMode13Clicked
-        AddHandler ExitMenu.Click, AddressOf AlignSelectedMode14Clicked
-        AddHandler UndoMenu.Click, AddressOf AlignSelectedMode15Clicked
-        AddHandler RedoMenu.Click, AddressOf AlignSelectedMode16Clicked
+        AddHandler HorizontalMakeEqualMenuItem.Click, AddressOf AlignSelectedMode9Clicked
+        AddHandler HorizontalIncreaseMenuItem.Click, AddressOf AlignSelectedMode10Clicked
+        AddHandler HorizontalDecreaseMenuItem.Click, AddressOf AlignSelectedMode11Clicked
+        AddHandler HorizontalRemoveMenuItem.Click, AddressOf AlignSelectedMode12Clicked
+        AddHandler VerticalMakeEqualMenuItem.Click, AddressOf AlignSelectedMode13Clicked
+        AddHandler VerticalIncreaseMenuItem.Click, AddressOf AlignSelectedMode14Clicked
+        AddHandler VerticalDecreaseMenuItem.Click, AddressOf AlignSelectedMode15Clicked
+        AddHandler VerticalRemoveMenuItem.Click, AddressOf AlignSelectedMode16Clicked
         AddHandler MenuItem29.Click, AddressOf AlignSelectedMode17Clicked
-        AddHandler ExportMenu.Click, AddressOf ShowNagClicked
+        AddHandler AboutMenuItem.Click, AddressOf ShowNagClicked
 
         AddHandler Button07.Click, AddressOf HandleFileNewClick
         AddHandler Button08.Click, AddressOf HandleFileOpenClick

@@ -3,24 +3,24 @@ Namespace LabAdmin
 Partial Public Class FormFormDesigner
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents FileMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents EditMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ExportMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FieldTypesMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AboutMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents FileSeparator As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents ToolsSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents ItemsMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ViewMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents HelpMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents AboutMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents SettingsMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ExtrasMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolsMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ExitMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents UndoMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents RedoMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HorizontalSpacingMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HorizontalMakeEqualMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HorizontalIncreaseMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HorizontalDecreaseMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HorizontalRemoveMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents VerticalSpacingMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents VerticalMakeEqualMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents VerticalIncreaseMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents VerticalDecreaseMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents VerticalRemoveMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents EditSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents DeleteMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents CopyMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ViewMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ZoomMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SelectSeparator As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents BuildSeparator As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents CheckSeparator As System.Windows.Forms.ToolStripSeparator
