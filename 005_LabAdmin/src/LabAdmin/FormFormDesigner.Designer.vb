@@ -33,25 +33,25 @@ Partial Class FormFormDesigner
         Me.MenuItem12 = New System.Windows.Forms.ToolStripMenuItem()
         Me.Separator08 = New System.Windows.Forms.ToolStripSeparator()
         Me.MenuItem13 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.FileSeparator = New System.Windows.Forms.ToolStripSeparator()
+        Me.Separator10 = New System.Windows.Forms.ToolStripSeparator()
         Me.SearchReplaceToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.CheckSeparator = New System.Windows.Forms.ToolStripSeparator()
+        Me.Separator11 = New System.Windows.Forms.ToolStripSeparator()
         Me.CreateLinkToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.UnlinkToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ListSeparator = New System.Windows.Forms.ToolStripSeparator()
+        Me.Separator12 = New System.Windows.Forms.ToolStripSeparator()
         Me.InsertTemplateToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ViewMenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.ZoomMenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.ZoomInToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ZoomOutToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ResetZoomToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.SelectSeparator = New System.Windows.Forms.ToolStripSeparator()
+        Me.Separator13 = New System.Windows.Forms.ToolStripSeparator()
         Me.GridToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.RulerToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.GuidesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.BuildSeparator = New System.Windows.Forms.ToolStripSeparator()
+        Me.Separator14 = New System.Windows.Forms.ToolStripSeparator()
         Me.SnapToGridToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.PrintSeparator = New System.Windows.Forms.ToolStripSeparator()
+        Me.Separator15 = New System.Windows.Forms.ToolStripSeparator()
         Me.ShowLinksToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem30 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem32 = New System.Windows.Forms.ToolStripMenuItem()
@@ -75,7 +75,7 @@ Partial Class FormFormDesigner
         Me.MenuItem25 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem26 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem27 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolsSeparator = New System.Windows.Forms.ToolStripSeparator()
+        Me.Separator16 = New System.Windows.Forms.ToolStripSeparator()
         Me.HorizontalSpacingMenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.HorizontalMakeEqualMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.HorizontalIncreaseMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -86,7 +86,7 @@ Partial Class FormFormDesigner
         Me.VerticalIncreaseMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.VerticalDecreaseMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.VerticalRemoveMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.EditSeparator = New System.Windows.Forms.ToolStripSeparator()
+        Me.Separator17 = New System.Windows.Forms.ToolStripSeparator()
         Me.MenuItem29 = New System.Windows.Forms.ToolStripMenuItem()
         Me.HelpMenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.AboutMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -244,7 +244,7 @@ Partial Class FormFormDesigner
         '
         'MenuItem07
         '
-        Me.MenuItem07.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem08, Me.MenuItem09, Me.Separator06, Me.MenuItem10, Me.MenuItem11, Me.MenuItem12, Me.Separator08, Me.MenuItem13, Me.FileSeparator, Me.SearchReplaceToolStripMenuItem, Me.CheckSeparator, Me.CreateLinkToolStripMenuItem, Me.UnlinkToolStripMenuItem, Me.ListSeparator, Me.InsertTemplateToolStripMenuItem})
+        Me.MenuItem07.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem08, Me.MenuItem09, Me.Separator06, Me.MenuItem10, Me.MenuItem11, Me.MenuItem12, Me.Separator08, Me.MenuItem13, Me.Separator10, Me.SearchReplaceToolStripMenuItem, Me.Separator11, Me.CreateLinkToolStripMenuItem, Me.UnlinkToolStripMenuItem, Me.Separator12, Me.InsertTemplateToolStripMenuItem})
         Me.MenuItem07.Name = "EditToolStripMenuItem"
         Me.MenuItem07.Size = New System.Drawing.Size(39, 20)
         Me.MenuItem07.Text = "Edit"
@@ -301,10 +301,10 @@ Partial Class FormFormDesigner
         Me.MenuItem13.Size = New System.Drawing.Size(214, 22)
         Me.MenuItem13.Text = EncodedStrings.ReadString(1586)
         '
-        'FileSeparator
+        'Separator10
         '
-        Me.FileSeparator.Name = "ToolStripSeparator10"
-        Me.FileSeparator.Size = New System.Drawing.Size(211, 6)
+        Me.Separator10.Name = "ToolStripSeparator10"
+        Me.Separator10.Size = New System.Drawing.Size(211, 6)
         '
         'SearchReplaceToolStripMenuItem
         '
@@ -313,10 +313,10 @@ Partial Class FormFormDesigner
         Me.SearchReplaceToolStripMenuItem.Size = New System.Drawing.Size(214, 22)
         Me.SearchReplaceToolStripMenuItem.Text = EncodedStrings.ReadString(7842)
         '
-        'CheckSeparator
+        'Separator11
         '
-        Me.CheckSeparator.Name = EncodedStrings.ReadString(7881)
-        Me.CheckSeparator.Size = New System.Drawing.Size(211, 6)
+        Me.Separator11.Name = EncodedStrings.ReadString(7881)
+        Me.Separator11.Size = New System.Drawing.Size(211, 6)
         '
         'CreateLinkToolStripMenuItem
         '
@@ -331,10 +331,10 @@ Partial Class FormFormDesigner
         Me.UnlinkToolStripMenuItem.Size = New System.Drawing.Size(214, 22)
         Me.UnlinkToolStripMenuItem.Text = EncodedStrings.ReadString(8045)
         '
-        'ListSeparator
+        'Separator12
         '
-        Me.ListSeparator.Name = EncodedStrings.ReadString(8058)
-        Me.ListSeparator.Size = New System.Drawing.Size(211, 6)
+        Me.Separator12.Name = EncodedStrings.ReadString(8058)
+        Me.Separator12.Size = New System.Drawing.Size(211, 6)
         '
         'InsertTemplateToolStripMenuItem
         '
@@ -344,7 +344,7 @@ Partial Class FormFormDesigner
         '
         'ViewMenu
         '
-        Me.ViewMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ZoomMenu, Me.SelectSeparator, Me.GridToolStripMenuItem, Me.RulerToolStripMenuItem, Me.GuidesToolStripMenuItem, Me.BuildSeparator, Me.SnapToGridToolStripMenuItem, Me.PrintSeparator, Me.ShowLinksToolStripMenuItem})
+        Me.ViewMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ZoomMenu, Me.Separator13, Me.GridToolStripMenuItem, Me.RulerToolStripMenuItem, Me.GuidesToolStripMenuItem, Me.Separator14, Me.SnapToGridToolStripMenuItem, Me.Separator15, Me.ShowLinksToolStripMenuItem})
         Me.ViewMenu.Name = "FormatToolStripMenuItem"
         Me.ViewMenu.Size = New System.Drawing.Size(46, 20)
         Me.ViewMenu.Text = EncodedStrings.ReadString(8234)
@@ -374,10 +374,10 @@ Partial Class FormFormDesigner
         Me.ResetZoomToolStripMenuItem.Size = New System.Drawing.Size(128, 22)
         Me.ResetZoomToolStripMenuItem.Text = EncodedStrings.ReadString(8476)
         '
-        'SelectSeparator
+        'Separator13
         '
-        Me.SelectSeparator.Name = "ToolStripSeparator11"
-        Me.SelectSeparator.Size = New System.Drawing.Size(138, 6)
+        Me.Separator13.Name = "ToolStripSeparator11"
+        Me.Separator13.Size = New System.Drawing.Size(138, 6)
         '
         'GridToolStripMenuItem
         '
@@ -397,10 +397,10 @@ Partial Class FormFormDesigner
         Me.GuidesToolStripMenuItem.Size = New System.Drawing.Size(141, 22)
         Me.GuidesToolStripMenuItem.Text = EncodedStrings.ReadString(8681)
         '
-        'BuildSeparator
+        'Separator14
         '
-        Me.BuildSeparator.Name = "ToolStripSeparator12"
-        Me.BuildSeparator.Size = New System.Drawing.Size(138, 6)
+        Me.Separator14.Name = "ToolStripSeparator12"
+        Me.Separator14.Size = New System.Drawing.Size(138, 6)
         '
         'SnapToGridToolStripMenuItem
         '
@@ -408,10 +408,10 @@ Partial Class FormFormDesigner
         Me.SnapToGridToolStripMenuItem.Size = New System.Drawing.Size(141, 22)
         Me.SnapToGridToolStripMenuItem.Text = EncodedStrings.ReadString(8788)
         '
-        'PrintSeparator
+        'Separator15
         '
-        Me.PrintSeparator.Name = "ToolStripSeparator13"
-        Me.PrintSeparator.Size = New System.Drawing.Size(138, 6)
+        Me.Separator15.Name = "ToolStripSeparator13"
+        Me.Separator15.Size = New System.Drawing.Size(138, 6)
         '
         'ShowLinksToolStripMenuItem
         '
@@ -485,7 +485,7 @@ Partial Class FormFormDesigner
         '
         'MenuItem16
         '
-        Me.MenuItem16.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem17, Me.MenuItem24, Me.ToolsSeparator, Me.HorizontalSpacingMenu, Me.VerticalSpacingMenu, Me.EditSeparator, Me.MenuItem29})
+        Me.MenuItem16.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem17, Me.MenuItem24, Me.Separator16, Me.HorizontalSpacingMenu, Me.VerticalSpacingMenu, Me.Separator17, Me.MenuItem29})
         Me.MenuItem16.Name = EncodedStrings.ReadString(9601)
         Me.MenuItem16.Size = New System.Drawing.Size(56, 20)
         Me.MenuItem16.Text = EncodedStrings.ReadString(9648)
@@ -558,10 +558,10 @@ Partial Class FormFormDesigner
         Me.MenuItem27.Size = New System.Drawing.Size(110, 22)
         Me.MenuItem27.Text = EncodedStrings.ReadString(10324)
         '
-        'ToolsSeparator
+        'Separator16
         '
-        Me.ToolsSeparator.Name = EncodedStrings.ReadString(10333)
-        Me.ToolsSeparator.Size = New System.Drawing.Size(177, 6)
+        Me.Separator16.Name = EncodedStrings.ReadString(10333)
+        Me.Separator16.Size = New System.Drawing.Size(177, 6)
         '
         'HorizontalSpacingMenu
         '
@@ -625,10 +625,10 @@ Partial Class FormFormDesigner
         Me.VerticalRemoveMenuItem.Size = New System.Drawing.Size(136, 22)
         Me.VerticalRemoveMenuItem.Text = EncodedStrings.ReadString(10871)
         '
-        'EditSeparator
+        'Separator17
         '
-        Me.EditSeparator.Name = EncodedStrings.ReadString(11304)
-        Me.EditSeparator.Size = New System.Drawing.Size(177, 6)
+        Me.Separator17.Name = EncodedStrings.ReadString(11304)
+        Me.Separator17.Size = New System.Drawing.Size(177, 6)
         '
         'MenuItem29
         '

@@ -6,8 +6,8 @@ Partial Public Class FormFormDesigner
     Friend WithEvents FieldTypesMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents HelpMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents AboutMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents FileSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents ToolsSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Separator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Separator16 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents HorizontalSpacingMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents HorizontalMakeEqualMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents HorizontalIncreaseMenuItem As System.Windows.Forms.ToolStripMenuItem
@@ -18,16 +18,16 @@ Partial Public Class FormFormDesigner
     Friend WithEvents VerticalIncreaseMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents VerticalDecreaseMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents VerticalRemoveMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents EditSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Separator17 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents ViewMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ZoomMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents SelectSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents BuildSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents CheckSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents PrintSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Separator13 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Separator14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Separator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Separator15 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents NameColumn As System.Windows.Forms.ColumnHeader
     Friend WithEvents ValueColumn As System.Windows.Forms.ColumnHeader
-    Friend WithEvents ListSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Separator12 As System.Windows.Forms.ToolStripSeparator
 
     ''' <summary>
     ''' Gibt an oder legt fest, ob das Form als Vorlage verwendet wird.
