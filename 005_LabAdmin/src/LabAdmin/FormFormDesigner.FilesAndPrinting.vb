@@ -211,24 +211,24 @@ Partial Public Class FormFormDesigner
             AddHandler tsi.Click, Sub(sender2, e2) SelectByFieldTypeClicked(sender2, e2)
         Next
 
-        AddHandler MenuItem18.Click, AddressOf AlignSelectedMode0Clicked
-        AddHandler MenuItem19.Click, AddressOf AlignSelectedMode1Clicked
-        AddHandler MenuItem20.Click, AddressOf AlignSelectedMode2Clicked
-        AddHandler MenuItem21.Click, AddressOf AlignSelectedMode3Clicked
-        AddHandler MenuItem22.Click, AddressOf AlignSelectedMode4Clicked
-        AddHandler MenuItem23.Click, AddressOf AlignSelectedMode5Clicked
-        AddHandler MenuItem25.Click, AddressOf AlignSelectedMode6Clicked
-        AddHandler MenuItem26.Click, AddressOf AlignSelectedMode7Clicked
-        AddHandler MenuItem27.Click, AddressOf AlignSelectedMode8Clicked
-        AddHandler HorizontalMakeEqualMenuItem.Click, AddressOf AlignSelectedMode9Clicked
-        AddHandler HorizontalIncreaseMenuItem.Click, AddressOf AlignSelectedMode10Clicked
-        AddHandler HorizontalDecreaseMenuItem.Click, AddressOf AlignSelectedMode11Clicked
-        AddHandler HorizontalRemoveMenuItem.Click, AddressOf AlignSelectedMode12Clicked
-        AddHandler VerticalMakeEqualMenuItem.Click, AddressOf AlignSelectedMode13Clicked
-        AddHandler VerticalIncreaseMenuItem.Click, AddressOf AlignSelectedMode14Clicked
-        AddHandler VerticalDecreaseMenuItem.Click, AddressOf AlignSelectedMode15Clicked
-        AddHandler VerticalRemoveMenuItem.Click, AddressOf AlignSelectedMode16Clicked
-        AddHandler MenuItem29.Click, AddressOf AlignSelectedMode17Clicked
+        AddHandler MenuItem18.Click, AddressOf AlignLeftsClicked
+        AddHandler MenuItem19.Click, AddressOf AlignCentersClicked
+        AddHandler MenuItem20.Click, AddressOf AlignRightsClicked
+        AddHandler MenuItem21.Click, AddressOf AlignTopsClicked
+        AddHandler MenuItem22.Click, AddressOf AlignMiddlesClicked
+        AddHandler MenuItem23.Click, AddressOf AlignBottomsClicked
+        AddHandler MenuItem25.Click, AddressOf MakeSameWidthClicked
+        AddHandler MenuItem26.Click, AddressOf MakeSameHeightClicked
+        AddHandler MenuItem27.Click, AddressOf MakeSameWidthAndHeightClicked
+        AddHandler HorizontalMakeEqualMenuItem.Click, AddressOf HorizontalMakeEqualClicked
+        AddHandler HorizontalIncreaseMenuItem.Click, AddressOf HorizontalIncreaseClicked
+        AddHandler HorizontalDecreaseMenuItem.Click, AddressOf HorizontalDecreaseClicked
+        AddHandler HorizontalRemoveMenuItem.Click, AddressOf HorizontalRemoveClicked
+        AddHandler VerticalMakeEqualMenuItem.Click, AddressOf VerticalMakeEqualClicked
+        AddHandler VerticalIncreaseMenuItem.Click, AddressOf VerticalIncreaseClicked
+        AddHandler VerticalDecreaseMenuItem.Click, AddressOf VerticalDecreaseClicked
+        AddHandler VerticalRemoveMenuItem.Click, AddressOf VerticalRemoveClicked
+        AddHandler MenuItem29.Click, AddressOf AutoValuePaddingClicked
         AddHandler AboutMenuItem.Click, AddressOf ShowNagClicked
 
         AddHandler Button07.Click, AddressOf HandleFileNewClick
@@ -241,12 +241,12 @@ Partial Public Class FormFormDesigner
         AddHandler Button11.Click, AddressOf HandleEditOperation2Click
         AddHandler Button12.Click, AddressOf HandleEditOperation3Click
         AddHandler Button13.Click, AddressOf HandleEditOperation4Click
-        AddHandler Button01.Click, AddressOf AlignSelectedMode0Clicked
-        AddHandler Button02.Click, AddressOf AlignSelectedMode1Clicked
-        AddHandler Button03.Click, AddressOf AlignSelectedMode2Clicked
-        AddHandler Button04.Click, AddressOf AlignSelectedMode3Clicked
-        AddHandler Button05.Click, AddressOf AlignSelectedMode4Clicked
-        AddHandler Button06.Click, AddressOf AlignSelectedMode5Clicked
+        AddHandler Button01.Click, AddressOf AlignLeftsClicked
+        AddHandler Button02.Click, AddressOf AlignCentersClicked
+        AddHandler Button03.Click, AddressOf AlignRightsClicked
+        AddHandler Button04.Click, AddressOf AlignTopsClicked
+        AddHandler Button05.Click, AddressOf AlignMiddlesClicked
+        AddHandler Button06.Click, AddressOf AlignBottomsClicked
 
         Me.MainMenu.Location = New Point(0, 0)
         Me.ToolStrip02.Location = New Point(0, Me.MainMenu.Bottom)

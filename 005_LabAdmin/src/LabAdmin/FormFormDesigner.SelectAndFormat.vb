@@ -45,75 +45,75 @@ Partial Public Class FormFormDesigner
         Designer.SelectItems(FormDesigner.ItemsSelectionMode.ByFieldType, CType(sender, ToolStripItem).Tag.GetType)
     End Sub
 
-    Private Sub AlignSelectedMode0Clicked(sender As Object, e As EventArgs)
+    Private Sub AlignLeftsClicked(sender As Object, e As EventArgs)
         Designer.AlignSelected(FormDesigner.ItemsFormatMode.Lefts)
     End Sub
 
-    Private Sub AlignSelectedMode1Clicked(sender As Object, e As EventArgs)
+    Private Sub AlignCentersClicked(sender As Object, e As EventArgs)
         Designer.AlignSelected(FormDesigner.ItemsFormatMode.Centers)
     End Sub
 
-    Private Sub AlignSelectedMode2Clicked(sender As Object, e As EventArgs)
+    Private Sub AlignRightsClicked(sender As Object, e As EventArgs)
         Designer.AlignSelected(FormDesigner.ItemsFormatMode.Rights)
     End Sub
 
-    Private Sub AlignSelectedMode3Clicked(sender As Object, e As EventArgs)
+    Private Sub AlignTopsClicked(sender As Object, e As EventArgs)
         Designer.AlignSelected(FormDesigner.ItemsFormatMode.Tops)
     End Sub
 
-    Private Sub AlignSelectedMode4Clicked(sender As Object, e As EventArgs)
+    Private Sub AlignMiddlesClicked(sender As Object, e As EventArgs)
         Designer.AlignSelected(FormDesigner.ItemsFormatMode.Middles)
     End Sub
 
-    Private Sub AlignSelectedMode5Clicked(sender As Object, e As EventArgs)
+    Private Sub AlignBottomsClicked(sender As Object, e As EventArgs)
         Designer.AlignSelected(FormDesigner.ItemsFormatMode.Bottoms)
     End Sub
 
-    Private Sub AlignSelectedMode6Clicked(sender As Object, e As EventArgs)
+    Private Sub MakeSameWidthClicked(sender As Object, e As EventArgs)
         Designer.AlignSelected(FormDesigner.ItemsFormatMode.SameWidth)
     End Sub
 
-    Private Sub AlignSelectedMode7Clicked(sender As Object, e As EventArgs)
+    Private Sub MakeSameHeightClicked(sender As Object, e As EventArgs)
         Designer.AlignSelected(FormDesigner.ItemsFormatMode.SameHeight)
     End Sub
 
-    Private Sub AlignSelectedMode8Clicked(sender As Object, e As EventArgs)
+    Private Sub MakeSameWidthAndHeightClicked(sender As Object, e As EventArgs)
         Designer.AlignSelected(FormDesigner.ItemsFormatMode.SameWidthAndHeight)
     End Sub
 
-    Private Sub AlignSelectedMode9Clicked(sender As Object, e As EventArgs)
+    Private Sub HorizontalMakeEqualClicked(sender As Object, e As EventArgs)
         Designer.AlignSelected(FormDesigner.ItemsFormatMode.HorizontalMakeEqual)
     End Sub
 
-    Private Sub AlignSelectedMode10Clicked(sender As Object, e As EventArgs)
+    Private Sub HorizontalIncreaseClicked(sender As Object, e As EventArgs)
         Designer.AlignSelected(FormDesigner.ItemsFormatMode.HorizontalIncrease)
     End Sub
 
-    Private Sub AlignSelectedMode11Clicked(sender As Object, e As EventArgs)
+    Private Sub HorizontalDecreaseClicked(sender As Object, e As EventArgs)
         Designer.AlignSelected(FormDesigner.ItemsFormatMode.HorizontalDecrease)
     End Sub
 
-    Private Sub AlignSelectedMode12Clicked(sender As Object, e As EventArgs)
+    Private Sub HorizontalRemoveClicked(sender As Object, e As EventArgs)
         Designer.AlignSelected(FormDesigner.ItemsFormatMode.HorizontalRemove)
     End Sub
 
-    Private Sub AlignSelectedMode13Clicked(sender As Object, e As EventArgs)
+    Private Sub VerticalMakeEqualClicked(sender As Object, e As EventArgs)
         Designer.AlignSelected(FormDesigner.ItemsFormatMode.VerticalMakeEqual)
     End Sub
 
-    Private Sub AlignSelectedMode14Clicked(sender As Object, e As EventArgs)
+    Private Sub VerticalIncreaseClicked(sender As Object, e As EventArgs)
         Designer.AlignSelected(FormDesigner.ItemsFormatMode.VerticalIncrease)
     End Sub
 
-    Private Sub AlignSelectedMode15Clicked(sender As Object, e As EventArgs)
+    Private Sub VerticalDecreaseClicked(sender As Object, e As EventArgs)
         Designer.AlignSelected(FormDesigner.ItemsFormatMode.VerticalDecrease)
     End Sub
 
-    Private Sub AlignSelectedMode16Clicked(sender As Object, e As EventArgs)
+    Private Sub VerticalRemoveClicked(sender As Object, e As EventArgs)
         Designer.AlignSelected(FormDesigner.ItemsFormatMode.VerticalRemove)
     End Sub
 
-    Private Sub AlignSelectedMode17Clicked(sender As Object, e As EventArgs)
+    Private Sub AutoValuePaddingClicked(sender As Object, e As EventArgs)
         Designer.AlignSelected(FormDesigner.ItemsFormatMode.AutoValuePadding)
     End Sub
 
