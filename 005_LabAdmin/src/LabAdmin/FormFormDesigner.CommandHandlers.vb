@@ -231,55 +231,55 @@ Partial Public Class FormFormDesigner
         SaveProjectAs(True)
     End Sub
 
-    Private Sub HandleEditOperation0Click(sender As Object, e As EventArgs)
-        RunEditOperation0()
+    Private Sub HandleEditUndoClick(sender As Object, e As EventArgs)
+        EditUndo()
     End Sub
 
-    Private Sub RunEditOperation0()
+    Private Sub EditUndo()
         Designer.EditSelected(LabEngine.FormDesigner.EditOperation.Undo)
         ' Undo puts a copy of a history entry into the designer without notice, so the window
         ' follows it like a newly opened project.
         Project = Designer.Project
     End Sub
 
-    Private Sub HandleEditOperation1Click(sender As Object, e As EventArgs)
-        RunEditOperation1()
+    Private Sub HandleEditRedoClick(sender As Object, e As EventArgs)
+        EditRedo()
     End Sub
 
-    Private Sub RunEditOperation1()
+    Private Sub EditRedo()
         Designer.EditSelected(LabEngine.FormDesigner.EditOperation.Redo)
         Project = Designer.Project
     End Sub
 
-    Private Sub HandleEditOperation2Click(sender As Object, e As EventArgs)
-        RunEditOperation2()
+    Private Sub HandleEditCutClick(sender As Object, e As EventArgs)
+        EditCut()
     End Sub
 
-    Private Sub RunEditOperation2()
+    Private Sub EditCut()
         Designer.EditSelected(LabEngine.FormDesigner.EditOperation.Cut)
     End Sub
 
-    Private Sub HandleEditOperation3Click(sender As Object, e As EventArgs)
-        RunEditOperation3()
+    Private Sub HandleEditCopyClick(sender As Object, e As EventArgs)
+        EditCopy()
     End Sub
 
-    Private Sub RunEditOperation3()
+    Private Sub EditCopy()
         Designer.EditSelected(LabEngine.FormDesigner.EditOperation.Copy)
     End Sub
 
-    Private Sub HandleEditOperation4Click(sender As Object, e As EventArgs)
-        RunEditOperation4()
+    Private Sub HandleEditPasteClick(sender As Object, e As EventArgs)
+        EditPaste()
     End Sub
 
-    Private Sub RunEditOperation4()
+    Private Sub EditPaste()
         Designer.EditSelected(LabEngine.FormDesigner.EditOperation.Paste)
     End Sub
 
-    Private Sub HandleEditOperation5Click(sender As Object, e As EventArgs)
-        RunEditOperation5()
+    Private Sub HandleEditDeleteClick(sender As Object, e As EventArgs)
+        EditDelete()
     End Sub
 
-    Private Sub RunEditOperation5()
+    Private Sub EditDelete()
         Designer.EditSelected(LabEngine.FormDesigner.EditOperation.Delete)
     End Sub
 

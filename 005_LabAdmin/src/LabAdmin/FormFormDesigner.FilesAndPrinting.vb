@@ -174,12 +174,12 @@ Partial Public Class FormFormDesigner
         AddHandler MenuItem03.Click, AddressOf HandleFileOpenClick
         AddHandler MenuItem04.Click, AddressOf HandleFileSaveClick
         AddHandler MenuItem05.Click, AddressOf HandleFileSaveAsClick
-        AddHandler MenuItem08.Click, AddressOf HandleEditOperation0Click
-        AddHandler MenuItem09.Click, AddressOf HandleEditOperation1Click
-        AddHandler MenuItem10.Click, AddressOf HandleEditOperation2Click
-        AddHandler MenuItem11.Click, AddressOf HandleEditOperation3Click
-        AddHandler MenuItem12.Click, AddressOf HandleEditOperation4Click
-        AddHandler MenuItem13.Click, AddressOf HandleEditOperation5Click
+        AddHandler MenuItem08.Click, AddressOf HandleEditUndoClick
+        AddHandler MenuItem09.Click, AddressOf HandleEditRedoClick
+        AddHandler MenuItem10.Click, AddressOf HandleEditCutClick
+        AddHandler MenuItem11.Click, AddressOf HandleEditCopyClick
+        AddHandler MenuItem12.Click, AddressOf HandleEditPasteClick
+        AddHandler MenuItem13.Click, AddressOf HandleEditDeleteClick
         AddHandler CreateLinkToolStripMenuItem.Click, AddressOf HandleLinkClick
         AddHandler UnlinkToolStripMenuItem.Click, AddressOf HandleUnlinkClick
 
@@ -236,11 +236,11 @@ Partial Public Class FormFormDesigner
         AddHandler Button09.Click, AddressOf HandleFileSaveClick
         AddHandler Button10.Click, AddressOf HandleFileSaveAsClick
         AddHandler ToolStripButtonFileRun.Click, AddressOf SetRunModeClicked
-        AddHandler Button14.Click, AddressOf HandleEditOperation0Click
-        AddHandler Button15.Click, AddressOf HandleEditOperation1Click
-        AddHandler Button11.Click, AddressOf HandleEditOperation2Click
-        AddHandler Button12.Click, AddressOf HandleEditOperation3Click
-        AddHandler Button13.Click, AddressOf HandleEditOperation4Click
+        AddHandler Button14.Click, AddressOf HandleEditUndoClick
+        AddHandler Button15.Click, AddressOf HandleEditRedoClick
+        AddHandler Button11.Click, AddressOf HandleEditCutClick
+        AddHandler Button12.Click, AddressOf HandleEditCopyClick
+        AddHandler Button13.Click, AddressOf HandleEditPasteClick
         AddHandler Button01.Click, AddressOf AlignLeftsClicked
         AddHandler Button02.Click, AddressOf AlignCentersClicked
         AddHandler Button03.Click, AddressOf AlignRightsClicked
