@@ -57,7 +57,7 @@ Public Class LabAdminDesignerTests
                 Member(Of ToolStripMenuItem)(f, "_MenuItem09").PerformClick()
                 Assert.Same(designer.Project, Member(Of LabEngine.ProjectPrinter)(f, "_projectPrinter").Project)
                 ' File > Save writes the layout into the stored form.
-                Member(Of ToolStripMenuItem)(f, "_MenuItem04").PerformClick()
+                Member(Of ToolStripMenuItem)(f, "_SaveMenuItem").PerformClick()
                 Assert.Equal(1, saved)
                 Assert.Equal(2, Project.FromByteArray(db, stored.data, True, True).Fields.Count)
                 ' File > Page setup: Landscape chosen in the dialog turns the designed page.
@@ -65,7 +65,7 @@ Public Class LabAdminDesignerTests
                              CType(d.Controls.Find("radio_landscape", True)(0), RadioButton).Checked = True
                              d.AcceptButton.PerformClick()
                          End Sub)
-                Member(Of ToolStripMenuItem)(f, "_MenuItem15").PerformClick()
+                Member(Of ToolStripMenuItem)(f, "_PageSetupMenuItem").PerformClick()
                 Assert.True(designer.Project.Size.Width > designer.Project.Size.Height)
                 ' File > Save as exports a copy of the stored form, which stays unsaved until File > Save.
                 Dim copy = IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString & ".lab")
@@ -73,7 +73,7 @@ Public Class LabAdminDesignerTests
                              d.Controls.OfType(Of ComboBox).First(Function(c) c.Text = "Blood").Text = copy
                              d.AcceptButton.PerformClick()
                          End Sub)
-                Member(Of ToolStripMenuItem)(f, "_MenuItem05").PerformClick()
+                Member(Of ToolStripMenuItem)(f, "_SaveAsMenuItem").PerformClick()
                 Assert.True(IO.File.Exists(copy) AndAlso designer.Project.HasChanged)
                 IO.File.Delete(copy)
                 ' Edit > Delete on one part of a two-part field: the field's node in the tree loses that part's node.
@@ -87,14 +87,14 @@ Public Class LabAdminDesignerTests
                 Member(Of ToolStripMenuItem)(f, "_MenuItem13").PerformClick()
                 Pump(0.5)
                 Assert.Equal(1, Member(Of TreeView)(f, "_FileTree").Nodes.Cast(Of TreeNode).Single(Function(n) n.Tag Is two).Nodes.Count)
-                Member(Of ToolStripMenuItem)(f, "_MenuItem04").PerformClick()
+                Member(Of ToolStripMenuItem)(f, "_SaveMenuItem").PerformClick()
                 ' File > Print after File > Print preview (closed here once it is shown) reaches the printer.
                 Dim closer As New Timer With {.Interval = 1500, .Enabled = True}
                 AddHandler closer.Tick, Sub()
                                             closer.Stop()
                                             Application.OpenForms.OfType(Of LabAdmin.DesignerPrintPreviewDialog).Single.Close()
                                         End Sub
-                Member(Of ToolStripMenuItem)(f, "_MenuItem14").PerformClick()
+                Member(Of ToolStripMenuItem)(f, "_PrintPreviewMenuItem").PerformClick()
                 Member(Of LabEngine.ProjectPrinter)(f, "_projectPrinter").PrinterSettings.PrinterName = "PDF"
                 Dim pdfDir = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
                 Dim before = If(IO.Directory.Exists(pdfDir), IO.Directory.GetFiles(pdfDir).Length, 0)
@@ -110,7 +110,7 @@ Public Class LabAdminDesignerTests
                 Pump(1)
                 ' Nothing unsaved, so New asks nothing.
                 Member(Of FormDesigner)(f, "_Designer").Project.HasChanged = False
-                Member(Of ToolStripMenuItem)(f, "_MenuItem02").PerformClick()
+                Member(Of ToolStripMenuItem)(f, "_NewMenuItem").PerformClick()
                 Assert.Same(Member(Of FormDesigner)(f, "_Designer").Project, Member(Of LabEngine.ProjectPrinter)(f, "_projectPrinter").Project)
                 ' The title follows too: the old form's name is gone.
                 Assert.DoesNotContain("Old", f.Text)

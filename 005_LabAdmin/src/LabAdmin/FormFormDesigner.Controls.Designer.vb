@@ -5,15 +5,15 @@ Partial Class FormFormDesigner
     Friend WithEvents Inspector As System.Windows.Forms.PropertyGrid
     Friend WithEvents Designer As LabEngine.FormDesigner
     Friend WithEvents MainMenu As System.Windows.Forms.MenuStrip
-    Friend WithEvents MenuItem01 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents MenuItem02 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FileMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NewMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Separator01 As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents MenuItem03 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Separator02 As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents MenuItem04 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents MenuItem05 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveAsMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Separator03 As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents MenuItem06 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CloseMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStrip01 As System.Windows.Forms.ToolStrip
     Friend WithEvents Button01 As System.Windows.Forms.ToolStripButton
     Friend WithEvents Button02 As System.Windows.Forms.ToolStripButton
@@ -49,9 +49,9 @@ Partial Class FormFormDesigner
     Friend WithEvents Separator07 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents Separator08 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents FileTree As System.Windows.Forms.TreeView
-    Friend WithEvents MenuItem14 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PrintPreviewMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Separator09 As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents MenuItem15 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PageSetupMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuItem16 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuItem17 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuItem18 As System.Windows.Forms.ToolStripMenuItem

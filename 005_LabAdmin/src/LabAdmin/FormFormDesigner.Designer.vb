@@ -11,19 +11,19 @@ Partial Class FormFormDesigner
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FormFormDesigner))
         Me.Inspector = New System.Windows.Forms.PropertyGrid()
         Me.MainMenu = New System.Windows.Forms.MenuStrip()
-        Me.MenuItem01 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MenuItem02 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.FileMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.NewMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.Separator01 = New System.Windows.Forms.ToolStripSeparator()
-        Me.MenuItem03 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.OpenMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.Separator02 = New System.Windows.Forms.ToolStripSeparator()
-        Me.MenuItem04 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MenuItem05 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.SaveMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.SaveAsMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.Separator03 = New System.Windows.Forms.ToolStripSeparator()
         Me.PrintToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MenuItem14 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MenuItem15 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.PrintPreviewMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.PageSetupMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.Separator09 = New System.Windows.Forms.ToolStripSeparator()
-        Me.MenuItem06 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.CloseMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem07 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem08 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem09 = New System.Windows.Forms.ToolStripMenuItem()
@@ -156,56 +156,56 @@ Partial Class FormFormDesigner
         '
         Me.MainMenu.Dock = System.Windows.Forms.DockStyle.None
         Me.MainMenu.GripStyle = System.Windows.Forms.ToolStripGripStyle.Visible
-        Me.MainMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem01, Me.MenuItem07, Me.ViewMenu, Me.MenuItem30, Me.MenuItem16, Me.HelpMenu})
+        Me.MainMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FileMenu, Me.MenuItem07, Me.ViewMenu, Me.MenuItem30, Me.MenuItem16, Me.HelpMenu})
         Me.MainMenu.Location = New System.Drawing.Point(0, 0)
         Me.MainMenu.Name = "MenuStrip"
         Me.MainMenu.Size = New System.Drawing.Size(1001, 24)
         Me.MainMenu.TabIndex = 4
         Me.MainMenu.Text = "MenuStrip1"
         '
-        'MenuItem01
+        'FileMenu
         '
-        Me.MenuItem01.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem02, Me.Separator01, Me.MenuItem03, Me.Separator02, Me.MenuItem04, Me.MenuItem05, Me.Separator03, Me.PrintToolStripMenuItem, Me.MenuItem14, Me.MenuItem15, Me.Separator09, Me.MenuItem06})
-        Me.MenuItem01.Name = "FileToolStripMenuItem"
-        Me.MenuItem01.Size = New System.Drawing.Size(39, 20)
-        Me.MenuItem01.Text = "File"
+        Me.FileMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NewMenuItem, Me.Separator01, Me.OpenMenuItem, Me.Separator02, Me.SaveMenuItem, Me.SaveAsMenuItem, Me.Separator03, Me.PrintToolStripMenuItem, Me.PrintPreviewMenuItem, Me.PageSetupMenuItem, Me.Separator09, Me.CloseMenuItem})
+        Me.FileMenu.Name = "FileToolStripMenuItem"
+        Me.FileMenu.Size = New System.Drawing.Size(39, 20)
+        Me.FileMenu.Text = "File"
         '
-        'MenuItem02
+        'NewMenuItem
         '
-        Me.MenuItem02.Name = "NewToolStripMenuItem"
-        Me.MenuItem02.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.N), System.Windows.Forms.Keys)
-        Me.MenuItem02.Size = New System.Drawing.Size(154, 22)
-        Me.MenuItem02.Text = "New"
+        Me.NewMenuItem.Name = "NewToolStripMenuItem"
+        Me.NewMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.N), System.Windows.Forms.Keys)
+        Me.NewMenuItem.Size = New System.Drawing.Size(154, 22)
+        Me.NewMenuItem.Text = "New"
         '
         'Separator01
         '
         Me.Separator01.Name = "ToolStripSeparator14"
         Me.Separator01.Size = New System.Drawing.Size(151, 6)
         '
-        'MenuItem03
+        'OpenMenuItem
         '
-        Me.MenuItem03.Name = "OpenToolStripMenuItem"
-        Me.MenuItem03.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.O), System.Windows.Forms.Keys)
-        Me.MenuItem03.Size = New System.Drawing.Size(154, 22)
-        Me.MenuItem03.Text = "Open"
+        Me.OpenMenuItem.Name = "OpenToolStripMenuItem"
+        Me.OpenMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.O), System.Windows.Forms.Keys)
+        Me.OpenMenuItem.Size = New System.Drawing.Size(154, 22)
+        Me.OpenMenuItem.Text = "Open"
         '
         'Separator02
         '
         Me.Separator02.Name = "ToolStripSeparator6"
         Me.Separator02.Size = New System.Drawing.Size(151, 6)
         '
-        'MenuItem04
+        'SaveMenuItem
         '
-        Me.MenuItem04.Name = "SaveToolStripMenuItem"
-        Me.MenuItem04.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.S), System.Windows.Forms.Keys)
-        Me.MenuItem04.Size = New System.Drawing.Size(154, 22)
-        Me.MenuItem04.Text = "Save"
+        Me.SaveMenuItem.Name = "SaveToolStripMenuItem"
+        Me.SaveMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.S), System.Windows.Forms.Keys)
+        Me.SaveMenuItem.Size = New System.Drawing.Size(154, 22)
+        Me.SaveMenuItem.Text = "Save"
         '
-        'MenuItem05
+        'SaveAsMenuItem
         '
-        Me.MenuItem05.Name = "SaveAsToolStripMenuItem"
-        Me.MenuItem05.Size = New System.Drawing.Size(154, 22)
-        Me.MenuItem05.Text = "Save As.."
+        Me.SaveAsMenuItem.Name = "SaveAsToolStripMenuItem"
+        Me.SaveAsMenuItem.Size = New System.Drawing.Size(154, 22)
+        Me.SaveAsMenuItem.Text = "Save As.."
         '
         'Separator03
         '
@@ -219,28 +219,28 @@ Partial Class FormFormDesigner
         Me.PrintToolStripMenuItem.Size = New System.Drawing.Size(154, 22)
         Me.PrintToolStripMenuItem.Text = "Print.."
         '
-        'MenuItem14
+        'PrintPreviewMenuItem
         '
-        Me.MenuItem14.Name = EncodedStrings.ReadString(7201)
-        Me.MenuItem14.Size = New System.Drawing.Size(154, 22)
-        Me.MenuItem14.Text = EncodedStrings.ReadString(7260)
+        Me.PrintPreviewMenuItem.Name = EncodedStrings.ReadString(7201)
+        Me.PrintPreviewMenuItem.Size = New System.Drawing.Size(154, 22)
+        Me.PrintPreviewMenuItem.Text = EncodedStrings.ReadString(7260)
         '
-        'MenuItem15
+        'PageSetupMenuItem
         '
-        Me.MenuItem15.Name = EncodedStrings.ReadString(7293)
-        Me.MenuItem15.Size = New System.Drawing.Size(154, 22)
-        Me.MenuItem15.Text = EncodedStrings.ReadString(7346)
+        Me.PageSetupMenuItem.Name = EncodedStrings.ReadString(7293)
+        Me.PageSetupMenuItem.Size = New System.Drawing.Size(154, 22)
+        Me.PageSetupMenuItem.Text = EncodedStrings.ReadString(7346)
         '
         'Separator09
         '
         Me.Separator09.Name = EncodedStrings.ReadString(7373)
         Me.Separator09.Size = New System.Drawing.Size(151, 6)
         '
-        'MenuItem06
+        'CloseMenuItem
         '
-        Me.MenuItem06.Name = "CloseToolStripMenuItem"
-        Me.MenuItem06.Size = New System.Drawing.Size(154, 22)
-        Me.MenuItem06.Text = "Close Form"
+        Me.CloseMenuItem.Name = "CloseToolStripMenuItem"
+        Me.CloseMenuItem.Size = New System.Drawing.Size(154, 22)
+        Me.CloseMenuItem.Text = "Close Form"
         '
         'MenuItem07
         '

@@ -169,11 +169,11 @@ Partial Public Class FormFormDesigner
         AddHandler Designer.MouseUp, AddressOf HandleDesignerMouseUp
         AddHandler Designer.ModeChanged, AddressOf HandleDesignerModeChanged
 
-        AddHandler MenuItem06.Click, AddressOf HandleCloseClick
-        AddHandler MenuItem02.Click, AddressOf HandleFileNewClick
-        AddHandler MenuItem03.Click, AddressOf HandleFileOpenClick
-        AddHandler MenuItem04.Click, AddressOf HandleFileSaveClick
-        AddHandler MenuItem05.Click, AddressOf HandleFileSaveAsClick
+        AddHandler CloseMenuItem.Click, AddressOf HandleCloseClick
+        AddHandler NewMenuItem.Click, AddressOf HandleFileNewClick
+        AddHandler OpenMenuItem.Click, AddressOf HandleFileOpenClick
+        AddHandler SaveMenuItem.Click, AddressOf HandleFileSaveClick
+        AddHandler SaveAsMenuItem.Click, AddressOf HandleFileSaveAsClick
         AddHandler MenuItem08.Click, AddressOf HandleEditUndoClick
         AddHandler MenuItem09.Click, AddressOf HandleEditRedoClick
         AddHandler MenuItem10.Click, AddressOf HandleEditCutClick
@@ -279,7 +279,7 @@ Partial Public Class FormFormDesigner
             Designer.SelectItem(CType(e.Node.Tag, BaseItem))
         End If
     End Sub
-    Private Sub OnPrintPreviewClicked(sender As System.Object, e As System.EventArgs) Handles MenuItem14.Click
+    Private Sub OnPrintPreviewClicked(sender As System.Object, e As System.EventArgs) Handles PrintPreviewMenuItem.Click
         Try
             Using dlg As New DesignerPrintPreviewDialog()
                 dlg.ShowInTaskbar = False
@@ -292,7 +292,7 @@ Partial Public Class FormFormDesigner
         End Try
         Designer.Invalidate()
     End Sub
-    Private Sub OnPageSetupClicked(sender As System.Object, e As System.EventArgs) Handles MenuItem15.Click
+    Private Sub OnPageSetupClicked(sender As System.Object, e As System.EventArgs) Handles PageSetupMenuItem.Click
         Try
             Using dlg As New PageSetupDialog()
                 dlg.Document = _projectPrinter

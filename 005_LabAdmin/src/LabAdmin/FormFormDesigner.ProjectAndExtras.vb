@@ -141,9 +141,9 @@ Partial Public Class FormFormDesigner
     Public Property Form() As LabEngine.form
         Set(ByVal value As LabEngine.form)
             _form = value
-            MenuItem02.Enabled = False
-            MenuItem05.Text = EncodedStrings.ReadString(13116)
-            MenuItem03.Text = EncodedStrings.ReadString(13135)
+            NewMenuItem.Enabled = False
+            SaveAsMenuItem.Text = EncodedStrings.ReadString(13116)
+            OpenMenuItem.Text = EncodedStrings.ReadString(13135)
             Button07.Enabled = False
             Button10.ToolTipText = EncodedStrings.ReadString(13154)
             Button08.Text = EncodedStrings.ReadString(13167)
