@@ -53,8 +53,8 @@ Public Class LabAdminDesignerTests
                 Member(Of ToolStripMenuItem)(f, "_MenuItem20").PerformClick()
                 Assert.Equal(types(0).Location.X + types(0).Size.Width, types(1).Location.X + types(1).Size.Width)
                 ' Edit > Undo and Redo (Ctrl+Z, Ctrl+Y) put another project into the designer: the printer follows it.
-                Member(Of ToolStripMenuItem)(f, "_MenuItem08").PerformClick()
-                Member(Of ToolStripMenuItem)(f, "_MenuItem09").PerformClick()
+                Member(Of ToolStripMenuItem)(f, "_UndoMenuItem").PerformClick()
+                Member(Of ToolStripMenuItem)(f, "_RedoMenuItem").PerformClick()
                 Assert.Same(designer.Project, Member(Of LabEngine.ProjectPrinter)(f, "_projectPrinter").Project)
                 ' File > Save writes the layout into the stored form.
                 Member(Of ToolStripMenuItem)(f, "_SaveMenuItem").PerformClick()

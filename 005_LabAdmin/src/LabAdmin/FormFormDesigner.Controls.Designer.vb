@@ -33,8 +33,8 @@ Partial Class FormFormDesigner
     Friend WithEvents Button09 As System.Windows.Forms.ToolStripButton
     Friend WithEvents Button10 As System.Windows.Forms.ToolStripButton
     Friend WithEvents MenuItem07 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents MenuItem08 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents MenuItem09 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UndoMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RedoMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Separator06 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents MenuItem10 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuItem11 As System.Windows.Forms.ToolStripMenuItem

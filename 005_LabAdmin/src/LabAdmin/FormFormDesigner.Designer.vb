@@ -25,8 +25,8 @@ Partial Class FormFormDesigner
         Me.Separator09 = New System.Windows.Forms.ToolStripSeparator()
         Me.CloseMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem07 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MenuItem08 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MenuItem09 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.UndoMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.RedoMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.Separator06 = New System.Windows.Forms.ToolStripSeparator()
         Me.MenuItem10 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem11 = New System.Windows.Forms.ToolStripMenuItem()
@@ -244,24 +244,24 @@ Partial Class FormFormDesigner
         '
         'MenuItem07
         '
-        Me.MenuItem07.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem08, Me.MenuItem09, Me.Separator06, Me.MenuItem10, Me.MenuItem11, Me.MenuItem12, Me.Separator08, Me.MenuItem13, Me.Separator10, Me.SearchReplaceToolStripMenuItem, Me.Separator11, Me.CreateLinkToolStripMenuItem, Me.UnlinkToolStripMenuItem, Me.Separator12, Me.InsertTemplateToolStripMenuItem})
+        Me.MenuItem07.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.UndoMenuItem, Me.RedoMenuItem, Me.Separator06, Me.MenuItem10, Me.MenuItem11, Me.MenuItem12, Me.Separator08, Me.MenuItem13, Me.Separator10, Me.SearchReplaceToolStripMenuItem, Me.Separator11, Me.CreateLinkToolStripMenuItem, Me.UnlinkToolStripMenuItem, Me.Separator12, Me.InsertTemplateToolStripMenuItem})
         Me.MenuItem07.Name = "EditToolStripMenuItem"
         Me.MenuItem07.Size = New System.Drawing.Size(39, 20)
         Me.MenuItem07.Text = "Edit"
         '
-        'MenuItem08
+        'UndoMenuItem
         '
-        Me.MenuItem08.Name = "UndoToolStripMenuItem"
-        Me.MenuItem08.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Z), System.Windows.Forms.Keys)
-        Me.MenuItem08.Size = New System.Drawing.Size(214, 22)
-        Me.MenuItem08.Text = "Undo"
+        Me.UndoMenuItem.Name = "UndoToolStripMenuItem"
+        Me.UndoMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Z), System.Windows.Forms.Keys)
+        Me.UndoMenuItem.Size = New System.Drawing.Size(214, 22)
+        Me.UndoMenuItem.Text = "Undo"
         '
-        'MenuItem09
+        'RedoMenuItem
         '
-        Me.MenuItem09.Name = "RedoToolStripMenuItem"
-        Me.MenuItem09.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Y), System.Windows.Forms.Keys)
-        Me.MenuItem09.Size = New System.Drawing.Size(214, 22)
-        Me.MenuItem09.Text = "Redo"
+        Me.RedoMenuItem.Name = "RedoToolStripMenuItem"
+        Me.RedoMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Y), System.Windows.Forms.Keys)
+        Me.RedoMenuItem.Size = New System.Drawing.Size(214, 22)
+        Me.RedoMenuItem.Text = "Redo"
         '
         'Separator06
         '

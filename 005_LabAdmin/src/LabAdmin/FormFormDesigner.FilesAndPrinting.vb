@@ -43,8 +43,8 @@ Partial Public Class FormFormDesigner
             Inspector.SelectedObjects = Designer.SelectedItems.ToArray
         End If
         RefreshItemList()
-        Me.MenuItem08.Enabled = Designer.CanUndo
-        Me.MenuItem09.Enabled = Designer.CanRedo
+        Me.UndoMenuItem.Enabled = Designer.CanUndo
+        Me.RedoMenuItem.Enabled = Designer.CanRedo
         Me.Button14.Enabled = Designer.CanUndo
         Me.Button15.Enabled = Designer.CanRedo
         RestartFieldTreeTimer()
@@ -174,8 +174,8 @@ Partial Public Class FormFormDesigner
         AddHandler OpenMenuItem.Click, AddressOf HandleFileOpenClick
         AddHandler SaveMenuItem.Click, AddressOf HandleFileSaveClick
         AddHandler SaveAsMenuItem.Click, AddressOf HandleFileSaveAsClick
-        AddHandler MenuItem08.Click, AddressOf HandleEditUndoClick
-        AddHandler MenuItem09.Click, AddressOf HandleEditRedoClick
+        AddHandler UndoMenuItem.Click, AddressOf HandleEditUndoClick
+        AddHandler RedoMenuItem.Click, AddressOf HandleEditRedoClick
         AddHandler MenuItem10.Click, AddressOf HandleEditCutClick
         AddHandler MenuItem11.Click, AddressOf HandleEditCopyClick
         AddHandler MenuItem12.Click, AddressOf HandleEditPasteClick
