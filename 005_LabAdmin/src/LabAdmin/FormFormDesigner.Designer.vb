@@ -11,54 +11,54 @@ Partial Class FormFormDesigner
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FormFormDesigner))
         Me.Inspector = New System.Windows.Forms.PropertyGrid()
         Me.MainMenu = New System.Windows.Forms.MenuStrip()
-        Me.MenuItem01 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MenuItem02 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.FileMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.NewMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.Separator01 = New System.Windows.Forms.ToolStripSeparator()
-        Me.MenuItem03 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.OpenMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.Separator02 = New System.Windows.Forms.ToolStripSeparator()
-        Me.MenuItem04 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MenuItem05 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.SaveMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.SaveAsMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.Separator03 = New System.Windows.Forms.ToolStripSeparator()
         Me.PrintToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MenuItem14 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MenuItem15 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.PrintPreviewMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.PageSetupMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.Separator09 = New System.Windows.Forms.ToolStripSeparator()
-        Me.MenuItem06 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.CloseMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem07 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MenuItem08 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.MenuItem09 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.UndoMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.RedoMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.Separator06 = New System.Windows.Forms.ToolStripSeparator()
         Me.MenuItem10 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem11 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem12 = New System.Windows.Forms.ToolStripMenuItem()
         Me.Separator08 = New System.Windows.Forms.ToolStripSeparator()
         Me.MenuItem13 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.FileSeparator = New System.Windows.Forms.ToolStripSeparator()
+        Me.Separator10 = New System.Windows.Forms.ToolStripSeparator()
         Me.SearchReplaceToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.CheckSeparator = New System.Windows.Forms.ToolStripSeparator()
+        Me.Separator11 = New System.Windows.Forms.ToolStripSeparator()
         Me.CreateLinkToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.UnlinkToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ListSeparator = New System.Windows.Forms.ToolStripSeparator()
+        Me.Separator12 = New System.Windows.Forms.ToolStripSeparator()
         Me.InsertTemplateToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.DeleteMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.CopyMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ViewMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ZoomMenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.ZoomInToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ZoomOutToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ResetZoomToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.SelectSeparator = New System.Windows.Forms.ToolStripSeparator()
+        Me.Separator13 = New System.Windows.Forms.ToolStripSeparator()
         Me.GridToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.RulerToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.GuidesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.BuildSeparator = New System.Windows.Forms.ToolStripSeparator()
+        Me.Separator14 = New System.Windows.Forms.ToolStripSeparator()
         Me.SnapToGridToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.PrintSeparator = New System.Windows.Forms.ToolStripSeparator()
+        Me.Separator15 = New System.Windows.Forms.ToolStripSeparator()
         Me.ShowLinksToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem30 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem32 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem33 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem34 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem35 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.FileMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.FieldTypesMenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.FieldsTypesAllToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.FieldsTypesNoneToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.FieldsTypesInvertToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -75,21 +75,21 @@ Partial Class FormFormDesigner
         Me.MenuItem25 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem26 = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItem27 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolsSeparator = New System.Windows.Forms.ToolStripSeparator()
-        Me.ItemsMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ViewMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.HelpMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.AboutMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.SettingsMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ExtrasMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolsMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ExitMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.UndoMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.RedoMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.EditSeparator = New System.Windows.Forms.ToolStripSeparator()
+        Me.Separator16 = New System.Windows.Forms.ToolStripSeparator()
+        Me.HorizontalSpacingMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.HorizontalMakeEqualMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.HorizontalIncreaseMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.HorizontalDecreaseMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.HorizontalRemoveMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.VerticalSpacingMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.VerticalMakeEqualMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.VerticalIncreaseMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.VerticalDecreaseMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.VerticalRemoveMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Separator17 = New System.Windows.Forms.ToolStripSeparator()
         Me.MenuItem29 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.EditMenu = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ExportMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.HelpMenu = New System.Windows.Forms.ToolStripMenuItem()
+        Me.AboutMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStrip01 = New System.Windows.Forms.ToolStrip()
         Me.Button01 = New System.Windows.Forms.ToolStripButton()
         Me.Button02 = New System.Windows.Forms.ToolStripButton()
@@ -156,56 +156,56 @@ Partial Class FormFormDesigner
         '
         Me.MainMenu.Dock = System.Windows.Forms.DockStyle.None
         Me.MainMenu.GripStyle = System.Windows.Forms.ToolStripGripStyle.Visible
-        Me.MainMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem01, Me.MenuItem07, Me.DeleteMenu, Me.MenuItem30, Me.MenuItem16, Me.EditMenu})
+        Me.MainMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FileMenu, Me.MenuItem07, Me.ViewMenu, Me.MenuItem30, Me.MenuItem16, Me.HelpMenu})
         Me.MainMenu.Location = New System.Drawing.Point(0, 0)
         Me.MainMenu.Name = "MenuStrip"
         Me.MainMenu.Size = New System.Drawing.Size(1001, 24)
         Me.MainMenu.TabIndex = 4
         Me.MainMenu.Text = "MenuStrip1"
         '
-        'MenuItem01
+        'FileMenu
         '
-        Me.MenuItem01.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem02, Me.Separator01, Me.MenuItem03, Me.Separator02, Me.MenuItem04, Me.MenuItem05, Me.Separator03, Me.PrintToolStripMenuItem, Me.MenuItem14, Me.MenuItem15, Me.Separator09, Me.MenuItem06})
-        Me.MenuItem01.Name = "FileToolStripMenuItem"
-        Me.MenuItem01.Size = New System.Drawing.Size(39, 20)
-        Me.MenuItem01.Text = "File"
+        Me.FileMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NewMenuItem, Me.Separator01, Me.OpenMenuItem, Me.Separator02, Me.SaveMenuItem, Me.SaveAsMenuItem, Me.Separator03, Me.PrintToolStripMenuItem, Me.PrintPreviewMenuItem, Me.PageSetupMenuItem, Me.Separator09, Me.CloseMenuItem})
+        Me.FileMenu.Name = "FileToolStripMenuItem"
+        Me.FileMenu.Size = New System.Drawing.Size(39, 20)
+        Me.FileMenu.Text = "File"
         '
-        'MenuItem02
+        'NewMenuItem
         '
-        Me.MenuItem02.Name = "NewToolStripMenuItem"
-        Me.MenuItem02.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.N), System.Windows.Forms.Keys)
-        Me.MenuItem02.Size = New System.Drawing.Size(154, 22)
-        Me.MenuItem02.Text = "New"
+        Me.NewMenuItem.Name = "NewToolStripMenuItem"
+        Me.NewMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.N), System.Windows.Forms.Keys)
+        Me.NewMenuItem.Size = New System.Drawing.Size(154, 22)
+        Me.NewMenuItem.Text = "New"
         '
         'Separator01
         '
         Me.Separator01.Name = "ToolStripSeparator14"
         Me.Separator01.Size = New System.Drawing.Size(151, 6)
         '
-        'MenuItem03
+        'OpenMenuItem
         '
-        Me.MenuItem03.Name = "OpenToolStripMenuItem"
-        Me.MenuItem03.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.O), System.Windows.Forms.Keys)
-        Me.MenuItem03.Size = New System.Drawing.Size(154, 22)
-        Me.MenuItem03.Text = "Open"
+        Me.OpenMenuItem.Name = "OpenToolStripMenuItem"
+        Me.OpenMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.O), System.Windows.Forms.Keys)
+        Me.OpenMenuItem.Size = New System.Drawing.Size(154, 22)
+        Me.OpenMenuItem.Text = "Open"
         '
         'Separator02
         '
         Me.Separator02.Name = "ToolStripSeparator6"
         Me.Separator02.Size = New System.Drawing.Size(151, 6)
         '
-        'MenuItem04
+        'SaveMenuItem
         '
-        Me.MenuItem04.Name = "SaveToolStripMenuItem"
-        Me.MenuItem04.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.S), System.Windows.Forms.Keys)
-        Me.MenuItem04.Size = New System.Drawing.Size(154, 22)
-        Me.MenuItem04.Text = "Save"
+        Me.SaveMenuItem.Name = "SaveToolStripMenuItem"
+        Me.SaveMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.S), System.Windows.Forms.Keys)
+        Me.SaveMenuItem.Size = New System.Drawing.Size(154, 22)
+        Me.SaveMenuItem.Text = "Save"
         '
-        'MenuItem05
+        'SaveAsMenuItem
         '
-        Me.MenuItem05.Name = "SaveAsToolStripMenuItem"
-        Me.MenuItem05.Size = New System.Drawing.Size(154, 22)
-        Me.MenuItem05.Text = "Save As.."
+        Me.SaveAsMenuItem.Name = "SaveAsToolStripMenuItem"
+        Me.SaveAsMenuItem.Size = New System.Drawing.Size(154, 22)
+        Me.SaveAsMenuItem.Text = "Save As.."
         '
         'Separator03
         '
@@ -219,49 +219,49 @@ Partial Class FormFormDesigner
         Me.PrintToolStripMenuItem.Size = New System.Drawing.Size(154, 22)
         Me.PrintToolStripMenuItem.Text = "Print.."
         '
-        'MenuItem14
+        'PrintPreviewMenuItem
         '
-        Me.MenuItem14.Name = EncodedStrings.ReadString(7201)
-        Me.MenuItem14.Size = New System.Drawing.Size(154, 22)
-        Me.MenuItem14.Text = EncodedStrings.ReadString(7260)
+        Me.PrintPreviewMenuItem.Name = EncodedStrings.ReadString(7201)
+        Me.PrintPreviewMenuItem.Size = New System.Drawing.Size(154, 22)
+        Me.PrintPreviewMenuItem.Text = EncodedStrings.ReadString(7260)
         '
-        'MenuItem15
+        'PageSetupMenuItem
         '
-        Me.MenuItem15.Name = EncodedStrings.ReadString(7293)
-        Me.MenuItem15.Size = New System.Drawing.Size(154, 22)
-        Me.MenuItem15.Text = EncodedStrings.ReadString(7346)
+        Me.PageSetupMenuItem.Name = EncodedStrings.ReadString(7293)
+        Me.PageSetupMenuItem.Size = New System.Drawing.Size(154, 22)
+        Me.PageSetupMenuItem.Text = EncodedStrings.ReadString(7346)
         '
         'Separator09
         '
         Me.Separator09.Name = EncodedStrings.ReadString(7373)
         Me.Separator09.Size = New System.Drawing.Size(151, 6)
         '
-        'MenuItem06
+        'CloseMenuItem
         '
-        Me.MenuItem06.Name = "CloseToolStripMenuItem"
-        Me.MenuItem06.Size = New System.Drawing.Size(154, 22)
-        Me.MenuItem06.Text = "Close Form"
+        Me.CloseMenuItem.Name = "CloseToolStripMenuItem"
+        Me.CloseMenuItem.Size = New System.Drawing.Size(154, 22)
+        Me.CloseMenuItem.Text = "Close Form"
         '
         'MenuItem07
         '
-        Me.MenuItem07.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem08, Me.MenuItem09, Me.Separator06, Me.MenuItem10, Me.MenuItem11, Me.MenuItem12, Me.Separator08, Me.MenuItem13, Me.FileSeparator, Me.SearchReplaceToolStripMenuItem, Me.CheckSeparator, Me.CreateLinkToolStripMenuItem, Me.UnlinkToolStripMenuItem, Me.ListSeparator, Me.InsertTemplateToolStripMenuItem})
+        Me.MenuItem07.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.UndoMenuItem, Me.RedoMenuItem, Me.Separator06, Me.MenuItem10, Me.MenuItem11, Me.MenuItem12, Me.Separator08, Me.MenuItem13, Me.Separator10, Me.SearchReplaceToolStripMenuItem, Me.Separator11, Me.CreateLinkToolStripMenuItem, Me.UnlinkToolStripMenuItem, Me.Separator12, Me.InsertTemplateToolStripMenuItem})
         Me.MenuItem07.Name = "EditToolStripMenuItem"
         Me.MenuItem07.Size = New System.Drawing.Size(39, 20)
         Me.MenuItem07.Text = "Edit"
         '
-        'MenuItem08
+        'UndoMenuItem
         '
-        Me.MenuItem08.Name = "UndoToolStripMenuItem"
-        Me.MenuItem08.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Z), System.Windows.Forms.Keys)
-        Me.MenuItem08.Size = New System.Drawing.Size(214, 22)
-        Me.MenuItem08.Text = "Undo"
+        Me.UndoMenuItem.Name = "UndoToolStripMenuItem"
+        Me.UndoMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Z), System.Windows.Forms.Keys)
+        Me.UndoMenuItem.Size = New System.Drawing.Size(214, 22)
+        Me.UndoMenuItem.Text = "Undo"
         '
-        'MenuItem09
+        'RedoMenuItem
         '
-        Me.MenuItem09.Name = "RedoToolStripMenuItem"
-        Me.MenuItem09.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Y), System.Windows.Forms.Keys)
-        Me.MenuItem09.Size = New System.Drawing.Size(214, 22)
-        Me.MenuItem09.Text = "Redo"
+        Me.RedoMenuItem.Name = "RedoToolStripMenuItem"
+        Me.RedoMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Y), System.Windows.Forms.Keys)
+        Me.RedoMenuItem.Size = New System.Drawing.Size(214, 22)
+        Me.RedoMenuItem.Text = "Redo"
         '
         'Separator06
         '
@@ -301,10 +301,10 @@ Partial Class FormFormDesigner
         Me.MenuItem13.Size = New System.Drawing.Size(214, 22)
         Me.MenuItem13.Text = EncodedStrings.ReadString(1586)
         '
-        'FileSeparator
+        'Separator10
         '
-        Me.FileSeparator.Name = "ToolStripSeparator10"
-        Me.FileSeparator.Size = New System.Drawing.Size(211, 6)
+        Me.Separator10.Name = "ToolStripSeparator10"
+        Me.Separator10.Size = New System.Drawing.Size(211, 6)
         '
         'SearchReplaceToolStripMenuItem
         '
@@ -313,10 +313,10 @@ Partial Class FormFormDesigner
         Me.SearchReplaceToolStripMenuItem.Size = New System.Drawing.Size(214, 22)
         Me.SearchReplaceToolStripMenuItem.Text = EncodedStrings.ReadString(7842)
         '
-        'CheckSeparator
+        'Separator11
         '
-        Me.CheckSeparator.Name = EncodedStrings.ReadString(7881)
-        Me.CheckSeparator.Size = New System.Drawing.Size(211, 6)
+        Me.Separator11.Name = EncodedStrings.ReadString(7881)
+        Me.Separator11.Size = New System.Drawing.Size(211, 6)
         '
         'CreateLinkToolStripMenuItem
         '
@@ -331,10 +331,10 @@ Partial Class FormFormDesigner
         Me.UnlinkToolStripMenuItem.Size = New System.Drawing.Size(214, 22)
         Me.UnlinkToolStripMenuItem.Text = EncodedStrings.ReadString(8045)
         '
-        'ListSeparator
+        'Separator12
         '
-        Me.ListSeparator.Name = EncodedStrings.ReadString(8058)
-        Me.ListSeparator.Size = New System.Drawing.Size(211, 6)
+        Me.Separator12.Name = EncodedStrings.ReadString(8058)
+        Me.Separator12.Size = New System.Drawing.Size(211, 6)
         '
         'InsertTemplateToolStripMenuItem
         '
@@ -342,19 +342,19 @@ Partial Class FormFormDesigner
         Me.InsertTemplateToolStripMenuItem.Size = New System.Drawing.Size(214, 22)
         Me.InsertTemplateToolStripMenuItem.Text = EncodedStrings.ReadString(8160)
         '
-        'DeleteMenu
+        'ViewMenu
         '
-        Me.DeleteMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CopyMenu, Me.SelectSeparator, Me.GridToolStripMenuItem, Me.RulerToolStripMenuItem, Me.GuidesToolStripMenuItem, Me.BuildSeparator, Me.SnapToGridToolStripMenuItem, Me.PrintSeparator, Me.ShowLinksToolStripMenuItem})
-        Me.DeleteMenu.Name = "FormatToolStripMenuItem"
-        Me.DeleteMenu.Size = New System.Drawing.Size(46, 20)
-        Me.DeleteMenu.Text = EncodedStrings.ReadString(8234)
+        Me.ViewMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ZoomMenu, Me.Separator13, Me.GridToolStripMenuItem, Me.RulerToolStripMenuItem, Me.GuidesToolStripMenuItem, Me.Separator14, Me.SnapToGridToolStripMenuItem, Me.Separator15, Me.ShowLinksToolStripMenuItem})
+        Me.ViewMenu.Name = "FormatToolStripMenuItem"
+        Me.ViewMenu.Size = New System.Drawing.Size(46, 20)
+        Me.ViewMenu.Text = EncodedStrings.ReadString(8234)
         '
-        'CopyMenu
+        'ZoomMenu
         '
-        Me.CopyMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ZoomInToolStripMenuItem, Me.ZoomOutToolStripMenuItem, Me.ResetZoomToolStripMenuItem})
-        Me.CopyMenu.Name = EncodedStrings.ReadString(8243)
-        Me.CopyMenu.Size = New System.Drawing.Size(141, 22)
-        Me.CopyMenu.Text = EncodedStrings.ReadString(8286)
+        Me.ZoomMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ZoomInToolStripMenuItem, Me.ZoomOutToolStripMenuItem, Me.ResetZoomToolStripMenuItem})
+        Me.ZoomMenu.Name = EncodedStrings.ReadString(8243)
+        Me.ZoomMenu.Size = New System.Drawing.Size(141, 22)
+        Me.ZoomMenu.Text = EncodedStrings.ReadString(8286)
         '
         'ZoomInToolStripMenuItem
         '
@@ -374,10 +374,10 @@ Partial Class FormFormDesigner
         Me.ResetZoomToolStripMenuItem.Size = New System.Drawing.Size(128, 22)
         Me.ResetZoomToolStripMenuItem.Text = EncodedStrings.ReadString(8476)
         '
-        'SelectSeparator
+        'Separator13
         '
-        Me.SelectSeparator.Name = "ToolStripSeparator11"
-        Me.SelectSeparator.Size = New System.Drawing.Size(138, 6)
+        Me.Separator13.Name = "ToolStripSeparator11"
+        Me.Separator13.Size = New System.Drawing.Size(138, 6)
         '
         'GridToolStripMenuItem
         '
@@ -397,10 +397,10 @@ Partial Class FormFormDesigner
         Me.GuidesToolStripMenuItem.Size = New System.Drawing.Size(141, 22)
         Me.GuidesToolStripMenuItem.Text = EncodedStrings.ReadString(8681)
         '
-        'BuildSeparator
+        'Separator14
         '
-        Me.BuildSeparator.Name = "ToolStripSeparator12"
-        Me.BuildSeparator.Size = New System.Drawing.Size(138, 6)
+        Me.Separator14.Name = "ToolStripSeparator12"
+        Me.Separator14.Size = New System.Drawing.Size(138, 6)
         '
         'SnapToGridToolStripMenuItem
         '
@@ -408,10 +408,10 @@ Partial Class FormFormDesigner
         Me.SnapToGridToolStripMenuItem.Size = New System.Drawing.Size(141, 22)
         Me.SnapToGridToolStripMenuItem.Text = EncodedStrings.ReadString(8788)
         '
-        'PrintSeparator
+        'Separator15
         '
-        Me.PrintSeparator.Name = "ToolStripSeparator13"
-        Me.PrintSeparator.Size = New System.Drawing.Size(138, 6)
+        Me.Separator15.Name = "ToolStripSeparator13"
+        Me.Separator15.Size = New System.Drawing.Size(138, 6)
         '
         'ShowLinksToolStripMenuItem
         '
@@ -421,7 +421,7 @@ Partial Class FormFormDesigner
         '
         'MenuItem30
         '
-        Me.MenuItem30.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem32, Me.FileMenu, Me.MenuItem31})
+        Me.MenuItem30.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem32, Me.FieldTypesMenu, Me.MenuItem31})
         Me.MenuItem30.Name = "DocumentScreenToolStripMenuItem"
         Me.MenuItem30.Size = New System.Drawing.Size(54, 20)
         Me.MenuItem30.Text = "View"
@@ -452,12 +452,12 @@ Partial Class FormFormDesigner
         Me.MenuItem35.Size = New System.Drawing.Size(129, 22)
         Me.MenuItem35.Text = EncodedStrings.ReadString(9233)
         '
-        'FileMenu
+        'FieldTypesMenu
         '
-        Me.FileMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FieldsTypesAllToolStripMenuItem, Me.FieldsTypesNoneToolStripMenuItem, Me.FieldsTypesInvertToolStripMenuItem})
-        Me.FileMenu.Name = EncodedStrings.ReadString(9242)
-        Me.FileMenu.Size = New System.Drawing.Size(145, 22)
-        Me.FileMenu.Text = EncodedStrings.ReadString(9297)
+        Me.FieldTypesMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FieldsTypesAllToolStripMenuItem, Me.FieldsTypesNoneToolStripMenuItem, Me.FieldsTypesInvertToolStripMenuItem})
+        Me.FieldTypesMenu.Name = EncodedStrings.ReadString(9242)
+        Me.FieldTypesMenu.Size = New System.Drawing.Size(145, 22)
+        Me.FieldTypesMenu.Text = EncodedStrings.ReadString(9297)
         '
         'FieldsTypesAllToolStripMenuItem
         '
@@ -485,7 +485,7 @@ Partial Class FormFormDesigner
         '
         'MenuItem16
         '
-        Me.MenuItem16.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem17, Me.MenuItem24, Me.ToolsSeparator, Me.ItemsMenu, Me.ExtrasMenu, Me.EditSeparator, Me.MenuItem29})
+        Me.MenuItem16.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItem17, Me.MenuItem24, Me.Separator16, Me.HorizontalSpacingMenu, Me.VerticalSpacingMenu, Me.Separator17, Me.MenuItem29})
         Me.MenuItem16.Name = EncodedStrings.ReadString(9601)
         Me.MenuItem16.Size = New System.Drawing.Size(56, 20)
         Me.MenuItem16.Text = EncodedStrings.ReadString(9648)
@@ -558,77 +558,77 @@ Partial Class FormFormDesigner
         Me.MenuItem27.Size = New System.Drawing.Size(110, 22)
         Me.MenuItem27.Text = EncodedStrings.ReadString(10324)
         '
-        'ToolsSeparator
+        'Separator16
         '
-        Me.ToolsSeparator.Name = EncodedStrings.ReadString(10333)
-        Me.ToolsSeparator.Size = New System.Drawing.Size(177, 6)
+        Me.Separator16.Name = EncodedStrings.ReadString(10333)
+        Me.Separator16.Size = New System.Drawing.Size(177, 6)
         '
-        'ItemsMenu
+        'HorizontalSpacingMenu
         '
-        Me.ItemsMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ViewMenu, Me.HelpMenu, Me.AboutMenu, Me.SettingsMenu})
-        Me.ItemsMenu.Name = EncodedStrings.ReadString(10372)
-        Me.ItemsMenu.Size = New System.Drawing.Size(180, 22)
-        Me.ItemsMenu.Text = EncodedStrings.ReadString(10441)
+        Me.HorizontalSpacingMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.HorizontalMakeEqualMenuItem, Me.HorizontalIncreaseMenuItem, Me.HorizontalDecreaseMenuItem, Me.HorizontalRemoveMenuItem})
+        Me.HorizontalSpacingMenu.Name = EncodedStrings.ReadString(10372)
+        Me.HorizontalSpacingMenu.Size = New System.Drawing.Size(180, 22)
+        Me.HorizontalSpacingMenu.Text = EncodedStrings.ReadString(10441)
         '
-        'ViewMenu
+        'HorizontalMakeEqualMenuItem
         '
-        Me.ViewMenu.Name = EncodedStrings.ReadString(10478)
-        Me.ViewMenu.Size = New System.Drawing.Size(136, 22)
-        Me.ViewMenu.Text = EncodedStrings.ReadString(10565)
+        Me.HorizontalMakeEqualMenuItem.Name = EncodedStrings.ReadString(10478)
+        Me.HorizontalMakeEqualMenuItem.Size = New System.Drawing.Size(136, 22)
+        Me.HorizontalMakeEqualMenuItem.Text = EncodedStrings.ReadString(10565)
         '
-        'HelpMenu
+        'HorizontalIncreaseMenuItem
         '
-        Me.HelpMenu.Name = EncodedStrings.ReadString(10586)
-        Me.HelpMenu.Size = New System.Drawing.Size(136, 22)
-        Me.HelpMenu.Text = EncodedStrings.ReadString(10671)
+        Me.HorizontalIncreaseMenuItem.Name = EncodedStrings.ReadString(10586)
+        Me.HorizontalIncreaseMenuItem.Size = New System.Drawing.Size(136, 22)
+        Me.HorizontalIncreaseMenuItem.Text = EncodedStrings.ReadString(10671)
         '
-        'AboutMenu
+        'HorizontalDecreaseMenuItem
         '
-        Me.AboutMenu.Name = EncodedStrings.ReadString(10688)
-        Me.AboutMenu.Size = New System.Drawing.Size(136, 22)
-        Me.AboutMenu.Text = EncodedStrings.ReadString(10773)
+        Me.HorizontalDecreaseMenuItem.Name = EncodedStrings.ReadString(10688)
+        Me.HorizontalDecreaseMenuItem.Size = New System.Drawing.Size(136, 22)
+        Me.HorizontalDecreaseMenuItem.Text = EncodedStrings.ReadString(10773)
         '
-        'SettingsMenu
+        'HorizontalRemoveMenuItem
         '
-        Me.SettingsMenu.Name = EncodedStrings.ReadString(10790)
-        Me.SettingsMenu.Size = New System.Drawing.Size(136, 22)
-        Me.SettingsMenu.Text = EncodedStrings.ReadString(10871)
+        Me.HorizontalRemoveMenuItem.Name = EncodedStrings.ReadString(10790)
+        Me.HorizontalRemoveMenuItem.Size = New System.Drawing.Size(136, 22)
+        Me.HorizontalRemoveMenuItem.Text = EncodedStrings.ReadString(10871)
         '
-        'ExtrasMenu
+        'VerticalSpacingMenu
         '
-        Me.ExtrasMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolsMenu, Me.ExitMenu, Me.UndoMenu, Me.RedoMenu})
-        Me.ExtrasMenu.Name = EncodedStrings.ReadString(10884)
-        Me.ExtrasMenu.Size = New System.Drawing.Size(180, 22)
-        Me.ExtrasMenu.Text = EncodedStrings.ReadString(10949)
+        Me.VerticalSpacingMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.VerticalMakeEqualMenuItem, Me.VerticalIncreaseMenuItem, Me.VerticalDecreaseMenuItem, Me.VerticalRemoveMenuItem})
+        Me.VerticalSpacingMenu.Name = EncodedStrings.ReadString(10884)
+        Me.VerticalSpacingMenu.Size = New System.Drawing.Size(180, 22)
+        Me.VerticalSpacingMenu.Text = EncodedStrings.ReadString(10949)
         '
-        'ToolsMenu
+        'VerticalMakeEqualMenuItem
         '
-        Me.ToolsMenu.Name = EncodedStrings.ReadString(10982)
-        Me.ToolsMenu.Size = New System.Drawing.Size(136, 22)
-        Me.ToolsMenu.Text = EncodedStrings.ReadString(10565)
+        Me.VerticalMakeEqualMenuItem.Name = EncodedStrings.ReadString(10982)
+        Me.VerticalMakeEqualMenuItem.Size = New System.Drawing.Size(136, 22)
+        Me.VerticalMakeEqualMenuItem.Text = EncodedStrings.ReadString(10565)
         '
-        'ExitMenu
+        'VerticalIncreaseMenuItem
         '
-        Me.ExitMenu.Name = EncodedStrings.ReadString(11065)
-        Me.ExitMenu.Size = New System.Drawing.Size(136, 22)
-        Me.ExitMenu.Text = EncodedStrings.ReadString(10671)
+        Me.VerticalIncreaseMenuItem.Name = EncodedStrings.ReadString(11065)
+        Me.VerticalIncreaseMenuItem.Size = New System.Drawing.Size(136, 22)
+        Me.VerticalIncreaseMenuItem.Text = EncodedStrings.ReadString(10671)
         '
-        'UndoMenu
+        'VerticalDecreaseMenuItem
         '
-        Me.UndoMenu.Name = EncodedStrings.ReadString(11146)
-        Me.UndoMenu.Size = New System.Drawing.Size(136, 22)
-        Me.UndoMenu.Text = EncodedStrings.ReadString(10773)
+        Me.VerticalDecreaseMenuItem.Name = EncodedStrings.ReadString(11146)
+        Me.VerticalDecreaseMenuItem.Size = New System.Drawing.Size(136, 22)
+        Me.VerticalDecreaseMenuItem.Text = EncodedStrings.ReadString(10773)
         '
-        'RedoMenu
+        'VerticalRemoveMenuItem
         '
-        Me.RedoMenu.Name = EncodedStrings.ReadString(11227)
-        Me.RedoMenu.Size = New System.Drawing.Size(136, 22)
-        Me.RedoMenu.Text = EncodedStrings.ReadString(10871)
+        Me.VerticalRemoveMenuItem.Name = EncodedStrings.ReadString(11227)
+        Me.VerticalRemoveMenuItem.Size = New System.Drawing.Size(136, 22)
+        Me.VerticalRemoveMenuItem.Text = EncodedStrings.ReadString(10871)
         '
-        'EditSeparator
+        'Separator17
         '
-        Me.EditSeparator.Name = EncodedStrings.ReadString(11304)
-        Me.EditSeparator.Size = New System.Drawing.Size(177, 6)
+        Me.Separator17.Name = EncodedStrings.ReadString(11304)
+        Me.Separator17.Size = New System.Drawing.Size(177, 6)
         '
         'MenuItem29
         '
@@ -636,18 +636,18 @@ Partial Class FormFormDesigner
         Me.MenuItem29.Size = New System.Drawing.Size(180, 22)
         Me.MenuItem29.Text = EncodedStrings.ReadString(11408)
         '
-        'EditMenu
+        'HelpMenu
         '
-        Me.EditMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ExportMenu})
-        Me.EditMenu.Name = EncodedStrings.ReadString(4969)
-        Me.EditMenu.Size = New System.Drawing.Size(45, 20)
-        Me.EditMenu.Text = EncodedStrings.ReadString(5012)
+        Me.HelpMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AboutMenuItem})
+        Me.HelpMenu.Name = EncodedStrings.ReadString(4969)
+        Me.HelpMenu.Size = New System.Drawing.Size(45, 20)
+        Me.HelpMenu.Text = EncodedStrings.ReadString(5012)
         '
-        'ExportMenu
+        'AboutMenuItem
         '
-        Me.ExportMenu.Name = EncodedStrings.ReadString(5021)
-        Me.ExportMenu.Size = New System.Drawing.Size(106, 22)
-        Me.ExportMenu.Text = EncodedStrings.ReadString(5066)
+        Me.AboutMenuItem.Name = EncodedStrings.ReadString(5021)
+        Me.AboutMenuItem.Size = New System.Drawing.Size(106, 22)
+        Me.AboutMenuItem.Text = EncodedStrings.ReadString(5066)
         '
         'ToolStrip01
         '

@@ -43,8 +43,8 @@ Partial Public Class FormFormDesigner
             Inspector.SelectedObjects = Designer.SelectedItems.ToArray
         End If
         RefreshItemList()
-        Me.MenuItem08.Enabled = Designer.CanUndo
-        Me.MenuItem09.Enabled = Designer.CanRedo
+        Me.UndoMenuItem.Enabled = Designer.CanUndo
+        Me.RedoMenuItem.Enabled = Designer.CanRedo
         Me.Button14.Enabled = Designer.CanUndo
         Me.Button15.Enabled = Designer.CanRedo
         RestartFieldTreeTimer()
@@ -169,17 +169,17 @@ Partial Public Class FormFormDesigner
         AddHandler Designer.MouseUp, AddressOf HandleDesignerMouseUp
         AddHandler Designer.ModeChanged, AddressOf HandleDesignerModeChanged
 
-        AddHandler MenuItem06.Click, AddressOf HandleCloseClick
-        AddHandler MenuItem02.Click, AddressOf HandleFileNewClick
-        AddHandler MenuItem03.Click, AddressOf HandleFileOpenClick
-        AddHandler MenuItem04.Click, AddressOf HandleFileSaveClick
-        AddHandler MenuItem05.Click, AddressOf HandleFileSaveAsClick
-        AddHandler MenuItem08.Click, AddressOf HandleEditOperation0Click
-        AddHandler MenuItem09.Click, AddressOf HandleEditOperation1Click
-        AddHandler MenuItem10.Click, AddressOf HandleEditOperation2Click
-        AddHandler MenuItem11.Click, AddressOf HandleEditOperation3Click
-        AddHandler MenuItem12.Click, AddressOf HandleEditOperation4Click
-        AddHandler MenuItem13.Click, AddressOf HandleEditOperation5Click
+        AddHandler CloseMenuItem.Click, AddressOf HandleCloseClick
+        AddHandler NewMenuItem.Click, AddressOf HandleFileNewClick
+        AddHandler OpenMenuItem.Click, AddressOf HandleFileOpenClick
+        AddHandler SaveMenuItem.Click, AddressOf HandleFileSaveClick
+        AddHandler SaveAsMenuItem.Click, AddressOf HandleFileSaveAsClick
+        AddHandler UndoMenuItem.Click, AddressOf HandleEditUndoClick
+        AddHandler RedoMenuItem.Click, AddressOf HandleEditRedoClick
+        AddHandler MenuItem10.Click, AddressOf HandleEditCutClick
+        AddHandler MenuItem11.Click, AddressOf HandleEditCopyClick
+        AddHandler MenuItem12.Click, AddressOf HandleEditPasteClick
+        AddHandler MenuItem13.Click, AddressOf HandleEditDeleteClick
         AddHandler CreateLinkToolStripMenuItem.Click, AddressOf HandleLinkClick
         AddHandler UnlinkToolStripMenuItem.Click, AddressOf HandleUnlinkClick
 
@@ -211,42 +211,42 @@ Partial Public Class FormFormDesigner
             AddHandler tsi.Click, Sub(sender2, e2) SelectByFieldTypeClicked(sender2, e2)
         Next
 
-        AddHandler MenuItem18.Click, AddressOf AlignSelectedMode0Clicked
-        AddHandler MenuItem19.Click, AddressOf AlignSelectedMode1Clicked
-        AddHandler MenuItem20.Click, AddressOf AlignSelectedMode2Clicked
-        AddHandler MenuItem21.Click, AddressOf AlignSelectedMode3Clicked
-        AddHandler MenuItem22.Click, AddressOf AlignSelectedMode4Clicked
-        AddHandler MenuItem23.Click, AddressOf AlignSelectedMode5Clicked
-        AddHandler MenuItem25.Click, AddressOf AlignSelectedMode6Clicked
-        AddHandler MenuItem26.Click, AddressOf AlignSelectedMode7Clicked
-        AddHandler MenuItem27.Click, AddressOf AlignSelectedMode8Clicked
-        AddHandler ViewMenu.Click, AddressOf AlignSelectedMode9Clicked
-        AddHandler HelpMenu.Click, AddressOf AlignSelectedMode10Clicked
-        AddHandler AboutMenu.Click, AddressOf AlignSelectedMode11Clicked
-        AddHandler SettingsMenu.Click, AddressOf AlignSelectedMode12Clicked
-        AddHandler ToolsMenu.Click, AddressOf AlignSelectedMode13Clicked
-        AddHandler ExitMenu.Click, AddressOf AlignSelectedMode14Clicked
-        AddHandler UndoMenu.Click, AddressOf AlignSelectedMode15Clicked
-        AddHandler RedoMenu.Click, AddressOf AlignSelectedMode16Clicked
-        AddHandler MenuItem29.Click, AddressOf AlignSelectedMode17Clicked
-        AddHandler ExportMenu.Click, AddressOf ShowNagClicked
+        AddHandler MenuItem18.Click, AddressOf AlignLeftsClicked
+        AddHandler MenuItem19.Click, AddressOf AlignCentersClicked
+        AddHandler MenuItem20.Click, AddressOf AlignRightsClicked
+        AddHandler MenuItem21.Click, AddressOf AlignTopsClicked
+        AddHandler MenuItem22.Click, AddressOf AlignMiddlesClicked
+        AddHandler MenuItem23.Click, AddressOf AlignBottomsClicked
+        AddHandler MenuItem25.Click, AddressOf MakeSameWidthClicked
+        AddHandler MenuItem26.Click, AddressOf MakeSameHeightClicked
+        AddHandler MenuItem27.Click, AddressOf MakeSameWidthAndHeightClicked
+        AddHandler HorizontalMakeEqualMenuItem.Click, AddressOf HorizontalMakeEqualClicked
+        AddHandler HorizontalIncreaseMenuItem.Click, AddressOf HorizontalIncreaseClicked
+        AddHandler HorizontalDecreaseMenuItem.Click, AddressOf HorizontalDecreaseClicked
+        AddHandler HorizontalRemoveMenuItem.Click, AddressOf HorizontalRemoveClicked
+        AddHandler VerticalMakeEqualMenuItem.Click, AddressOf VerticalMakeEqualClicked
+        AddHandler VerticalIncreaseMenuItem.Click, AddressOf VerticalIncreaseClicked
+        AddHandler VerticalDecreaseMenuItem.Click, AddressOf VerticalDecreaseClicked
+        AddHandler VerticalRemoveMenuItem.Click, AddressOf VerticalRemoveClicked
+        AddHandler MenuItem29.Click, AddressOf AutoValuePaddingClicked
+        AddHandler AboutMenuItem.Click, AddressOf ShowNagClicked
 
         AddHandler Button07.Click, AddressOf HandleFileNewClick
         AddHandler Button08.Click, AddressOf HandleFileOpenClick
         AddHandler Button09.Click, AddressOf HandleFileSaveClick
         AddHandler Button10.Click, AddressOf HandleFileSaveAsClick
         AddHandler ToolStripButtonFileRun.Click, AddressOf SetRunModeClicked
-        AddHandler Button14.Click, AddressOf HandleEditOperation0Click
-        AddHandler Button15.Click, AddressOf HandleEditOperation1Click
-        AddHandler Button11.Click, AddressOf HandleEditOperation2Click
-        AddHandler Button12.Click, AddressOf HandleEditOperation3Click
-        AddHandler Button13.Click, AddressOf HandleEditOperation4Click
-        AddHandler Button01.Click, AddressOf AlignSelectedMode0Clicked
-        AddHandler Button02.Click, AddressOf AlignSelectedMode1Clicked
-        AddHandler Button03.Click, AddressOf AlignSelectedMode2Clicked
-        AddHandler Button04.Click, AddressOf AlignSelectedMode3Clicked
-        AddHandler Button05.Click, AddressOf AlignSelectedMode4Clicked
-        AddHandler Button06.Click, AddressOf AlignSelectedMode5Clicked
+        AddHandler Button14.Click, AddressOf HandleEditUndoClick
+        AddHandler Button15.Click, AddressOf HandleEditRedoClick
+        AddHandler Button11.Click, AddressOf HandleEditCutClick
+        AddHandler Button12.Click, AddressOf HandleEditCopyClick
+        AddHandler Button13.Click, AddressOf HandleEditPasteClick
+        AddHandler Button01.Click, AddressOf AlignLeftsClicked
+        AddHandler Button02.Click, AddressOf AlignCentersClicked
+        AddHandler Button03.Click, AddressOf AlignRightsClicked
+        AddHandler Button04.Click, AddressOf AlignTopsClicked
+        AddHandler Button05.Click, AddressOf AlignMiddlesClicked
+        AddHandler Button06.Click, AddressOf AlignBottomsClicked
 
         Me.MainMenu.Location = New Point(0, 0)
         Me.ToolStrip02.Location = New Point(0, Me.MainMenu.Bottom)
@@ -279,7 +279,7 @@ Partial Public Class FormFormDesigner
             Designer.SelectItem(CType(e.Node.Tag, BaseItem))
         End If
     End Sub
-    Private Sub OnPrintPreviewClicked(sender As System.Object, e As System.EventArgs) Handles MenuItem14.Click
+    Private Sub OnPrintPreviewClicked(sender As System.Object, e As System.EventArgs) Handles PrintPreviewMenuItem.Click
         Try
             Using dlg As New DesignerPrintPreviewDialog()
                 dlg.ShowInTaskbar = False
@@ -292,7 +292,7 @@ Partial Public Class FormFormDesigner
         End Try
         Designer.Invalidate()
     End Sub
-    Private Sub OnPageSetupClicked(sender As System.Object, e As System.EventArgs) Handles MenuItem15.Click
+    Private Sub OnPageSetupClicked(sender As System.Object, e As System.EventArgs) Handles PageSetupMenuItem.Click
         Try
             Using dlg As New PageSetupDialog()
                 dlg.Document = _projectPrinter

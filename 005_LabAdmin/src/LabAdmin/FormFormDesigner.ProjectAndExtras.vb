@@ -3,31 +3,31 @@ Namespace LabAdmin
 Partial Public Class FormFormDesigner
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents FileMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents EditMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ExportMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents FileSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents ToolsSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents ItemsMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ViewMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FieldTypesMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents HelpMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents AboutMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents SettingsMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ExtrasMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolsMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ExitMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents UndoMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents RedoMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents EditSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents DeleteMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents CopyMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents SelectSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents BuildSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents CheckSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents PrintSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents AboutMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Separator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Separator16 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents HorizontalSpacingMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HorizontalMakeEqualMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HorizontalIncreaseMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HorizontalDecreaseMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HorizontalRemoveMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents VerticalSpacingMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents VerticalMakeEqualMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents VerticalIncreaseMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents VerticalDecreaseMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents VerticalRemoveMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Separator17 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ViewMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ZoomMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Separator13 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Separator14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Separator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Separator15 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents NameColumn As System.Windows.Forms.ColumnHeader
     Friend WithEvents ValueColumn As System.Windows.Forms.ColumnHeader
-    Friend WithEvents ListSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Separator12 As System.Windows.Forms.ToolStripSeparator
 
     ''' <summary>
     ''' Gibt an oder legt fest, ob das Form als Vorlage verwendet wird.
@@ -141,9 +141,9 @@ Partial Public Class FormFormDesigner
     Public Property Form() As LabEngine.form
         Set(ByVal value As LabEngine.form)
             _form = value
-            MenuItem02.Enabled = False
-            MenuItem05.Text = EncodedStrings.ReadString(13116)
-            MenuItem03.Text = EncodedStrings.ReadString(13135)
+            NewMenuItem.Enabled = False
+            SaveAsMenuItem.Text = EncodedStrings.ReadString(13116)
+            OpenMenuItem.Text = EncodedStrings.ReadString(13135)
             Button07.Enabled = False
             Button10.ToolTipText = EncodedStrings.ReadString(13154)
             Button08.Text = EncodedStrings.ReadString(13167)
