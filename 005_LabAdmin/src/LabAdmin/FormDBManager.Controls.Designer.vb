@@ -11,7 +11,7 @@ Partial Class FormDBManager
     Friend WithEvents OperatorDetailsGroup As GroupBox
     Friend WithEvents EditGroup2 As GroupBox
     Friend WithEvents OperatorLabelValueTextBox As TextBox
-    Friend WithEvents DescriptionTextBox As TextBox
+    Friend WithEvents OperatorLabelNameTextBox As TextBox
     Friend WithEvents PrimaryLabel As Label
     Friend WithEvents SecondaryLabel As Label
     Friend WithEvents DeleteButton2 As Button
@@ -23,7 +23,7 @@ Partial Class FormDBManager
     Friend WithEvents OperatorTypesListView2 As LabEngine.AdvancedListView
     Friend WithEvents TertiaryColumnHeader As ColumnHeader
     Friend WithEvents DeleteTypeButton As Button
-    Friend WithEvents SixthActionButton As Button
+    Friend WithEvents AddOperatorTypeButton As Button
     Friend WithEvents TertiaryTabPage As TabPage
     Friend WithEvents QuaternaryGroupBox As GroupBox
     Friend WithEvents OperatorTypeTitleTextBox As TextBox
@@ -44,7 +44,7 @@ Partial Class FormDBManager
     Friend WithEvents AddClientButton As Button
     Friend WithEvents ClientList As LabEngine.AdvancedListView
     Friend WithEvents DeleteFormButton As Button
-    Friend WithEvents TwelfthActionButton As Button
+    Friend WithEvents AddFormButton As Button
     Friend WithEvents FormsListView As LabEngine.AdvancedListView
     Friend WithEvents SixthColumnHeader As ColumnHeader
     Friend WithEvents CategoryColumnHeader As ColumnHeader
@@ -60,7 +60,7 @@ Partial Class FormDBManager
     Friend WithEvents CategoryNameBox As TextBox
     Friend WithEvents EighthLabel As Label
     Friend WithEvents DeleteCategoryButton As Button
-    Friend WithEvents FourteenthActionButton As Button
+    Friend WithEvents AddCategoryButton As Button
     Friend WithEvents CategoriesListView As LabEngine.AdvancedListView
     Friend WithEvents NinthColumnHeader As ColumnHeader
 End Class

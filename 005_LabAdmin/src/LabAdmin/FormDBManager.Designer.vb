@@ -31,7 +31,7 @@ Partial Class FormDBManager
         Me.OperatorTypeTitleTextBox = New System.Windows.Forms.TextBox()
         Me.TertiaryLabel = New System.Windows.Forms.Label()
         Me.DeleteTypeButton = New System.Windows.Forms.Button()
-        Me.SixthActionButton = New System.Windows.Forms.Button()
+        Me.AddOperatorTypeButton = New System.Windows.Forms.Button()
         Me.OperatorTypesListView2 = New LabEngine.AdvancedListView()
         Me.TertiaryColumnHeader = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.OperatorDetailsGroup = New System.Windows.Forms.GroupBox()
@@ -40,7 +40,7 @@ Partial Class FormDBManager
         Me.AddButton = New System.Windows.Forms.Button()
         Me.OperatorLabelTypeLabel = New System.Windows.Forms.Label()
         Me.OperatorLabelValueTextBox = New System.Windows.Forms.TextBox()
-        Me.DescriptionTextBox = New System.Windows.Forms.TextBox()
+        Me.OperatorLabelNameTextBox = New System.Windows.Forms.TextBox()
         Me.PrimaryLabel = New System.Windows.Forms.Label()
         Me.SecondaryLabel = New System.Windows.Forms.Label()
         Me.DeleteButton2 = New System.Windows.Forms.Button()
@@ -57,7 +57,7 @@ Partial Class FormDBManager
         Me.CategoryNameBox = New System.Windows.Forms.TextBox()
         Me.EighthLabel = New System.Windows.Forms.Label()
         Me.DeleteCategoryButton = New System.Windows.Forms.Button()
-        Me.FourteenthActionButton = New System.Windows.Forms.Button()
+        Me.AddCategoryButton = New System.Windows.Forms.Button()
         Me.CategoriesListView = New LabEngine.AdvancedListView()
         Me.NinthColumnHeader = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.FormDesignGroup = New System.Windows.Forms.GroupBox()
@@ -67,7 +67,7 @@ Partial Class FormDBManager
         Me.SeventhLabel = New System.Windows.Forms.Label()
         Me.ButtonFormEdit = New System.Windows.Forms.Button()
         Me.DeleteFormButton = New System.Windows.Forms.Button()
-        Me.TwelfthActionButton = New System.Windows.Forms.Button()
+        Me.AddFormButton = New System.Windows.Forms.Button()
         Me.FormDesignerView = New LabEngine.FormDesigner()
         Me.FormsListView = New LabEngine.AdvancedListView()
         Me.SixthColumnHeader = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
@@ -371,7 +371,7 @@ Partial Class FormDBManager
         Me.OperatorLabelsGroup.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.OperatorLabelsGroup.Controls.Add(Me.QuaternaryGroupBox)
         Me.OperatorLabelsGroup.Controls.Add(Me.DeleteTypeButton)
-        Me.OperatorLabelsGroup.Controls.Add(Me.SixthActionButton)
+        Me.OperatorLabelsGroup.Controls.Add(Me.AddOperatorTypeButton)
         Me.OperatorLabelsGroup.Controls.Add(Me.OperatorTypesListView2)
         Me.OperatorLabelsGroup.Location = New System.Drawing.Point(352, 6)
         Me.OperatorLabelsGroup.Name = "OperatorLabelsGroup"
@@ -422,15 +422,15 @@ Partial Class FormDBManager
         Me.DeleteTypeButton.Text = "Remove"
         Me.DeleteTypeButton.UseVisualStyleBackColor = True
         '
-        'SixthActionButton
+        'AddOperatorTypeButton
         '
-        Me.SixthActionButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.SixthActionButton.Location = New System.Drawing.Point(6, 188)
-        Me.SixthActionButton.Name = "SixthActionButton"
-        Me.SixthActionButton.Size = New System.Drawing.Size(75, 23)
-        Me.SixthActionButton.TabIndex = 13
-        Me.SixthActionButton.Text = "Add"
-        Me.SixthActionButton.UseVisualStyleBackColor = True
+        Me.AddOperatorTypeButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.AddOperatorTypeButton.Location = New System.Drawing.Point(6, 188)
+        Me.AddOperatorTypeButton.Name = "AddOperatorTypeButton"
+        Me.AddOperatorTypeButton.Size = New System.Drawing.Size(75, 23)
+        Me.AddOperatorTypeButton.TabIndex = 13
+        Me.AddOperatorTypeButton.Text = "Add"
+        Me.AddOperatorTypeButton.UseVisualStyleBackColor = True
         '
         'OperatorTypesListView2
         '
@@ -476,7 +476,7 @@ Partial Class FormDBManager
         Me.EditGroup2.Controls.Add(Me.AddButton)
         Me.EditGroup2.Controls.Add(Me.OperatorLabelTypeLabel)
         Me.EditGroup2.Controls.Add(Me.OperatorLabelValueTextBox)
-        Me.EditGroup2.Controls.Add(Me.DescriptionTextBox)
+        Me.EditGroup2.Controls.Add(Me.OperatorLabelNameTextBox)
         Me.EditGroup2.Controls.Add(Me.PrimaryLabel)
         Me.EditGroup2.Controls.Add(Me.SecondaryLabel)
         Me.EditGroup2.Location = New System.Drawing.Point(270, 22)
@@ -530,14 +530,14 @@ Partial Class FormDBManager
         Me.OperatorLabelValueTextBox.Size = New System.Drawing.Size(195, 23)
         Me.OperatorLabelValueTextBox.TabIndex = 1
         '
-        'DescriptionTextBox
+        'OperatorLabelNameTextBox
         '
-        Me.DescriptionTextBox.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+        Me.OperatorLabelNameTextBox.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.DescriptionTextBox.Location = New System.Drawing.Point(9, 46)
-        Me.DescriptionTextBox.Name = "DescriptionTextBox"
-        Me.DescriptionTextBox.Size = New System.Drawing.Size(195, 23)
-        Me.DescriptionTextBox.TabIndex = 1
+        Me.OperatorLabelNameTextBox.Location = New System.Drawing.Point(9, 46)
+        Me.OperatorLabelNameTextBox.Name = "OperatorLabelNameTextBox"
+        Me.OperatorLabelNameTextBox.Size = New System.Drawing.Size(195, 23)
+        Me.OperatorLabelNameTextBox.TabIndex = 1
         '
         'PrimaryLabel
         '
@@ -647,7 +647,7 @@ Partial Class FormDBManager
         Me.TertiaryTabPage.Controls.Add(Me.FormDesignGroup)
         Me.TertiaryTabPage.Controls.Add(Me.ButtonFormEdit)
         Me.TertiaryTabPage.Controls.Add(Me.DeleteFormButton)
-        Me.TertiaryTabPage.Controls.Add(Me.TwelfthActionButton)
+        Me.TertiaryTabPage.Controls.Add(Me.AddFormButton)
         Me.TertiaryTabPage.Controls.Add(Me.FormDesignerView)
         Me.TertiaryTabPage.Controls.Add(Me.FormsListView)
         Me.TertiaryTabPage.Location = New System.Drawing.Point(4, 24)
@@ -663,7 +663,7 @@ Partial Class FormDBManager
         Me.EighthGroupBox.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.EighthGroupBox.Controls.Add(Me.CategoryGroup)
         Me.EighthGroupBox.Controls.Add(Me.DeleteCategoryButton)
-        Me.EighthGroupBox.Controls.Add(Me.FourteenthActionButton)
+        Me.EighthGroupBox.Controls.Add(Me.AddCategoryButton)
         Me.EighthGroupBox.Controls.Add(Me.CategoriesListView)
         Me.EighthGroupBox.Location = New System.Drawing.Point(502, 6)
         Me.EighthGroupBox.Name = "EighthGroupBox"
@@ -712,15 +712,15 @@ Partial Class FormDBManager
         Me.DeleteCategoryButton.Text = "Remove"
         Me.DeleteCategoryButton.UseVisualStyleBackColor = True
         '
-        'FourteenthActionButton
+        'AddCategoryButton
         '
-        Me.FourteenthActionButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.FourteenthActionButton.Location = New System.Drawing.Point(6, 188)
-        Me.FourteenthActionButton.Name = "FourteenthActionButton"
-        Me.FourteenthActionButton.Size = New System.Drawing.Size(75, 23)
-        Me.FourteenthActionButton.TabIndex = 13
-        Me.FourteenthActionButton.Text = "Add"
-        Me.FourteenthActionButton.UseVisualStyleBackColor = True
+        Me.AddCategoryButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.AddCategoryButton.Location = New System.Drawing.Point(6, 188)
+        Me.AddCategoryButton.Name = "AddCategoryButton"
+        Me.AddCategoryButton.Size = New System.Drawing.Size(75, 23)
+        Me.AddCategoryButton.TabIndex = 13
+        Me.AddCategoryButton.Text = "Add"
+        Me.AddCategoryButton.UseVisualStyleBackColor = True
         '
         'CategoriesListView
         '
@@ -819,15 +819,15 @@ Partial Class FormDBManager
         Me.DeleteFormButton.Text = "Remove"
         Me.DeleteFormButton.UseVisualStyleBackColor = True
         '
-        'TwelfthActionButton
+        'AddFormButton
         '
-        Me.TwelfthActionButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.TwelfthActionButton.Location = New System.Drawing.Point(6, 469)
-        Me.TwelfthActionButton.Name = "TwelfthActionButton"
-        Me.TwelfthActionButton.Size = New System.Drawing.Size(75, 23)
-        Me.TwelfthActionButton.TabIndex = 7
-        Me.TwelfthActionButton.Text = "Add"
-        Me.TwelfthActionButton.UseVisualStyleBackColor = True
+        Me.AddFormButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.AddFormButton.Location = New System.Drawing.Point(6, 469)
+        Me.AddFormButton.Name = "AddFormButton"
+        Me.AddFormButton.Size = New System.Drawing.Size(75, 23)
+        Me.AddFormButton.TabIndex = 7
+        Me.AddFormButton.Text = "Add"
+        Me.AddFormButton.UseVisualStyleBackColor = True
         '
         'FormDesignerView
         '

@@ -305,8 +305,8 @@ Partial Class FormDBManager
             Dim item As ListViewItem = LabelList.SelectedItems(0)
             ' SubItems(1) is the second column; the label is saved only when either editor differs
             ' from the list.
-            If DescriptionTextBox.Text <> item.Text OrElse OperatorLabelValueTextBox.Text <> item.SubItems(1).Text Then
-                DescriptionTextBox.Text = item.Text
+            If OperatorLabelNameTextBox.Text <> item.Text OrElse OperatorLabelValueTextBox.Text <> item.SubItems(1).Text Then
+                OperatorLabelNameTextBox.Text = item.Text
                 OperatorLabelValueTextBox.Text = item.SubItems(1).Text
                 SaveLabel()
             End If

@@ -150,7 +150,7 @@ Partial Public Class FormDBManager
         Return LabEngine.Project.FromByteArray(TextHelpers.CurrentLabData, selectedForm.data, True, True)
     End Function
 
-    Private Sub AddForm(sender As System.Object, e As System.EventArgs) Handles TwelfthActionButton.Click
+    Private Sub AddForm(sender As System.Object, e As System.EventArgs) Handles AddFormButton.Click
         ' Cleared so that no edits are saved to the previously selected form while the list is
         ' rebuilt.
         _checkedItem = Nothing
@@ -327,7 +327,7 @@ Partial Public Class FormDBManager
         SyncCategoryChecks()
     End Sub
 
-    Private Sub AddCategory(sender As Object, e As System.EventArgs) Handles FourteenthActionButton.Click
+    Private Sub AddCategory(sender As Object, e As System.EventArgs) Handles AddCategoryButton.Click
         Dim c As New LabEngine.forms_categories
         c.name = My.Resources.Form__varForm
         Dim nc = TextHelpers.CurrentLabData.Data.forms_categories.Add(c)

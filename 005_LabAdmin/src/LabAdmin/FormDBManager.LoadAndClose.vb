@@ -83,7 +83,7 @@ Partial Class FormDBManager
         AddHandler CategoryNameBox.Click, AddressOf HandleCategoryNameFocus
         AddHandler FormDescriptionTextBox.Click, AddressOf HandleFormDescriptionFocus
         AddHandler FormNameTextBox.Click, AddressOf HandleFormNameFocus
-        AddHandler DescriptionTextBox.Click, AddressOf HandleDescriptionFocus
+        AddHandler OperatorLabelNameTextBox.Click, AddressOf HandleOperatorLabelNameFocus
         AddHandler OperatorLabelValueTextBox.Click, AddressOf HandleOperatorLabelValueFocus
         AddHandler OperatorTypeTitleTextBox.Click, AddressOf HandleOperatorTypeTitleFocus
         AddHandler PrivilegeNameTextBox.Click, AddressOf HandlePrivilegeNameFocus

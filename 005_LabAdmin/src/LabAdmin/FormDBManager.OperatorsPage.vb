@@ -83,8 +83,8 @@ Partial Class FormDBManager
         FormNameTextBox.SelectAll()
     End Sub
 
-    Private Sub HandleDescriptionFocus(sender As Object, e As EventArgs)
-        DescriptionTextBox.SelectAll()
+    Private Sub HandleOperatorLabelNameFocus(sender As Object, e As EventArgs)
+        OperatorLabelNameTextBox.SelectAll()
     End Sub
 
     Private Sub HandleOperatorLabelValueFocus(sender As Object, e As EventArgs)
@@ -143,7 +143,7 @@ Partial Class FormDBManager
     Private Sub WireUpEvents()
         DeleteButton2.Enabled = False
         EditGroup2.Enabled = False
-        AddHandler DescriptionTextBox.TextChanged, AddressOf HandleOperatorLabelNameChanged
+        AddHandler OperatorLabelNameTextBox.TextChanged, AddressOf HandleOperatorLabelNameChanged
         AddHandler OperatorLabelValueTextBox.TextChanged, AddressOf HandleOperatorLabelValueChanged
         AddHandler LabelList.SelectedIndexChanged, AddressOf HandleOperatorLabelSelected
         AddHandler AddButton.Click, AddressOf HandleOperatorLabelTypeButtonClick
@@ -157,7 +157,7 @@ Partial Class FormDBManager
         QuaternaryGroupBox.Enabled = False
         AddHandler OperatorTypesListView2.SelectedIndexChanged, AddressOf HandleOperatorTypeSelected
         AddHandler OperatorTypeTitleTextBox.TextChanged, AddressOf HandleOperatorTypeTitleChanged
-        AddHandler SixthActionButton.Click, AddressOf HandleAddTypeClick
+        AddHandler AddOperatorTypeButton.Click, AddressOf HandleAddTypeClick
         AddHandler DeleteTypeButton.Click, AddressOf HandleDeleteTypeClick
     End Sub
 
@@ -294,7 +294,7 @@ Partial Class FormDBManager
         Dim currentOperator As [operator] = _selectedOperatorItem.Tag
         Dim label As LabEngine.label = LabelList.SelectedItems(0).Tag
         _isClosing = True
-        DescriptionTextBox.Text = label.name
+        OperatorLabelNameTextBox.Text = label.name
         OperatorLabelValueTextBox.Text = (From lbl In currentOperator.operators_labels Where lbl.labelId = label.id).Single.value
         _isClosing = False
         _selectedLabelItem = LabelList.SelectedItems(0)
@@ -309,7 +309,7 @@ Partial Class FormDBManager
         Dim label As LabEngine.label = _selectedLabelItem.Tag
         Dim currentOperator As [operator] = _selectedOperatorItem.Tag
         Dim operatorLabel = (From lbl In currentOperator.operators_labels Where lbl.labelId = label.id).First
-        label.name = DescriptionTextBox.Text
+        label.name = OperatorLabelNameTextBox.Text
         ' A password typed in the value box is stored as its hash; the stored hash left there is kept.
         operatorLabel.value = If(operatorLabel.value <> OperatorLabelValueTextBox.Text AndAlso label.label_types.guid = LabData.DefaultLabelTypes(LabData.PredefinedFieldTypes.Password, 1), LabData.HashPassword(OperatorLabelValueTextBox.Text), OperatorLabelValueTextBox.Text)
         TextHelpers.CurrentLabData.Data.SaveChanges()
