@@ -86,7 +86,7 @@ Public Class LabAdminDesignerTests
                 Pump(0.5)
                 Member(Of ToolStripMenuItem)(f, "_MenuItem13").PerformClick()
                 Pump(0.5)
-                Assert.Equal(1, Member(Of TreeView)(f, "_FileTree").Nodes.Cast(Of TreeNode).Single(Function(n) n.Tag Is two).Nodes.Count)
+                Assert.Equal(1, Member(Of TreeView)(f, "_FieldTree").Nodes.Cast(Of TreeNode).Single(Function(n) n.Tag Is two).Nodes.Count)
                 Member(Of ToolStripMenuItem)(f, "_SaveMenuItem").PerformClick()
                 ' File > Print after File > Print preview (closed here once it is shown) reaches the printer.
                 Dim closer As New Timer With {.Interval = 1500, .Enabled = True}

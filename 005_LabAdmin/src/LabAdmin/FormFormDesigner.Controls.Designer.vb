@@ -48,7 +48,7 @@ Partial Class FormFormDesigner
     Friend WithEvents Button15 As System.Windows.Forms.ToolStripButton
     Friend WithEvents Separator07 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents Separator08 As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents FileTree As System.Windows.Forms.TreeView
+    Friend WithEvents FieldTree As System.Windows.Forms.TreeView
     Friend WithEvents PrintPreviewMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Separator09 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents PageSetupMenuItem As System.Windows.Forms.ToolStripMenuItem

@@ -99,7 +99,7 @@ Partial Class FormFormDesigner
         Me.Button06 = New System.Windows.Forms.ToolStripButton()
         Me.ToolContainer = New System.Windows.Forms.ToolStripContainer()
         Me.SplitContainer01 = New System.Windows.Forms.SplitContainer()
-        Me.FileTree = New System.Windows.Forms.TreeView()
+        Me.FieldTree = New System.Windows.Forms.TreeView()
         Me.FieldTypesBar = New LabAdmin.FieldTypesToolbox()
         Me.SplitContainer02 = New System.Windows.Forms.SplitContainer()
         Me.Designer = New LabEngine.FormDesigner()
@@ -749,7 +749,7 @@ Partial Class FormFormDesigner
         'SplitContainer01.Panel1
         '
         Me.SplitContainer01.Panel1.BackColor = System.Drawing.Color.DimGray
-        Me.SplitContainer01.Panel1.Controls.Add(Me.FileTree)
+        Me.SplitContainer01.Panel1.Controls.Add(Me.FieldTree)
         Me.SplitContainer01.Panel1.Controls.Add(Me.FieldTypesBar)
         '
         'SplitContainer01.Panel2
@@ -759,18 +759,18 @@ Partial Class FormFormDesigner
         Me.SplitContainer01.SplitterDistance = 140
         Me.SplitContainer01.TabIndex = 7
         '
-        'FileTree
+        'FieldTree
         '
-        Me.FileTree.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+        Me.FieldTree.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.FileTree.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.FileTree.HideSelection = False
-        Me.FileTree.Indent = 5
-        Me.FileTree.Location = New System.Drawing.Point(17, 211)
-        Me.FileTree.Name = "m_headerTree"
-        Me.FileTree.Size = New System.Drawing.Size(121, 97)
-        Me.FileTree.TabIndex = 2
+        Me.FieldTree.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.FieldTree.HideSelection = False
+        Me.FieldTree.Indent = 5
+        Me.FieldTree.Location = New System.Drawing.Point(17, 211)
+        Me.FieldTree.Name = "m_headerTree"
+        Me.FieldTree.Size = New System.Drawing.Size(121, 97)
+        Me.FieldTree.TabIndex = 2
         '
         'FieldTypesBar
         '

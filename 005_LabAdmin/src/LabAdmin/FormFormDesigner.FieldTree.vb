@@ -21,7 +21,7 @@ Partial Public Class FormFormDesigner
 
         ' Stays True for the whole rebuild and is reset only after every node is updated.
         Me._isUpdatingFieldTree = True
-        FileTree.SuspendLayout()
+        FieldTree.SuspendLayout()
         ' Assigns Text only when it differs, so unchanged nodes are not relabelled.
         Dim setText As New Action(Of TreeNode, String)(Sub(t, s) If t.Text <> s Then t.Text = s)
         If Designer.Project IsNot Nothing Then
@@ -39,7 +39,7 @@ Partial Public Class FormFormDesigner
             ' Remove removed fields
             Do
                 restartMain = False
-                For Each FieldNode As TreeNode In FileTree.Nodes
+                For Each FieldNode As TreeNode In FieldTree.Nodes
                     ' Every top-level node's Tag must hold a Field, or the cast throws.
                     selField = DirectCast(FieldNode.Tag, Field)
                     If Designer.Project.Fields.Contains(selField) Then
@@ -54,7 +54,7 @@ Partial Public Class FormFormDesigner
                         Next
                     Else
                         ' Field not in form
-                        FileTree.Nodes.Remove(FieldNode)
+                        FieldTree.Nodes.Remove(FieldNode)
                         restartMain = True
                     End If
                     If restartMain Then Exit For
@@ -65,19 +65,19 @@ Partial Public Class FormFormDesigner
             ' nodes and the user's selection survive the update.
             For Each f As Field In Designer.Project.Fields
                 Dim FieldTreeNode As TreeNode = Nothing
-                For Each o As TreeNode In FileTree.Nodes
+                For Each o As TreeNode In FieldTree.Nodes
                     If DirectCast(o.Tag, Field) Is f Then
                         FieldTreeNode = o
                         Exit For
                     End If
                 Next
                 If FieldTreeNode Is Nothing Then
-                    FieldTreeNode = FileTree.Nodes.Add("")
+                    FieldTreeNode = FieldTree.Nodes.Add("")
                     FieldTreeNode.Tag = f
                 End If
                 setText(FieldTreeNode, Messages.FieldNodeText & If(f.Caption <> "", "ValueName: " & f.Caption, ""))
                 If f Is selectedItem Then
-                    FileTree.SelectedNode = FieldTreeNode
+                    FieldTree.SelectedNode = FieldTreeNode
                 End If
                 For Each t As FieldTypes.FieldType In f.Types
                     Dim FieldTypeTreeNode As TreeNode = Nothing
@@ -98,7 +98,7 @@ Partial Public Class FormFormDesigner
                     ' its Caption.
                     setText(FieldTypeTreeNode, t.Type.ToString & "ValueName: " & If(TypeOf t Is FieldTypes.TypeValueBase, DirectCast(t, FieldTypes.TypeValueBase).FullString, DirectCast(t, BaseItem).Caption))
                     If t Is selectedItem Then
-                        FileTree.SelectedNode = FieldTypeTreeNode
+                        FieldTree.SelectedNode = FieldTypeTreeNode
                     End If
                 Next
                 ' Every field node is expanded on each update.
@@ -108,7 +108,7 @@ Partial Public Class FormFormDesigner
         End If
         Me._isUpdatingFieldTree = False
 
-        FileTree.ResumeLayout()
+        FieldTree.ResumeLayout()
     End Sub
 End Class
 End Namespace

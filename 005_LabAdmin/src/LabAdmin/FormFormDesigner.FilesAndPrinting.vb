@@ -254,12 +254,12 @@ Partial Public Class FormFormDesigner
         ' the one before, so this order matters.
         Me.ToolStrip03.Location = New Point(Me.ToolStrip02.Right, Me.MainMenu.Bottom)
         Me.ToolStrip01.Location = New Point(Me.ToolStrip03.Right, Me.MainMenu.Bottom)
-        Me.FileTree.Left = Me.FieldTypesBar.Left
-        Me.FileTree.Width = Me.FieldTypesBar.Width
+        Me.FieldTree.Left = Me.FieldTypesBar.Left
+        Me.FieldTree.Width = Me.FieldTypesBar.Width
         ' Leaves a gap of twice the bar's top offset. For example, Top 3 and Bottom 28 place the
         ' tree at 34. The height then fills the rest of the panel.
-        Me.FileTree.Top = Me.FieldTypesBar.Bottom + Me.FieldTypesBar.Top * 2
-        Me.FileTree.Height = Me.SplitContainer01.Panel1.Height - Me.FileTree.Top
+        Me.FieldTree.Top = Me.FieldTypesBar.Bottom + Me.FieldTypesBar.Top * 2
+        Me.FieldTree.Height = Me.SplitContainer01.Panel1.Height - Me.FieldTree.Top
 
         Me.UpdateTitle()
         Me.UpdateViewMenuChecks()
@@ -272,7 +272,7 @@ Partial Public Class FormFormDesigner
         ' Invoke runs the refresh on the form's UI thread and blocks the caller until it finishes.
         Me.Invoke(New MethodInvoker(AddressOf RefreshFieldTree))
     End Sub
-    Private Sub OnTreeNodeSelected(sender As System.Object, e As System.Windows.Forms.TreeViewEventArgs) Handles FileTree.AfterSelect
+    Private Sub OnTreeNodeSelected(sender As System.Object, e As System.Windows.Forms.TreeViewEventArgs) Handles FieldTree.AfterSelect
         If Not _isUpdatingFieldTree Then
             ' The node's Tag must hold a BaseItem, or CType throws. Selection from the tree is
             ' ignored while the tree is being updated.

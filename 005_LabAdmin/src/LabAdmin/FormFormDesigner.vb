@@ -188,8 +188,8 @@ Partial Public Class FormFormDesigner
         Me.ButtonExtraAdd.Enabled = False
         AddHandler Me.ButtonExtraRemove.Click, AddressOf HandleExtraRemoveClick
         Me.ButtonExtraRemove.Enabled = False
-        Me.FileTree.ForeColor = Color.White
-        Me.FileTree.BackColor = Color.DimGray
+        Me.FieldTree.ForeColor = Color.White
+        Me.FieldTree.BackColor = Color.DimGray
         ' An empty 16x16 bitmap is added first, so it sits at index 0, ahead of every field-type
         ' icon.
         Dim bmp As New Bitmap(16, 16)
@@ -203,7 +203,7 @@ Partial Public Class FormFormDesigner
         Next
         ' The image list is attached only after it is filled, so the tree never binds to a partial
         ' icon set.
-        Me.FileTree.ImageList = Me.IconList
+        Me.FieldTree.ImageList = Me.IconList
 
     End Sub
 
